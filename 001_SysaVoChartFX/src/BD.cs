@@ -1,0 +1,13 @@
+using SysaVo.ChartFX;
+
+namespace SysaVo.ChartFX
+{
+	/// <summary>
+	/// Declares a delegate for handling events with <see cref="SysaVo.ChartFX.PointLabelEventArgs">PointLabelEventArgs</see> data.
+	/// </summary>
+	/// <param name="sender">The object that fired the event.</param>
+	/// <param name="e">A <see cref="SysaVo.ChartFX.PointLabelEventArgs">PointLabelEventArgs</see>
+	/// that contains event data.
+	/// </param>
+	public delegate void PointLabelEventHandler(object sender, PointLabelEventArgs e);
+}

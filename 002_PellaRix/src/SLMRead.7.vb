@@ -1,0 +1,140 @@
+Imports System.Math
+Partial Public Class SLMRead
+    Inherits System.Windows.Forms.Form
+
+    ''' <summary>
+    ''' Reset receives the device number by reference, so the native call can write back into
+    ''' intdeviceID; Close receives only a copy of it.
+    ''' </summary>
+    Declare Auto Function HidUart_Reset Lib "SLABHIDtoUART.dll" (ByRef deviceNum As Integer) As Integer
+    Declare Auto Function HidUart_Close Lib "SLABHIDtoUART.dll" (ByVal deviceNum As Integer) As Integer
+
+    Private Sub cbübertragung_SelectedIndexChanged(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles cbübertragung.SelectedIndexChanged
+        ' Items are matched against their German, English, Spanish and Italian captions exactly as
+        ' spelled, so a changed caption in the resources must be changed here too or it falls into
+        ' the message 391 branch.
+        If cbübertragung.SelectedItem = "USB Kabel" Or cbübertragung.SelectedItem = "USB cable" Or cbübertragung.SelectedItem = "Cable USB" Or cbübertragung.SelectedItem = "Cavo USB" Then
+            btnset.Enabled = True
+            btnreadclock.Enabled = True
+            btnkalib.Enabled = True
+        ElseIf cbübertragung.SelectedItem = "serielle Schnittstelle(RS232)" Or cbübertragung.SelectedItem = "Serial port (RS232)" Or cbübertragung.SelectedItem = "Puerto serial (RS232)" Or cbübertragung.SelectedItem = "Porta seriale (RS232)" Then
+            btnset.Enabled = True
+            btnreadclock.Enabled = True
+            btnkalib.Enabled = True
+        ElseIf cbübertragung.SelectedItem = "RS232 - USB Adapter" Or cbübertragung.SelectedItem = "RS232 to USB adapter" Or cbübertragung.SelectedItem = "Adaptador RS232 a USB" Or cbübertragung.SelectedItem = "Adatattore porta seriale (RS232) - USB" Then
+            btnset.Enabled = True
+            btnreadclock.Enabled = True
+            btnkalib.Enabled = True
+        Else
+            MessageBox.Show(res.Read_ResX(language, 391))
+        End If
+
+    End Sub
+
+    ''' <summary>
+    ''' The information box is modal, so nothing runs until the user confirms; the device is then
+    ''' reset and closed so Verbinden starts with the connection shut.
+    ''' </summary>
+    Private Sub btnmacsuchen_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles btnmacsuchen.Click
+        Dim str As String
+        MessageBox.Show(res.Read_ResX(language, 445), "MelteVo", MessageBoxButtons.OK, MessageBoxIcon.Information)
+        status = HidUart_Reset(intdeviceID)
+        status = HidUart_Close(intdeviceID)
+        str = Verbinden()
+        Me.ReadResult.Text = str
+        ' Centers lblconect in Panel1 once the result text is set; e.g. a panel 300 wide and a
+        ' label 100 wide give x = 100.
+        Me.lblconect.Location = New System.Drawing.Point(CInt(Panel1.Bounds.Width / 2 - Me.lblconect.Width / 2), CInt(Panel1.Bounds.Height / 2 - Me.lblconect.Height / 2))
+    End Sub
+
+    ''' <summary>
+    ''' Manual mode unlocks the connection settings and blocks ReadStart; btnmanulese stays enabled
+    ''' in both states. cbmanu uses the same logic.
+    ''' </summary>
+    Private Sub cbmanuell_CheckedChanged(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles cbmanuell.CheckedChanged
+        If cbmanuell.Checked = True Then
+            cbübertragung.Enabled = True
+            cboPorts.Enabled = True
+            cboBR.Enabled = True
+            btnmanulese.Enabled = True
+            ReadStart.Enabled = False
+        Else
+            cbübertragung.Enabled = False
+            cboPorts.Enabled = False
+            cboBR.Enabled = False
+            btnmanulese.Enabled = True
+            ReadStart.Enabled = True
+        End If
+    End Sub
+
+    ''' <summary>
+    ''' Counts up to 94 and then wraps to 1, so pblesen.Maximum must be at least 94 or setting Value
+    ''' throws.
+    ''' </summary>
+    Sub werterhöhen()
+        If Me.pblesen.Value >= 94 Then
+            Me.pblesen.Value = 1
+        Else
+            Me.pblesen.Value += 1
+        End If
+    End Sub
+    ''' <summary>
+    ''' Checking appends text 489 to the caption; unchecking replaces the whole caption with text
+    ''' 450 instead of removing that suffix.
+    ''' </summary>
+    Private Sub cbmessungstarten_CheckedChanged(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles cbmessungstarten.CheckedChanged
+        If cbmessungstarten.Checked = True Then
+            Me.btnkalib.Text &= " " & res.Read_ResX(language, 489)
+        Else
+            Me.btnkalib.Text = res.Read_ResX(language, 450)
+        End If
+    End Sub
+
+    ''' <summary>
+    ''' Each call adds one line to the caption; Refresh repaints at once so the step shows before
+    ''' the next one runs.
+    ''' </summary>
+    Sub ReadstartupdateINIT()
+        Me.ReadStart.Text &= vbNewLine & res.Read_ResX(language, 338)
+        Me.ReadStart.Refresh()
+    End Sub
+    Sub ReadstartupdateINITERF()
+        Me.ReadStart.Text &= vbNewLine & res.Read_ResX(language, 341)
+        Me.ReadStart.Refresh()
+    End Sub
+    Sub ReadstartupdateLESE()
+        Me.ReadStart.Text &= vbNewLine & res.Read_ResX(language, 342)
+        Me.ReadStart.Refresh()
+    End Sub
+    ''' <summary>
+    ''' Same wrap as werterhöhen, then repaints the bar and the form straight away.
+    ''' </summary>
+    Sub updatefortschritt()
+        If Me.pblesen.Value >= 94 Then
+            Me.pblesen.Value = 1
+        Else
+            Me.pblesen.Value += 1
+        End If
+        Me.pblesen.Refresh()
+        Me.Refresh()
+
+
+    End Sub
+
+    Private Sub cbmanu_CheckedChanged(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles cbmanu.CheckedChanged
+        If cbmanu.Checked = True Then
+            cbübertragung.Enabled = True
+            cboPorts.Enabled = True
+            cboBR.Enabled = True
+            btnmanulese.Enabled = True
+            ReadStart.Enabled = False
+        Else
+            cbübertragung.Enabled = False
+            cboPorts.Enabled = False
+            cboBR.Enabled = False
+            btnmanulese.Enabled = True
+            ReadStart.Enabled = True
+        End If
+    End Sub
+
+End Class
