@@ -10,7 +10,12 @@ namespace SysaVo.ChartFX
 		Top = 1,
 		Bottom = 2,
 		Left = 4,
-		Right = 8
+		Right = 8,
+		Axis = 16,
+		KeepData = 32,
+		MinMax = 64,
+		ResetScale = 128,
+		RoundedBlock = 256
 	}
 }
 
@@ -21,7 +26,8 @@ namespace SysaVo.ChartFX.Base
 		None,
 		Near,
 		Center,
-		Far
+		Far,
+		Both = Near | Far
 	}
 	/// <summary>
 	/// Feature02 gets 2 from the implicit increment after Feature01, so each low value stays one
@@ -73,7 +79,50 @@ namespace SysaVo.ChartFX.Base
 		Feature38 = 9437184,    // 0x900000
 		Feature39 = 10485760,   // 0xA00000
 		Feature40 = 11534336,   // 0xB00000
-		Feature41 = 12582912    // 0xC00000
+		Feature41 = 12582912,   // 0xC00000
+		/// <summary>
+		/// The licence fields and states below are single bits. The error codes after them are
+		/// single bits among themselves; they are kept in their own variables, apart from Features.
+		/// </summary>
+		DateLimited = 0x1,
+		SerialNumber = 0x2,
+		TrialDays = 0x4,
+		RegistrationId = 0x8,
+		UserName = 0x10,
+		Department = 0x20,
+		ExtraData = 0x40,
+		CheckType = 0x80,
+		KeyType = 0x100,
+		ExpiryDate = 0x200,
+		Registration = 0x400,
+		ComputerName = 0x800,
+		KeyPath = 0x1000,
+		HardwareId = 0x2000,
+		WebSite = 0x4000,
+		Level = 0x8000,
+		TrialKey = 0x10000,
+		FullKey = 0x20000,
+		NoLicense = 0x40000,
+		WebKeyFormat = 0x80000,
+		Enabled = 0x100000,
+		NeedsExpirationCheck = 0x200000,
+		Invalid = 0x400000,
+		Pending = 0x800000,
+		CallerBound = 0x1000000,
+		HardwareLocked = 0x2000000,
+		WebLicense = 0x4000000,
+		BadFormat = 0x1,
+		NoAccess = 0x2,
+		AccessError = 0x4,
+		EmptyKey = 0x8,
+		CorruptKey = 0x10,
+		ecCorruptData = 0x20,
+		ecCorruptSHA1 = 0x40,
+		ecVerifyError = 0x80,
+		ecInvalidData = 0x100,
+		ecNoData = 0x200,
+		ecExpired = 0x400,
+		ecInvalidLicense = 0x800,
 	}
 }
 
@@ -170,7 +219,11 @@ namespace SysaVo.ChartFX
 		/// <summary>
 		/// Specifies a Metafile format.
 		/// </summary>
-		Metafile
+		Metafile,
+		/// <summary>
+		/// Specifies that the format is taken from the file name's extension.
+		/// </summary>
+		Auto
 	}
 	internal enum ToggleState
 	{

@@ -108,7 +108,7 @@ namespace SysaVo.ChartFX
    FileMask mask = (FileMask)act.FileMask;
 
    // Serialize Properties
-   if ((act.Flags & B.PB.Properties) != 0)
+   if ((act.Flags & B.PersFlags.Properties) != 0)
    {
     uint uiStyle = (uint)style;
 
@@ -221,7 +221,7 @@ namespace SysaVo.ChartFX
     {
      // An empty array is passed when loading properties so the serializer has an object to fill;
      // an empty result is folded back to null, which means no custom steps.
-     if (!fSaving && customSteps == null && (act.Flags & B.PB.Properties) != 0)
+     if (!fSaving && customSteps == null && (act.Flags & B.PersFlags.Properties) != 0)
       customSteps = new double[0];
      customSteps = (double[])act.Serialize ("CustomSteps", customSteps, string.Empty, B.ObjFlags.Array);
      if (customSteps != null && customSteps.Length == 0) customSteps = null;
@@ -1029,7 +1029,7 @@ namespace SysaVo.ChartFX
     }
    }
    if (list == null)
-    list = LabelList.CreateEmpty ();
+    list = LabelList.GetDefaultInstance ();
    lines = list.Count;
    return list;
   }

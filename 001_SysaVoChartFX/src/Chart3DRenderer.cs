@@ -431,7 +431,7 @@ namespace SysaVo.ChartFX
 		{
             // The antialias capability is captured once per paint. DrawPolyLine reads it to decide
             // how to outline.
-            m_bAntiAliased = ( gx.Caps & GraphicsCaps.Smoothing ) != 0;
+            m_bAntiAliased = ( gx.Caps & GraphicsExCaps.Smoothing ) != 0;
 		}
         
 		//=======================================================================
@@ -2220,7 +2220,7 @@ namespace SysaVo.ChartFX
                     path.AddArc( r.Left, r.Top, r.Width, r.Height, dStart, (float)( dSweep - dStart ) );
                     path.AddArc( rNew.Left, rNew.Top, rNew.Width, rNew.Height, (float)dSweep, (float)( dStart - dSweep ) );
                     path.CloseFigure();
-                    path.FillMode = FillMode.Winding;
+                    path.FillMode = System.Drawing.Drawing2D.FillMode.Winding;
                     gx.FillPath( br, path );
 
                     // Border line?

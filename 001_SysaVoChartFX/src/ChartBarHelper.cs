@@ -37,7 +37,7 @@ namespace SysaVo.ChartFX {
 
     internal static void AddBar(ChartCore chart, IBar bar, bool dock) {
       chart.aea.Add(bar, dock, chart.IsDesignMode);
-      if ((chart.abt & ChartFlags.NoDisplay) == 0) {
+      if ((chart.abt & ChartTypeEx.NoDisplay) == 0) {
         ((IBarClient) bar).BarEvent(BarEvent.Visible, false);
       }
     }
@@ -126,7 +126,7 @@ namespace SysaVo.ChartFX {
         ((ICommandBar) commandBar).Init(resources, 16, 0x7300, 0x75ff, 0x7500);
         chart.EH((SetPropFlag) 507904);
         if (chart.adr != null) {
-          chart.adr.MI(commandBar);
+          chart.adr.InitializeAllCommands(commandBar);
         }
       }
       return chart.aeb;
@@ -175,7 +175,7 @@ namespace SysaVo.ChartFX {
         command.Picture = pictureIndex++;
         command.Text = names[index];
         galleryCommand.SubCommandID[subIndex++] = commandId;
-        chart.adr.MG(commandId, galleryType, index);
+        chart.adr.SetGalleryIndex(commandId, galleryType, index);
         commandId++;
       }
       commands.IgnoreDirty = ignoreDirty;

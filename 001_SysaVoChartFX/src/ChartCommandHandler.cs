@@ -49,7 +49,7 @@ namespace SysaVo.ChartFX {
         axis = chart.adb;
         nID = CommandID.AxisYScroll;
       }
-      bool flag2 = (chart.ade.m_dwTypeProp & GType.Cartesian) != 0;
+      bool flag2 = (chart.ade.m_dwTypeProp & GalleryProp.Cartesian) != 0;
       Command pCmdT;
       pCmdT = bar.GetCommandFromPos(nID - CommandID.LegendBox);
       pCmdT.Checked = axis.gridlinesValue;
@@ -133,7 +133,7 @@ namespace SysaVo.ChartFX {
         pCmd.Enabled = flag2;
         pCmd = barRef.GetCommandFromPos(CommandID.Area - CommandID.LegendBox);
         pCmd.Checked = chart.ade.IsType(ChartType.Mesh);
-        pCmd.Enabled = (chart.ade.m_dwTypeProp & (GType.Pies | GType.Polar)) == 0;
+        pCmd.Enabled = (chart.ade.m_dwTypeProp & (GalleryProp.Pies | GalleryProp.Polar)) == 0;
         pCmd = barRef.GetCommandFromPos(CommandID.Stacked0 - CommandID.LegendBox + (int)
           chart.Stacked);
         pCmd.Checked = true;
@@ -144,11 +144,11 @@ namespace SysaVo.ChartFX {
           + (int) chart.ade.m_nScheme);
         pCmd.Checked = true;
         pCmd = barRef.GetCommandFromPos(CommandID.Smooth - CommandID.LegendBox);
-        pCmd.Checked = (chart.ade.m_nSmoothFlags & 3) != 0;
+        pCmd.Checked = ((int)chart.ade.m_nSmoothFlags & 3) != 0;
         // Palettes
-        bool flag3 = (chart.ade.m_dwTypeProp & GType.Cartesian) != 0;
+        bool flag3 = (chart.ade.m_dwTypeProp & GalleryProp.Cartesian) != 0;
         pCmd = barRef.GetCommandFromPos(CommandID.Palette - CommandID.LegendBox);
-        pCmd.Enabled = flag3 || (chart.ade.m_dwTypeProp & GType.Palette) != 0;
+        pCmd.Enabled = flag3 || (chart.ade.m_dwTypeProp & GalleryProp.Palette) != 0;
         pCmd.Checked = chart.abw;
         pCmd = barRef.GetCommandFromPos(CommandID.AxisYVertical - CommandID.LegendBox);
         pCmd.Enabled = flag3;
@@ -203,10 +203,10 @@ namespace SysaVo.ChartFX {
       if ((flags & SetPropFlag.SeriesProps) != 0) {
         pCmd = barRef.GetCommandFromPos(CommandID.SeriesTypeMixedProps - CommandID.LegendBox);
         pCmd.Checked = flag;
-        pCmd.Enabled = (chart.ade.m_dwTypeProp & GType.Pies3D) == 0
+        pCmd.Enabled = (chart.ade.m_dwTypeProp & GalleryProp.Pies3D) == 0
           && chart.EY(ChartStyle.SeriesTypeMixedProps);
         bool flag7 = flag && chart.EY(ChartStyle.AxisXLabelsProps) &&
-          (chart.ade.m_dwTypeProp & (GType.Pies3D | GType.Radar)) == 0;
+          (chart.ade.m_dwTypeProp & (GalleryProp.Pies3D | GalleryProp.Radar)) == 0;
         pCmd = barRef.GetCommandFromPos(CommandID.GalleryStacked - CommandID.LegendBox);
         pCmd.Enabled = flag7;
         pCmd.Checked = chart.View3D;
@@ -221,7 +221,7 @@ namespace SysaVo.ChartFX {
     
     internal bool IsImportableState() 
     {
-      return ((chart.ade.m_dwTypeProp & GType.NoZero) != 0 || chart.ade.IsType
+      return ((chart.ade.m_dwTypeProp & GalleryProp.NoZero) != 0 || chart.ade.IsType
         (ChartType.Scatter));
     }
     
@@ -318,7 +318,7 @@ namespace SysaVo.ChartFX {
       Rectangle bounds = e.Bounds;
       int subIndex = e.SubIndex;
       // A negative sub-index, e.g. the combo's edit area, falls back to palette color 0.
-      Color fillColor = chart.acd.bfl[subIndex < 0 ? 0: subIndex];
+      Color fillColor = chart.acd.Colors[subIndex < 0 ? 0: subIndex];
       IUIObject uiObject = chart.aek.afu == null ? chart.aek: chart.aek.afu;
       // Except for the background fill, the swatch is drawn square at the item height.
       if (id != CommandID.BackgroundFill) {

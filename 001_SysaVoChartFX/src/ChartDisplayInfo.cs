@@ -66,7 +66,7 @@ namespace SysaVo.ChartFX
 			bool bB = HasPointData ;
 			if( !bB )
 			{
-				if( (x.style & AxisFlags.InvertAxis) != AxisFlags.None )
+				if( (x.style & AxisStyle.InvertAxis) != AxisStyle.None )
 					x.scaledMin = 1 ;
 				else
 					x.scaledMin = x.minValue ;
@@ -75,7 +75,7 @@ namespace SysaVo.ChartFX
 				x.scaledMin -= 0.5 ;
 				x.scaledMax = x.scaledMin + OwnerChart.abp.PointCount ;
 				// With WaveProc set, min and max are swapped, so the axis runs in reverse.
-				if( (x.style & AxisFlags.WaveProc) != AxisFlags.None )
+				if( (x.style & AxisStyle.WaveProc) != AxisStyle.None )
 				{
 					double dbTmp = x.scaledMin ;
 					x.scaledMin = x.scaledMax ;
@@ -93,14 +93,14 @@ namespace SysaVo.ChartFX
 		{
 			// Real X values are used only for XY chart types that hold X data. Every other case
 			// falls back to point indexes.
-			get { return OwnerChart.abp.XValues2.HasData && (OwnerChart.ade.m_dwTypeProp & (uint) PropFlags.IsXY) != 0 ; }
+			get { return OwnerChart.abp.XValues2.HasData && (OwnerChart.ade.m_dwTypeProp & GalleryProp.IsXY) != 0 ; }
 		}
 
 		internal void UpdateHorizontalFlag( )
 		{
 		
 				m_bHorizontal = OwnerChart.ade.IsType( ChartType.Bar ) ||
-						(OwnerChart.ade.m_dwTypeProp & (uint) PropFlags.BarShaped) != 0 &&
+						(OwnerChart.ade.m_dwTypeProp & GalleryProp.BarShaped) != 0 &&
 						   ! OwnerChart.F0( null, MultiFlag.AroundAxis ) ;
 			
 		}
@@ -189,7 +189,7 @@ namespace SysaVo.ChartFX
 			Rectangle rTop = new Rectangle(0,0,0,0) ;
 			int nTmp;
 
-			bool bHasAxes = (OwnerChart.ade.m_dwTypeProp & (uint)PropFlags.HasAxes) != 0 ;
+			bool bHasAxes = (OwnerChart.ade.m_dwTypeProp & GalleryProp.HasAxes) != 0 ;
 			if( bHasAxes )
 			{
 				OwnerChart.adc.K8( PendingSetProp, ref rTop, g ) ;
@@ -348,7 +348,7 @@ namespace SysaVo.ChartFX
 
 			// WaveProc reverses the X axis, so the value walk is flipped to keep the drawing order
 			// back-to-front.
-			if( (OwnerChart.adb.style & AxisFlags.WaveProc) != AxisFlags.None )
+			if( (OwnerChart.adb.style & AxisStyle.WaveProc) != AxisStyle.None )
 				m_xyIncre = (short) (-m_xyIncre) ;
 
 			if( m_xyIncre < 0 )
@@ -672,7 +672,7 @@ namespace SysaVo.ChartFX
 
 		public override System.Drawing.Color GetSeriesColor( int series )
 		{
-			return OwnerChart.acd.PC( series ) ;
+			return OwnerChart.acd.SeriesColor( series ) ;
 		}
 
 		Font IDisplayInfo.Font { get { return OwnerChart.adt ; } }

@@ -157,7 +157,7 @@ namespace SysaVo.ChartFX
         {
             Rectangle clientRectangle = base.ClientRectangle;
             IGraphicsEx gx = new GraphicsEx(e.Graphics, false, this);
-            PaintBar bars = Owner.aea.gv(gx, ref clientRectangle, PaintBar.AdornmentsAndEvaluator);
+            PaintBar bars = Owner.aea.PaintAdornment(gx, ref clientRectangle, PaintBar.AdornmentsAndEvaluator);
             ChartData.RenderPendingLayers(gx, false, ref clientRectangle, 0);
             Owner.EM(bars, gx, ref clientRectangle);
             if (bouncingMarker != null)
@@ -344,7 +344,7 @@ namespace SysaVo.ChartFX
             if (flag && (obj == this))
             {
                 PointHitTarget bh1 = new PointHitTarget(Owner, cjInst.m_nCurSer, cjInst.m_nCurVal);
-                bh1.HitKind = ((cjInst.m_flags & ChartMark.ArrayElement) == 0) ? HitType.DataPoint : HitType.Series;
+                bh1.HitKind = ((cjInst.m_flags & PaintMarkFlags.ArrayElement) == 0) ? HitType.DataPoint : HitType.Series;
                 objTag = new Point(bh1.SeriesIndex, bh1.PointIndex);
                 obj = bh1;
             }
@@ -642,7 +642,7 @@ namespace SysaVo.ChartFX
                 // Closing the bouncing marker turns double buffering back to the data-dragging
                 // setting. Turning the marker on forces double buffering. A false return means the
                 // click was used to start the marker.
-                SetStyle(ControlStyles.DoubleBuffer, (Owner.abt & Gadget.AllowDataDraging) != Gadget.None);
+                SetStyle(ControlStyles.DoubleBuffer, (Owner.abt & ChartTypeEx.AllowDataDraging) != ChartTypeEx.None);
                 bouncingMarker = null;
                 Refresh();
                 return true;
@@ -667,7 +667,7 @@ namespace SysaVo.ChartFX
         private MouseEventArgs TranslateMouseArgs(MouseEventArgs e)
         {
             MouseEventArgs args = e;
-            if ((Owner.abt & Gadget.Swap2Buttons) != Gadget.None)
+            if ((Owner.abt & ChartTypeEx.Swap2Buttons) != ChartTypeEx.None)
             {
                 args = DrawingUtils.TranslateMouseEvent(this, e);
             }
@@ -880,7 +880,7 @@ namespace SysaVo.ChartFX
             {
                 return;
             }
-            if (!Owner.ael.mf(e))
+            if (!Owner.ael.HandleCommand(e))
             {
                 return;
             }
@@ -895,7 +895,7 @@ namespace SysaVo.ChartFX
                     objExtra.OnCommandEvent(sender, e);
                     if (e.bContinue)
                     {
-                        Owner.ael.mi(null, e);
+                        Owner.ael.OnCommand(null, e);
                     }
                 }
             }
@@ -1039,7 +1039,7 @@ namespace SysaVo.ChartFX
             // The fast path that moves pixels with ScrollWindowEx is taken only for flat charts
             // without X data that have the 0x20000000 type-mask bit set. Any other chart is
             // repainted whole, because its pixels cannot just be shifted.
-            if (((Owner.ade.m_dwTypeMask & 0x20000000L) == 0L) || Owner.Chart3D || ChartData.m_bUseXData)
+            if ((((long)Owner.ade.m_dwTypeMask & 0x20000000L) == 0L) || Owner.Chart3D || ChartData.m_bUseXData)
             {
                 base.Invalidate();
             }
@@ -1332,7 +1332,7 @@ namespace SysaVo.ChartFX
                         // Category axes without X data snap inward to whole categories. For
                         // example, 2.3 to 7.8 zooms to 3 to 7.
                         if (!ChartData.m_bUseXData && 
-                            ((axis.style & NonMoveableAxisFlag.ZoomDiscrete)==0))
+                            ((axis.style & AxisStyle.ZoomDiscrete)==0))
                         {
                             a = Math.Ceiling(a);
                             cs = Math.Floor(cs);

@@ -93,7 +93,7 @@ namespace SysaVo.ChartFX
 			switch(cmdID)
 			{
 				case CommandID.fxPalette:
-					Color=Color.FromArgb(Color.A, DisplayInfo.OwnerChart.m_ud.m_rgColors[System.Convert.ToInt32(e.nID2)]);
+					Color=Color.FromArgb(Color.A, DisplayInfo.OwnerChart.acd.Colors[System.Convert.ToInt32(e.nID2)]);
 					break;
 				default:
 					e.bContinue=true;

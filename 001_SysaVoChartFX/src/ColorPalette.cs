@@ -13,7 +13,7 @@ namespace SysaVo.ChartFX
 	/// Palette of 49 colours, a 16-entry series map and a 27-entry element map, each map holding
 	/// indexes into the colour table or special codes.
 	/// </summary>
-	internal sealed class ColorPalette: IPersistable  
+	internal sealed partial class ColorPalette: IPersistable  
 	{	// Constructor
 		public ColorPalette()
 		{

@@ -263,7 +263,7 @@ namespace SysaVo.ChartFX
 
 			// From file version 28, saving also writes the NoLabel, LineHidden and InsideText bits
 			// as separately named values.
-			if ((pers.Flags & ObjFlags.Saving) != 0 && pers.FileVersion >= 28)
+			if (saving && pers.FileVersion >= 28)
 			{
 				uint n = (uint)cflags;
 				n = DrawingUtils.SerializeFlag(pers, "ShowText", n, (uint)ConstantFlag.NoLabel, true, false);
@@ -332,11 +332,11 @@ namespace SysaVo.ChartFX
 				case CommandID.Line:
 					// The palette index comes from nID2 and the current alpha is kept, so a
 					// transparent line stays transparent.
-					Color = Color.FromArgb(Color.A, chart.OwnerChart.palette.colors[e.nID2]);
+					Color = Color.FromArgb(Color.A, chart.OwnerChart.acd.Colors[e.nID2]);
 					break;
 				
 				case CommandID.Text:
-					TextColor = Color.FromArgb(TextColor.A, chart.OwnerChart.palette.colors[e.nID2]);
+					TextColor = Color.FromArgb(TextColor.A, chart.OwnerChart.acd.Colors[e.nID2]);
 					break;
 				
 				case CommandID.ShowText:
@@ -352,7 +352,7 @@ namespace SysaVo.ChartFX
 		int IUIObject.GetCommandMenu(object sender, int x, int y)
 		{
 			ICommandBar c = chart.OwnerChart.Commands;
-			CommandItem after = c.GetCommandFromPos(108);
+			Command after = c.GetCommandFromPos(108);
 			// The ShowText menu item is checked to reflect the current state before the menu
 			// shows.
 			after.Checked = this.ShowText;
@@ -770,7 +770,7 @@ namespace SysaVo.ChartFX
 	///	A collection of ConstantLine instances. Members are accessed
 	///	using a zero-based index.
 	/// </summary>
-	public sealed class ConstantLineCollection : DisplayBaseCollection
+	public sealed partial class ConstantLineCollection : DisplayBaseCollection
 	{
 		protected override object NewItem()
 		{

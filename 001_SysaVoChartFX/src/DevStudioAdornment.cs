@@ -194,11 +194,11 @@ namespace SysaVo.ChartFX
 			gfxs.CurrentObject = null;
 
 			brush.Dispose();
-			if ((paintInfo.paintBar & PaintBarFlags.Editing) != 0)
+			if ((paintInfo.paintBar & PaintBar.Editing) != 0)
 				bound = rc = (Rectangle)m_chart.m_protected.m_rcControl;
-			else if ((paintInfo.paintBar & PaintBarFlags.NoDebugSeek) != 0)
+			else if ((paintInfo.paintBar & PaintBar.NoDebugSeek) != 0)
 			{
-				if ((paintInfo.paintBar & PaintBarFlags.RubberOutline) != 0)
+				if ((paintInfo.paintBar & PaintBar.RubberOutline) != 0)
 				{
 					offset.X = m_chart.Area.layoutOffset.X - bound.Left;
 					offset.Y = m_chart.Area.layoutOffset.Y - bound.Top;

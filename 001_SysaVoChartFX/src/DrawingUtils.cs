@@ -195,7 +195,7 @@ namespace SysaVo.ChartFX
 				paintInfo.gx = gr;
 				paintInfo.adornmentInfo.host = host;
 				paintInfo.adornmentInfo.clrBack = clr;
-				AdornmentItemResult retVal = adornment.Draw(AdornmentItem.Background,
+				AdornmentItemResult retVal = (AdornmentItemResult)adornment.Draw(AdornmentItem.Background,
 					gr, ref rect, ref paintInfo.adornmentInfo, ref paintInfo);
 				if ((retVal & AdornmentItemResult.Completed) != 0)
 					return;
@@ -210,7 +210,7 @@ namespace SysaVo.ChartFX
 		{
 			if (adornment != null)
 			{
-				AdornmentItemResult retVal = adornment.Draw(AdornmentItem.Background,
+				AdornmentItemResult retVal = (AdornmentItemResult)adornment.Draw(AdornmentItem.Background,
 					pi.gx, ref rect, ref pi.adornmentInfo, ref pi);
 				if ((retVal & AdornmentItemResult.Completed) != 0)
 					return;
@@ -697,7 +697,7 @@ namespace SysaVo.ChartFX
 			// Version 21 and later store a Link object. Versions from fileMin up to 21 store only
 			// a URL, which is wrapped into a new Link. Older streams yield null.
 			if (ar.FileVersion >= 21)
-				return (Link)ar.Serialize("Link", link, "Link");
+				return (Link)ar.Serialize("Link", link, "Link", ObjFlags.None);
 			if (ar.FileVersion >= fileMin)
 			{
 				string url = null;

@@ -18,6 +18,8 @@ namespace SysaVo.ChartFX
 		Label = 3,
 		Grid = 4,
 		Custom = 5,
+		MouseX = 6,
+		Data = 7,
 	}
 
 	[Flags]
@@ -42,6 +44,12 @@ namespace SysaVo.ChartFX
 		Selected = 4194304,
 		Dimmed = 8388608,
 		Hidden = 16777216,
+		Default = 0,
+		SetProp = 2,
+		HasUrls = 4,
+		DoingDataBinding = 8,
+		AlignScreen = 16,
+		uCustom1 = 512,
 	}
 
 	[Flags]
@@ -59,6 +67,17 @@ namespace SysaVo.ChartFX
 		Pan = 256,
 		Edit = 512,
 		Drop = 1024,
+		DataSet = 2048,
+		Unnormalized = 4096,
+		ShiftNext = 8192,
+		DynPoints = 16384,
+		RealAppend = 32768,
+		PointChanged = 65536,
+		Subset = 131072,
+		ShiftCrnt = 262144,
+		DataChanged = 524288,
+		PendingRefresh = 1048576,
+		Cleared = 2097152,
 	}
 
 	[Flags]

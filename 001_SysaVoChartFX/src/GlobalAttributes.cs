@@ -149,7 +149,7 @@ namespace SysaVo.ChartFX
 		{
 			ChartType dw1, dw2;
 			uint u1;
-			if ( ( d.Flags & IdxFlags.Legacy ) != 0 ) 
+			if ( ( d.Flags & PersFlags.Legacy ) != 0 ) 
 			{
 				dw1 = ChartType.Std;
 				dw2 = m_dwTypeMask;
@@ -211,7 +211,7 @@ namespace SysaVo.ChartFX
 			// extension galleries.
 			if (e > Gallery.Gantt) 
 			{
-				if ( ( d.Flags & IdxFlags.Legacy ) == 0)
+				if ( ( d.Flags & PersFlags.Legacy ) == 0)
 				{
 					d.Serialize("GalleryIndex", ref m_nGalleryIndex, 0);
 					m_pGalleryType = (IGalleryType) d.Serialize ("GalleryObj", m_pGalleryType, null, ObjFlags.Object);
@@ -383,7 +383,7 @@ namespace SysaVo.ChartFX
 			}
 			else
 			{
-				pGalleryType = Chart.adr.MD ( (int) e, out nGalleryIndex );
+				pGalleryType = Chart.adr.FindGalleryByIndex ( (int) e, out nGalleryIndex );
 			}
 			iMulti = 1;
 
@@ -542,7 +542,7 @@ namespace SysaVo.ChartFX
 		/// </summary>
 		internal System.Drawing.Color GetSeriesColor ( int b, int d)
 		{
-			return Chart.acd.PC ( HasMultipleColors() ? d : b );
+			return Chart.acd.SeriesColor ( HasMultipleColors() ? d : b );
 		}
 	}
 }

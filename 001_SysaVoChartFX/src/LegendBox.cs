@@ -11,7 +11,7 @@ namespace SysaVo.ChartFX
 	/// Represents a chart's legend box.
 	/// </summary>
 	[ToolboxItem( false )]
-	sealed public class LegendBox : LegendBoxBase
+	sealed public partial class LegendBox : LegendBoxBase
 	{
 		/// <summary>
 		/// True lists one entry per value (point); false lists one entry per series. This choice
@@ -154,9 +154,9 @@ namespace SysaVo.ChartFX
 			// Axis or series label lists may be null; empty lists let later code use Count and
 			// MaxCount without null checks.
 			if ( ItemLabels == null )
-				ItemLabels = LabelList.CreateEmpty();
+				ItemLabels = LabelList.GetDefaultInstance();
 			if ( SecondaryLabels == null )
-				SecondaryLabels = LabelList.CreateEmpty();
+				SecondaryLabels = LabelList.GetDefaultInstance();
 		}
 		
 		internal override int GetItemOffset(out int nShown)

@@ -216,7 +216,7 @@ namespace SysaVo.ChartFX
 
 		private void MenuBarClick(object sender, SysaVo.ChartFX.Base.CommandsEventArgs cea)
 		{
-			if(!DisplayInfo.OwnerChart.ael.mg(cea, HitType.LegendToolMask, this))
+			if(!DisplayInfo.OwnerChart.ael.RouteCommand(cea, HitType.LegendToolMask, this))
 				return;
 	
 			switch ((CommandID) cea.nID)
@@ -228,7 +228,7 @@ namespace SysaVo.ChartFX
 					DrawingUtils.SetBarDockedIndex(BarHost, cea.nID2);
 					break;
 				default:
-					DisplayInfo.OwnerChart.ael.mi(sender, cea);
+					DisplayInfo.OwnerChart.ael.OnCommand(sender, cea);
 					break;
 			}
 		}
@@ -353,7 +353,7 @@ namespace SysaVo.ChartFX
 		/// Background-colour highlights only update the settings. Marker highlights are handled
 		/// elsewhere. Everything else repaints the control if this legend can show the mode.
 		/// </summary>
-		void IHighlightListener.__n078ddac16a76a09d48eb58cd(object sender, SysaVo.ChartFX.Base.HighlightEventArgs e)
+		void IHighlightListener.OnHighlight(object sender, SysaVo.ChartFX.Base.HighlightEventArgs e)
 		{
 			SysaVo.ChartFX.Base.HighlightModes hlm = e.Mode;
 			if ((hlm & SysaVo.ChartFX.Base.HighlightModes.ToolBackColor)!=0)
@@ -749,7 +749,7 @@ namespace SysaVo.ChartFX
 			if (SecondaryLabels.Count!=0 && ItemLabels.Count==0)
 			{
 				ItemLabels = SecondaryLabels;
-				SecondaryLabels = LabelList.NB();
+				SecondaryLabels = LabelList.GetDefaultInstance();
 				cxText = cxDesc;
 				cxDesc = 0;
 			}

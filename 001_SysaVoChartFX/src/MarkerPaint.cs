@@ -1534,7 +1534,7 @@ namespace SysaVo.ChartFX
 			// We use the X axis because we need the labels associated to the series
 			IAxisBase x = chart.adb;
 
-			percLabel.m_pLabel = x.GetILabelList(out percLabel.m_nLabelCount);
+			percLabel.m_pLabel = (LabelList)x.GetILabelList(out percLabel.m_nLabelCount);
 
 			UpdateLabelFont(true);
 			if (IsType(ChartType.Label))
@@ -3038,7 +3038,7 @@ namespace SysaVo.ChartFX
 		{
 			if ((m_scaleInfo.m_dwFlags & ScaleFlags.cylinderOrCone) == 0) 
 			{
-				if ((seriesData.RealTimeMode & CursorFlags.ShowOnBar) != 0) 
+				if ((seriesData.RealTimeMode & RealTimeStyle.ShowOnBar) != 0) 
 				{
 					int xv = seriesData.RealTimeHeadOffset != 0 ? seriesData.RealTimeHeadOffset - 1 : seriesData.PointCount - 1;
 					if (xv >= m_scaleInfo.m_nScrollPos && xv - m_scaleInfo.m_nScrollPos < m_scaleInfo.m_nNumMark) 

@@ -5,7 +5,7 @@ namespace SysaVo.ChartFX
 {	/// <summary>
 	/// A collection of panes
 	/// </summary>
-	public sealed class PaneCollection: DisplayBaseCollection
+	public sealed partial class PaneCollection: DisplayBaseCollection
 	{
 		private const SetPropFlag LayoutChanged = (SetPropFlag)4143;
 

@@ -357,7 +357,7 @@ namespace SysaVo.ChartFX {
       object value;
       int count = 0;
       string pn = null;
-      bool named = (pers.Flags & PersistBaseFlags.Named) != 0;
+      bool named = (pers.Flags & PersFlags.Named) != 0;
       System.Globalization.CultureInfo ci = pers.Culture;
       if (saving) {
         if (!named) {

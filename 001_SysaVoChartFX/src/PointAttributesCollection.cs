@@ -9,7 +9,7 @@ namespace SysaVo.ChartFX
 	/// <summary>
 	/// A class representing a collection of point attributes indexed by series and point.
 	/// </summary>
-	public sealed class PointAttributesCollection : MarshalByRefObject, IListPersist, IRequiresDisplayInfo, IDisposable, ICollection, IEnumerable
+	public sealed partial class PointAttributesCollection : MarshalByRefObject, IListPersist, IRequiresDisplayInfo, IDisposable, ICollection, IEnumerable
 	{
 		// This is the table of all attributes.
 		// This is a hashtable of PointAttributes objects with the key

@@ -221,7 +221,7 @@ namespace SysaVo.ChartFX
 		{
 			// Dragging is allowed only for single-data charts with dragging and point editing
 			// enabled, and only inside the hit rectangle.
-			if (((IChartData)chart).DualData || !chart.AllowDrag || ((displayInfo.m_dwTypeProp & ChartStyle.AllowPointEditing) == 0))
+			if (((IChartData)chart).DualData || !chart.AllowDrag || !chart.EY(ChartStyle.AllowPointEditing))
 			{
 				return(false);
 			}

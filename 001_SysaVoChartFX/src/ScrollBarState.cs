@@ -33,7 +33,8 @@ namespace SysaVo.ChartFX
 			Horizontal			= 1,
 			Dragging			= 2,
 			Inverted			= 4,
-			Disabled			= 8
+			Disabled			= 8,
+			Paint				= 16
 		}
 		#endregion ScrollBarFlags
 		#endregion private members

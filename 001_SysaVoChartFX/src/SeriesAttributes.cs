@@ -15,7 +15,7 @@ namespace SysaVo.ChartFX
 	/// <para>Lets you set and retrieve attributes for a <see cref="Series"/>.</para>
 	///</summary>
 	[TypeConverter("SysaVo.ChartFX.Designer.InstanceDescriptorConverter,ChartFX.Designer, Version=6.2.1342.0")]
-	public class SeriesAttributes : PointAttributes, IPersistable, IRequiresDisplayInfo, IPositionable
+	public partial class SeriesAttributes : PointAttributes, IPersistable, IRequiresDisplayInfo, IPositionable
 	{
 		#region Constructors/Initializers
 

@@ -4,7 +4,7 @@ using SysaVo.ChartFX.Extensions;
 
 namespace SysaVo.ChartFX
 {
-	internal sealed class SeriesData : IPersistable, IData
+	internal sealed partial class SeriesData : IPersistable, IData
 	{
 		internal const double EmptyValue = 1e+108;
 
@@ -415,7 +415,7 @@ namespace SysaVo.ChartFX
 						if ((RealTimeMode & RealTimeStyle.Scroll) != 0)
 						{
 							int numTracked = 0;
-							if ((Plot.m_dwTypeProp & ge.Bar) != 0)
+							if ((Plot.m_dwTypeProp & GalleryProp.Bar) != 0)
 								numTracked = Chart.ade.m_nMarkerSize + (Chart.acf == null ? 1 : Chart.acf.Width);
 							Chart.EJ(nHeadOffset, Plot.m_dwTypeProp, true, bXData, numTracked);
 						}
@@ -706,7 +706,7 @@ namespace SysaVo.ChartFX
 			if (!Values2.HasData)
 				return;
 
-			if ((Plot.m_dwTypeProp & ge.Point3D) != 0)
+			if ((Plot.m_dwTypeProp & GalleryProp.Point3D) != 0)
 			{
 				Axis pAxis3D = Chart.ada;
 				if (!pAxis3D.AutoScale)
@@ -859,7 +859,7 @@ namespace SysaVo.ChartFX
 			// random number seeding
 			Random rand;
 			// The NoMinMax flag selects a fixed seed, so the sample data repeats from run to run.
-			if ((Chart.abt & ScaleFlags.NoMinMax) != 0)
+			if ((Chart.abt & ChartTypeEx.NoMinMax) != 0)
 				rand = new Random(0);
 			else
 				rand = new Random();
@@ -872,7 +872,7 @@ namespace SysaVo.ChartFX
 
 			// A range that is unset, at either double extreme, or blocked falls back to 0..100 and
 			// is not treated as a scale change.
-			if (((Chart.ada.style & AxisMode1.NoBlockGen) != 0) || dMin == double.MaxValue || dMin == -1.79769313486231e+308 || dMax == double.MaxValue || dMax == -1.79769313486231e+308)
+			if (((Chart.ada.style & AxisStyle.NoBlockGen) != 0) || dMin == double.MaxValue || dMin == -1.79769313486231e+308 || dMax == double.MaxValue || dMax == -1.79769313486231e+308)
 			{
 				dMax = 100;
 				dMin = 0;

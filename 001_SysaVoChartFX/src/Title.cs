@@ -9,7 +9,7 @@ using SysaVo.ChartFX.Design;
 namespace SysaVo.ChartFX
 {
    [DefaultProperty("Text")]
-   public class Title : MarshalByRefObject, IRequiresDisplayInfo, IPersistable, IUIObject, IPositionable, IDisposable
+   public partial class Title : MarshalByRefObject, IRequiresDisplayInfo, IPersistable, IUIObject, IPositionable, IDisposable
    {
 	  internal	string				textValue;
 	  internal	Color				textColorValue;
@@ -92,7 +92,7 @@ namespace SysaVo.ChartFX
 	   case CommandID.FontColor:
 		  // Keeps the current alpha and takes the RGB of the chosen palette entry, so a
 		  // half-transparent text colour stays half-transparent.
-		  TextColor = DrawingUtils.ColorWithAlpha(TextColor.A, di.OwnerChart.m_colors.m_anCommandFontColors[e.nID2]);
+		  TextColor = DrawingUtils.ColorWithAlpha(TextColor.A, di.OwnerChart.acd.Colors[e.nID2]);
 		  break;
 	   case CommandID.EditText:
 		  TitleEdit_D(di);
@@ -717,7 +717,7 @@ namespace SysaVo.ChartFX
    }
 
 
-   public sealed class TitleCollection : DisplayBaseCollection
+   public sealed partial class TitleCollection : DisplayBaseCollection
    {
 
       protected override object NewItem()

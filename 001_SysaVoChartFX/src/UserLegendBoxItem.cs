@@ -981,7 +981,7 @@ namespace SysaVo.ChartFX
 			ps.Serialize("Reload", ref m_reload, false );
 			// With URL persistence, only the postback bit is stored, under its own name, and
 			// escapes are checked again. Otherwise all flags are stored.
-			if ( ( ps.Flags & PersistFlags.Urls ) != 0 )
+			if ( ( ps.Flags & PersFlags.Urls ) != 0 )
 			{
 				uint dw = (uint)flags;
 				dw = DrawingUtils.SerializeFlag(ps, "HandlePostbackEvent", dw, (uint)FillMode.Postback, false, false);

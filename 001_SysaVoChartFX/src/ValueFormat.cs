@@ -10,7 +10,7 @@ namespace SysaVo.ChartFX
 	using SysaVo.ChartFX.Design;
 
 	[TypeConverter(typeof(ExpandableObjectConverter))]
-	public sealed class ValueFormat : IValueFormat, IPersistable
+	public sealed partial class ValueFormat : IValueFormat, IPersistable
 	{
 		[ Flags ]
 		private enum ValueFormatFlags 

@@ -11,12 +11,16 @@ namespace SysaVo.ChartFX
 	{
 		Leading = 1,
 		Trailing = 2,
+		NeedsRecalc = 4,
+		RecalcSerIndex = 8,
 	}
 
 	internal enum FillMode : int
 	{
 		Outlined = 1,
 		Filled = 2,
+		Postback = 4,
+		UrlNeedsFormatting = 8,
 	}
 
 	/// <summary>

@@ -499,7 +499,7 @@ namespace SysaVo.ChartFX {
 					cmds = new CommandsEventArgs(null,m_cmd.ID,m_nComID,-1,-1);
 				}
 
-				cmds.objExtra = m_info.extraData;
+				cmds.objExtra = (IUIObject)m_info.extraData;
 				m_info.Handler(null,cmds);
 			}
 			else

@@ -82,7 +82,7 @@ namespace SysaVo.ChartFX
 
 			bool bWantSize;
 
-			bWantSize = ( (pb.Flags & Persist.wantSize) != 0 );
+			bWantSize = ( (pb.Flags & PersFlags.wantSize) != 0 );
 			cx = this.Width;
 			cy = this.Height;
 			bVisible = this.Visible;

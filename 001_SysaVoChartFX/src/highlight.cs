@@ -525,7 +525,7 @@ namespace SysaVo.ChartFX
 	}
 
 	/// <summary>Controls how a tool highlights the items of the chart.</summary>
-	public class HighlightToolSettings : IPersistable
+	public partial class HighlightToolSettings : IPersistable
 	{
 		private const int ModeMask = 127;
 		private const HighlightModes ModeProbe = (HighlightModes)65536;
@@ -724,7 +724,7 @@ namespace SysaVo.ChartFX
 			{
 				if (handler == null && manager != null)
 				{
-					handler = new HighlightEventHandler(target.OnHighlighted);
+					handler = new HighlightEventHandler(target.OnHighlight);
 					manager.Highlighted += handler;
 					SetModes(manager.Mode);
 				}

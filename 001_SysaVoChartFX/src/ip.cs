@@ -845,7 +845,7 @@ namespace SysaVo.ChartFX
 
 		public void RemoveBar(IBarImpl bi)
 		{
-			controls.Remove(bi.Control);
+			controls.Remove((Control)bi.Control);
 		}
 	}
 }

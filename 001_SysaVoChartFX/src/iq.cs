@@ -72,7 +72,7 @@ namespace SysaVo.ChartFX
 				}
 				return null;
 			}
-			return ci.Invoke(BindingFlags.DefaultBinding, null, new object[0], null);
+			return ci.Invoke(BindingFlags.Default, null, new object[0], null);
 		}
 
 		public static Assembly ResolveAssembly(string s, PersFlags flags, Assembly asmThis)
@@ -144,7 +144,7 @@ namespace SysaVo.ChartFX
 			MethodInfo clear = objCollection.GetType().GetMethod("Clear");
 			if (clear == null)
 				return false;
-			clear.Invoke(objCollection, BindingFlags.DefaultBinding, null, new object[0], null);
+			clear.Invoke(objCollection, BindingFlags.Default, null, new object[0], null);
 			return true;
 		}
 
@@ -162,7 +162,7 @@ namespace SysaVo.ChartFX
 			MethodInfo add = objCollection.GetType().GetMethod("Add");
 			if (add == null)
 				return false;
-			add.Invoke(objCollection, BindingFlags.DefaultBinding, null, new object[] { obj }, null);
+			add.Invoke(objCollection, BindingFlags.Default, null, new object[] { obj }, null);
 			return true;
 		}
 	}

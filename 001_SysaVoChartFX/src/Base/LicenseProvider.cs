@@ -219,7 +219,7 @@ namespace SysaVo.ChartFX.Base
 	/// License class for this assembly. It validates the license text, tracks trial and expiration dates
 	/// and exposes this information in a format described in ILicense interface.
 	/// </summary>
-	internal sealed class ChartLicense : System.ComponentModel.License, ILicense 
+	internal sealed partial class ChartLicense : System.ComponentModel.License, ILicense 
 	{
 		internal const string	ProductKey="a1878e2052c08dce";
 		private const int		s_iVersion=6;

@@ -206,7 +206,7 @@ namespace SysaVo.ChartFX.GalleryObj
 					fDir = Face.All3D;
 
 				if (!paintBase.m_bDetecting)
-					fDir |= paintBase.m_attributesThis.m_nBorderEffect;
+					fDir |= (Face)paintBase.m_attributesThis.m_nBorderEffect;
 
 				PaintArea(paintBase, 
 					paintBase.m_xyValue, paintBase.m_xyZero,

@@ -105,7 +105,7 @@ namespace SysaVo.ChartFX.GalleryObj
 					fDir = Face.All3D;
 
 				if (!paintBase.m_bDetecting)
-					fDir |= paintBase.m_attributesThis.m_nBorderEffect;
+					fDir |= (Face)paintBase.m_attributesThis.m_nBorderEffect;
 
 				int v = paintBase.m_xyZero;
 				PaintBar(paintBase, 

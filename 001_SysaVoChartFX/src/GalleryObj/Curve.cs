@@ -185,7 +185,7 @@ namespace SysaVo.ChartFX.GalleryObj
 					}
 				}
 				// if near the border paint a blank
-				if ((paintBase.m_flags & (PaintFlags.DrawingMotion | PaintFlags.DrawingSerialValues)) != 0 &&
+				if ((paintBase.m_flags & (PaintMarkFlags.DrawingMotion | PaintMarkFlags.DrawingSerialValues)) != 0 &&
 					m_xyObjects != m_nXAdvance)
 				{
 					if (bCheckObjects && AddBlank(paintBase, false))

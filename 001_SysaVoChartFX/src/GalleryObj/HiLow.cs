@@ -592,7 +592,7 @@ namespace SysaVo.ChartFX.GalleryObj
 			// the segment leaving it and lies on top of it.
 			if (pm.m_nCurVal != pm.m_nFirstVal) 
 			{
-				if ((pm.m_modeHighlight & (HighlightMode.PointSel | HighlightMode.PanelSel)) != 0 && 
+				if ((pm.m_modeHighlight & (HighlightModes.PointSel | HighlightModes.PanelSel)) != 0 && 
 					pm.SelectPoint(pm.m_nCurSer, pm.m_nOldVal, false)) 
 				{
 					pm.SelectObjects(false);

@@ -71,7 +71,7 @@ namespace SysaVo.ChartFX.GalleryObj
 		void IPersistable.Serialize(bool read, IPersistBase pb)
 		{
 			// Older files keep each option as a separate named value rather than one flags field.
-			if ((pb.Flags & PersistFlags.ChartFX_2_2_Compatible) != 0)
+			if ((pb.Flags & PersFlags.ChartFX_2_2_Compatible) != 0)
 			{
 				uint i = (uint)flags;
 				i = DrawingUtils.SerializeFlag(pb, "Square", i, (uint)PieOptions.Square2, true, true);

@@ -52,7 +52,7 @@ public sealed class Radar : IGalleryType, IRequiresDisplayInfo, IPersistable
     {
         // Older saved data stores the two bits as separate ShowLines and FillArea entries, with
         // defaults true and false. Newer data stores the combined enum under "Flags".
-        if ((pb.Flags & PersistFlags.OldVersion) != 0)
+        if ((pb.Flags & PersFlags.OldVersion) != 0)
         {
             var flags = (uint)m_flags;
             flags = DrawingUtils.SerializeFlag(pb, "ShowLines", flags, (uint)RadarFlags.Lines, true, true);
@@ -658,7 +658,7 @@ public sealed class Radar : IGalleryType, IRequiresDisplayInfo, IPersistable
 
         if (pmb.m_attributesThis.m_nMarkerShape != MarkerShape.None && index % step == 0)
         {
-            if (((int)pmb.m_modeHighlight & (int)AttrHighlight.Selected) != 0)
+            if (((int)pmb.m_modeHighlight & (int)HighlightModes.PointSel) != 0)
             {
                 // selected only if point is selected to avoid no dashed select lines to starts and ends
                 if (pmb.SelectPoint(pmb.m_nCurSer, iLast, false))

@@ -78,7 +78,7 @@ namespace SysaVo.ChartFX.GalleryObj
 			// since version 2.6 I will save the number of colors in blend
 			if (pb.FileVersion >= 26)
 			{
-				arColors = (Color[])pb.Serialize("Colors", arColors);
+				arColors = (Color[])pb.Serialize("Colors", arColors, "Color[]", ObjFlags.None);
 			}
 		}
 		#endregion IPersistable
@@ -331,7 +331,7 @@ namespace SysaVo.ChartFX.GalleryObj
 				// User colors repeat cyclically. With 3 colors, index 4 uses entry 1. An empty
 				// entry takes the palette color at the same wrapped index.
 				if (c.IsEmpty)
-					c = ((ChartDisplayInfo)displayInfo).OwnerChart.Palette.GetColor(nIndex % arColors.Length);
+					c = ((ChartDisplayInfo)displayInfo).OwnerChart.acd.SeriesColor(nIndex % arColors.Length);
 
 			return c;
 		}

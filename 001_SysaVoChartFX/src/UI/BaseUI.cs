@@ -138,7 +138,7 @@ namespace SysaVo.ChartFX.UI {
         axis.Grid.Color = gridColor;
       }
       int colorId = interlacedColorCombo.SelectedId;
-      System.Drawing.Color alternateColor = colorId < 0 ? System.Drawing.Color.FromArgb(interlacedColorCombo.Parameter) : System.Drawing.Color.FromArgb(axis.AlternateColor.A, chart.acd.bfl[colorId]);
+      System.Drawing.Color alternateColor = colorId < 0 ? System.Drawing.Color.FromArgb(interlacedColorCombo.Parameter) : System.Drawing.Color.FromArgb(axis.AlternateColor.A, chart.acd.Colors[colorId]);
       if (alternateColor != axis.AlternateColor) {
         axis.AlternateColor = alternateColor;
       }
@@ -264,7 +264,7 @@ namespace SysaVo.ChartFX.UI {
 
     private void OnGridColorChanged(object sender, System.EventArgs args) {
       int colorId = gridColorCombo.SelectedId;
-      gridColor = colorId < 0 ? System.Drawing.Color.FromArgb(gridColorCombo.Parameter) : System.Drawing.Color.FromArgb(gridColor.A, chart.acd.bfl[colorId]);
+      gridColor = colorId < 0 ? System.Drawing.Color.FromArgb(gridColorCombo.Parameter) : System.Drawing.Color.FromArgb(gridColor.A, chart.acd.Colors[colorId]);
       gridWeightCombo.Invalidate();
       gridStyleCombo.Invalidate();
     }

@@ -376,7 +376,7 @@ internal sealed class SeriesOptionsPanel : PropertyTabPage
 			gtClient = (int)gallery;
 			}
 		else
-			gt = chart.adr.MD ((int)gallery, out gtClient);
+			gt = chart.adr.FindGalleryByIndex ((int)gallery, out gtClient);
 		gp = gt.GetProperties (gtClient);
 
 		bool bPoints = (gp & GalleryProp.Points) != 0;
@@ -545,7 +545,7 @@ internal sealed class SeriesOptionsPanel : PropertyTabPage
 		int i = cbFillColor.SelectedId;
 		// A negative id means a custom colour carried in Parameter. Otherwise the palette entry is
 		// used, keeping the current alpha.
-		this.fillColor = (i < 0) ? Color.FromArgb(cbFillColor.Parameter) : Color.FromArgb(fillColor.A, chart.acd.bfl[i]);
+		this.fillColor = (i < 0) ? Color.FromArgb(cbFillColor.Parameter) : Color.FromArgb(fillColor.A, chart.acd.Colors[i]);
 
 		// Let these guys redraw themselves
 		cbPattern.Invalidate();
@@ -557,7 +557,7 @@ internal sealed class SeriesOptionsPanel : PropertyTabPage
 	private void OnAlternateColorChanged (object sender, EventArgs ev)
 		{
 		int i = cbAlternateColor.SelectedId;
-		this.alternateColor = (i < 0) ? Color.FromArgb(cbAlternateColor.Parameter) : Color.FromArgb(alternateColor.A, chart.acd.bfl[i]);
+		this.alternateColor = (i < 0) ? Color.FromArgb(cbAlternateColor.Parameter) : Color.FromArgb(alternateColor.A, chart.acd.Colors[i]);
 
 		// Let these guys redraw themselves
 		cbPattern.Invalidate();
@@ -566,7 +566,7 @@ internal sealed class SeriesOptionsPanel : PropertyTabPage
 	private void OnBorderColorChanged (object sender, EventArgs ev)
 		{
 		int i = cbBorderColor.SelectedId;
-		this.borderColor = (i < 0) ? Color.FromArgb(cbBorderColor.Parameter) : Color.FromArgb(borderColor.A, chart.acd.bfl[i]);
+		this.borderColor = (i < 0) ? Color.FromArgb(cbBorderColor.Parameter) : Color.FromArgb(borderColor.A, chart.acd.Colors[i]);
 
 		// Let these guys redraw themselves
 		cbMarkerShape.Invalidate();

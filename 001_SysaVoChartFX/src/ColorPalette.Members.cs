@@ -1,0 +1,11 @@
+using System;
+using System.Drawing;
+using SysaVo.ChartFX.Base;
+
+namespace SysaVo.ChartFX
+{
+	internal sealed partial class ColorPalette
+	{
+		internal Color PB(ElementColor element, Color color) { throw new NotImplementedException(); }
+	}
+}

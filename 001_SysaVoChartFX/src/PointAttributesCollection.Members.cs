@@ -1,0 +1,12 @@
+using System;
+using System.Drawing;
+using SysaVo.ChartFX.Base;
+
+namespace SysaVo.ChartFX
+{
+	public sealed partial class PointAttributesCollection
+	{
+		internal PointAttributes I0(int series, int point) { throw new NotImplementedException(); }
+		internal bool HZ(int series, int point, AttributesBase attributes) { throw new NotImplementedException(); }
+	}
+}
