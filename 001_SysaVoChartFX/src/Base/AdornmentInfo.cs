@@ -8,7 +8,7 @@ using SysaVo.ChartFX.Base;
 
 namespace SysaVo.ChartFX.Base
 {
-	public partial struct AdornmentInfo
+	public struct AdornmentInfo
 	{
 		internal IAdornmentHost host;
 		internal Color clrBack;

@@ -1,14 +1,11 @@
-using System;
-using System.Collections;
 using System.Drawing;
-using System.Globalization;
-using System.IO;
-using System.Windows.Forms;
-using SysaVo.ChartFX.Base;
 
 namespace SysaVo.ChartFX.Base
 {
-	internal partial class BarBestSize
+	/// <summary>
+	/// The argument of BarEvent.BestSize: the space there is, and the size the bar asks for.
+	/// </summary>
+	internal class BarBestSize
 	{
 		internal Size sizeAvail;
 		internal IGraphicsEx gx;

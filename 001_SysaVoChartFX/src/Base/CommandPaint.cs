@@ -1,16 +1,16 @@
-using System;
-using System.Collections;
 using System.Drawing;
-using System.Globalization;
-using System.IO;
-using System.Windows.Forms;
-using SysaVo.ChartFX.Base;
 
 namespace SysaVo.ChartFX.Base
 {
-	internal partial class CommandPaint
+	/// <summary>
+	/// How a command drop-down paints its item.
+	/// </summary>
+	internal class CommandPaint
 	{
 		internal Brush brushBack;
-		internal CommandPaint() { throw new NotImplementedException(); }
+
+		internal CommandPaint()
+		{
+		}
 	}
 }

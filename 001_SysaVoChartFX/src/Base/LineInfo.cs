@@ -1,23 +1,40 @@
-using System;
-using System.Collections;
 using System.Drawing;
-using System.Globalization;
-using System.IO;
-using System.Windows.Forms;
-using SysaVo.ChartFX.Base;
-using DashStyle = System.Drawing.Drawing2D.DashStyle;
-using LineCap = System.Drawing.Drawing2D.LineCap;
+using System.Drawing.Drawing2D;
 
 namespace SysaVo.ChartFX.Base
 {
-	public partial class LineInfo
+	/// <summary>
+	/// The style of a line: width, colour, dash style and caps.
+	/// </summary>
+	public struct LineInfo : IPersistable
 	{
 		internal int Width;
 		internal Color Color;
 		internal DashStyle DashStyle;
 		internal LineCap StartCap;
 		internal LineCap EndCap;
-		internal void Serialize(bool p0, IPersistBase p1) { throw new NotImplementedException(); }
-		internal Pen CreatePen(Color p0) { throw new NotImplementedException(); }
+
+		void IPersistable.Serialize(bool saving, IPersistBase pers)
+		{
+			Serialize(saving, pers);
+		}
+
+		internal void Serialize(bool saving, IPersistBase pers)
+		{
+			pers.Serialize("Width", ref Width, 1);
+			pers.Serialize("Color", ref Color, Color.Empty);
+			DashStyle = (DashStyle)pers.Serialize("Style", DashStyle, DashStyle.Solid);
+			StartCap = (LineCap)pers.Serialize("StartCap", StartCap, LineCap.Flat);
+			EndCap = (LineCap)pers.Serialize("EndCap", EndCap, LineCap.Flat);
+		}
+
+		internal Pen CreatePen(Color color)
+		{
+			Pen pen = new Pen(color, Width);
+			pen.DashStyle = DashStyle;
+			pen.StartCap = StartCap;
+			pen.EndCap = EndCap;
+			return pen;
+		}
 	}
 }

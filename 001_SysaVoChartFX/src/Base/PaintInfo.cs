@@ -8,7 +8,7 @@ using SysaVo.ChartFX.Base;
 
 namespace SysaVo.ChartFX.Base
 {
-	public partial struct PaintInfo
+	public struct PaintInfo
 	{
 		internal IGraphicsEx gx;
 		internal AdornmentInfo adornmentInfo;

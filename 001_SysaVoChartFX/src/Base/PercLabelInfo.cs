@@ -1,20 +1,21 @@
-using System;
-using System.Collections;
 using System.Drawing;
-using System.Globalization;
-using System.IO;
-using System.Windows.Forms;
-using SysaVo.ChartFX.Base;
+using System.Text;
 
 namespace SysaVo.ChartFX.Base
 {
-	public partial class PercLabelInfo
+	/// <summary>
+	/// What the percentage labels of a pie or pyramid are built from.
+	/// </summary>
+	public class PercLabelInfo
 	{
-		internal System.Text.StringBuilder m_sb;
+		internal StringBuilder m_sb;
 		internal string m_sFormat;
 		internal LabelList m_pLabel;
 		internal int m_nLabelCount;
 		internal Size m_szSizeLabel;
-		internal PercLabelInfo() { throw new NotImplementedException(); }
+
+		internal PercLabelInfo()
+		{
+		}
 	}
 }

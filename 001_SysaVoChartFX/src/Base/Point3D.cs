@@ -1,17 +1,12 @@
-using System;
-using System.Collections;
-using System.Drawing;
-using System.Globalization;
-using System.IO;
-using System.Windows.Forms;
-using SysaVo.ChartFX.Base;
-
 namespace SysaVo.ChartFX.Base
 {
-	public partial struct Point3D
+	/// <summary>
+	/// A point of the 3D view: x and y in pixels, z the depth.
+	/// </summary>
+	public struct Point3D
 	{
-		internal int z;
 		internal int x;
 		internal int y;
+		internal int z;
 	}
 }

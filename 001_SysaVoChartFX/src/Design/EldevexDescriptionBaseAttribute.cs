@@ -1,17 +1,34 @@
-using System;
-using System.Collections;
-using System.Drawing;
-using System.Globalization;
-using System.IO;
-using System.Windows.Forms;
-using SysaVo.ChartFX.Base;
+using System.Collections.Specialized;
+using System.ComponentModel;
 
 namespace SysaVo.ChartFX.Design
 {
-	public partial class EldevexDescriptionBaseAttribute : System.ComponentModel.DescriptionAttribute
+	/// <summary>
+	/// A description given by key: the text is looked up in Dictionary, and the key itself is
+	/// shown when the dictionary does not hold it.
+	/// </summary>
+	public abstract class EldevexDescriptionBaseAttribute : DescriptionAttribute
 	{
-		public virtual System.Collections.Specialized.StringDictionary Dictionary { get; set; }
-		internal EldevexDescriptionBaseAttribute(string p0) { throw new NotImplementedException(); }
-		internal EldevexDescriptionBaseAttribute() { throw new NotImplementedException(); }
+		protected EldevexDescriptionBaseAttribute()
+		{
+		}
+
+		protected EldevexDescriptionBaseAttribute(string key) : base(key)
+		{
+		}
+
+		public abstract StringDictionary Dictionary { get; set; }
+
+		public override string Description
+		{
+			get
+			{
+				string key = DescriptionValue;
+				StringDictionary dictionary = Dictionary;
+				if (dictionary != null && key != null && dictionary.ContainsKey(key))
+					return dictionary[key];
+				return key;
+			}
+		}
 	}
 }
