@@ -107,9 +107,9 @@ namespace SysaVo.ChartFX.Tests
 		public double ScaleUnit { get; set; }
 		public IValueFormat GetValueFormat(bool all) { throw new NotSupportedException(); }
 		public double[] CustomStepsArray { get { return null; } }
-		public LineInfo GridInfo { get { return null; } }
-		public LineInfo LineInfo { get { return null; } }
-		public LineInfo MinorGridInfo { get { return null; } }
+		public LineInfo GridInfo { get { return default(LineInfo); } }
+		public LineInfo LineInfo { get { return default(LineInfo); } }
+		public LineInfo MinorGridInfo { get { return default(LineInfo); } }
 		public int AxisPos { get { return 0; } }
 		public int FirstLabel { get { return 0; } }
 		public double Factor { get { return 1; } }
