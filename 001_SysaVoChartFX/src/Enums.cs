@@ -83,19 +83,22 @@ namespace SysaVo.ChartFX
 
 	public enum BorderEffect
 	{
-		Sunken = 0,
-		Flat = 1,
-		Raised = 2,
-		Highlighted = 3,
-		Vertical = 4,
-		Inset = 5,
-		ThreeD = 6,
-		Shadow = 7,
-		Dark = 8,
-		None = 9,
-		NONE = 10,
-		Etched = 11,
-		FlatShadow = 12,
+		// None is 0: the painters test "nBorder != 0", and the options page maps the combo index
+		// to the value, so the values run without gaps.
+		None = 0,
+		Raised = 1,
+		Sunken = 2,
+		Flat = 3,
+		Highlighted = 4,
+		ThreeD = 5,
+		Shadow = 6,
+		Dark = 7,
+		Etched = 8,
+		Inset = 9,
+		FlatShadow = 10,
+		ThreeDEdged = 11,
+		Vertical = 12,
+		NONE = 13,
 	}
 
 	[Flags]
@@ -362,20 +365,23 @@ namespace SysaVo.ChartFX
 	[Flags]
 	public enum Docked
 	{
+		// One bit for a horizontal bar (Top, Bottom), one for a vertical bar (Left, Right) and
+		// one for the far side, so that "& Top", "& Left" and the masks below test the orientation.
 		Top = 0x1,
 		Left = 0x2,
-		Bottom = 0x4,
-		Right = 0x8,
+		Bottom = 0x5,
+		Right = 0x6,
 		Floating = 0x10,
 		Hidden = 0x20,
 		Limits = 0x40,
-		FillWithWeight = 0x80,
-		FillWithMinSize = 0x100,
-		FillWithMaxSize = 0x200,
-		FillWithMinMaxSize = 0x400,
-		Vertical = 0x800,
-		Horz = 0x1000,
-		Vert = 0x2000,
+		HCenter = 0x80,
+		FillWithWeight = 0x1,
+		FillWithMinSize = 0x2,
+		FillWithMaxSize = 0x4,
+		FillWithMinMaxSize = 0x4,
+		Vertical = 0x2,
+		Horz = 0x1,
+		Vert = 0x2,
 	}
 
 	[Flags]
@@ -572,12 +578,14 @@ namespace SysaVo.ChartFX
 		Floating = 1,
 		Left = 2,
 		Right = 3,
+		Spread = 4,
 	}
 
 	public enum ToolBorder
 	{
 		None = 0,
 		Raised = 1,
+		Etched = 2,
 	}
 
 	public enum YAxis

@@ -108,15 +108,17 @@ namespace SysaVo.ChartFX.Base
 
 	public enum BarEvent
 	{
-		Re_Preprocess = 0,
-		Re_Init = 1,
-		Recalc = 2,
-		Preprocess = 3,
+		// A legend (LegendBoxBase) answers under its own names the events BarControl, BarLayout
+		// and the frame send, so each of its names has the value of the event it receives.
+		Re_Preprocess = AddToFrame,
+		Re_Init = Create,
+		Recalc = UpdateLayout,
+		Preprocess = ImModified,
 		BestSize = 4,
-		HalfTone = 5,
-		External = 6,
-		CommandMenu = 7,
-		CustomToolReserveSizeChanged = 8,
+		HalfTone = SetVisible,
+		External = GetSpan,
+		CommandMenu = RightClick,
+		CustomToolReserveSizeChanged = GetDataProvider,
 		Visible = 9,
 		Create = 10,
 		RightClick = 11,
@@ -758,10 +760,13 @@ namespace SysaVo.ChartFX.Base
 		ai = 1L << 4,
 		al = 1L << 5,
 		ar = 1L << 6,
-		X = 1L << 7,
-		Y = 1L << 8,
-		Width = 1L << 9,
-		Height = 1L << 10,
+		// The margin sides are the bits DrawingUtils.DockAreaToFlag makes from a DockArea
+		// (1 << ordinal: Right 0, Bottom 1, Left 2, Top 4); X, Y, Width and Height name the same
+		// sides as fields of the margin rectangle (left, top, right, bottom).
+		X = Left,
+		Y = Top,
+		Width = Right,
+		Height = Bottom,
 		All = -1,
 		NewLayout = 1L << 11,
 		Layout = 1L << 12,
@@ -779,10 +784,10 @@ namespace SysaVo.ChartFX.Base
 		RunTimeFlags = Repaint | Invalidate,
 		Data = 1L << 24,
 		Repaint = 1L << 25,
-		Bottom = 1L << 26,
-		Left = 1L << 27,
-		Top = 1L << 28,
-		Right = 1L << 29,
+		Bottom = 1L << 1,
+		Left = 1L << 2,
+		Top = 1L << 4,
+		Right = 1L << 0,
 		LabelsMask = Labels,
 		AxisProp = AxisMax | AxisMin | Axis | AxisFormat | ScaleInterval | AxisXProps | AxisYProps,
 		MainProp = Gallery | Series | Legend | Title,
