@@ -20,7 +20,9 @@ namespace SysaVo.ChartFX
         // Initialization
         public void Reset()
         {
-            Flags          = BarFlags.Borders;
+            // A new control is visible, and Mono calls SetVisibleCore only on a change, so the
+            // flag starts set to match.
+            Flags          = BarFlags.Borders | BarFlags.Visible;
             Dock           = Docked.Top;
             Dirty          = ChartOptions.ShowTitle | ChartOptions.ShowGrid;
             DockedSize     = new Rectangle(); 

@@ -10,6 +10,10 @@ namespace SysaVo.ChartFX.Borders
 {
 	public enum ImageBorderType
 	{
+		/// <summary>A plain bevelled frame.</summary>
 		Default = 0,
+		/// <summary>A wider bevelled frame with a drag grip on the top band and a size grip in
+		/// the lower right corner.</summary>
+		DragBeveled = 1,
 	}
 }
