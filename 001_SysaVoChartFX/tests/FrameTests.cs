@@ -235,4 +235,98 @@ namespace SysaVo.ChartFX.Tests
 			}
 		}
 	}
+
+	/// <summary>Values without the engine behind them (DataArray reports each write to the axes).</summary>
+	sealed class GridArray : IDataArrayEx
+	{
+		readonly System.Collections.Generic.Dictionary<int, double> m_values = new System.Collections.Generic.Dictionary<int, double>();
+		public double this[int s, int p] { get { return m_values[s * 1000 + p]; } set { m_values[s * 1000 + p] = value; } }
+		public double this[int i] { get { return m_values[i]; } set { m_values[i] = value; } }
+		public IData DataObj { get; set; }
+		public DataAccessMode Channel { get; set; }
+		public void ClearData() { m_values.Clear(); }
+		public bool HasData { get { return true; } }
+		public void ReOrder(int series, int points, bool allocHidden) { }
+	}
+
+	public class DataEditorTests
+	{
+		static DataEditor Attach(ChartCore chart)
+		{
+			chart.acr = new System.Globalization.CultureInfo("de-DE");
+			chart.abp = new SeriesData(chart);
+			chart.abp.Series = 2;
+			chart.abp.Points = 3;
+			chart.abp.Values = new DataArray(chart.abp, DataAccessMode.AnyPtY, new double[] { 1, 2, 3, 4.5, SeriesData.EmptyValue, 6 });
+			DataEditor editor = new DataEditor();
+			BarControl bar = new BarControl(editor);
+			editor.BarEvent(BarEvent.AddToFrame, new ContainerFrame(chart));
+			return editor;
+		}
+
+		static void Paint(DataEditor editor, Rectangle r)
+		{
+			using (Bitmap bmp = new Bitmap(r.Right, r.Bottom))
+			using (Graphics g = Graphics.FromImage(bmp))
+			{
+				PaintInfo pi = new PaintInfo();
+				pi.gx = new GraphicsOnly(g);
+				pi.rClient = r;
+				editor.PaintClient(PaintBar.Paint, ref pi);
+			}
+		}
+
+		[Fact]
+		public void TheGridShowsTheChartValuesAndMapsClicksToCells()
+		{
+			using (ChartCore chart = new ChartCore())
+			{
+				DataEditor editor = Attach(chart);
+				Paint(editor, new Rectangle(5, 5, 300, 80));
+				int rowHeight = Control.DefaultFont.Height + 4;
+
+				Assert.Equal("4,5", editor.GetText(1, 0));
+				Assert.Equal("", editor.GetText(1, 1));
+				int s, p;
+				Assert.True(editor.GetCell(5 + 64 + 2 * 60 + 3, 5 + 2 * rowHeight + 2, out s, out p));
+				Assert.Equal(1, s);
+				Assert.Equal(2, p);
+				// header row and series column are no cells; neither is a point past the last
+				Assert.False(editor.GetCell(5 + 64 + 3, 5 + 2, out s, out p));
+				Assert.False(editor.GetCell(5 + 10, 5 + rowHeight + 2, out s, out p));
+				Assert.False(editor.GetCell(5 + 64 + 3 * 60 + 3, 5 + rowHeight + 2, out s, out p));
+
+				editor.ScrollPosition = 1;
+				Assert.True(editor.GetCell(5 + 64 + 3, 5 + rowHeight + 2, out s, out p));
+				Assert.Equal(1, p);
+			}
+		}
+
+		[Fact]
+		public void TheBestSizeGrowsWithTheSeriesAndTakesTheWholeWidth()
+		{
+			using (ChartCore chart = new ChartCore())
+			{
+				DataEditor editor = Attach(chart);
+				BarBestSize bbs = new BarBestSize { sizeAvail = new Size(400, 300), nDockPos = Docked.Bottom };
+				editor.BarEvent(BarEvent.BestSize, bbs);
+				int rowHeight = Control.DefaultFont.Height + 4;
+				Assert.Equal(new Size(400, 3 * rowHeight + 1), bbs.size);
+			}
+		}
+
+		[Fact(Skip = "Needs ChartCore.OnDataChangedByUser (the engine helper's part); un-skip after the merge.")]
+		public void AnEditedValueReachesTheChartValuesUnlessVetoed()
+		{
+			using (ChartCore chart = new ChartCore())
+			{
+				DataEditor editor = Attach(chart);
+				chart.abp.Values = new GridArray();
+				Assert.True(editor.SetValue(1, 2, "7,25"));
+				Assert.Equal(7.25, ((IDataArray) chart.abp.Values)[1, 2]);
+				Assert.False(editor.SetValue(1, 2, "abc"));
+				Assert.Equal(7.25, ((IDataArray) chart.abp.Values)[1, 2]);
+			}
+		}
+	}
 }
