@@ -6,6 +6,14 @@ namespace SysaVo.ChartFX
 {
 	public sealed partial class LegendBox
 	{
-		internal void ResetCache() { throw new NotImplementedException(); }
+		/// <summary>
+		/// Drops the measured grid, so that the next paint takes the labels and colours anew.
+		/// </summary>
+		internal void ResetCache()
+		{
+			DirtyFlags |= PlacementMode.NeedsRecalc;
+			if (BarHost != null)
+				Invalidate();
+		}
 	}
 }

@@ -27,7 +27,7 @@ namespace SysaVo.ChartFX.Tests
 		public void DrawImage(Image p0, int p1, int p2) { throw new NotSupportedException(); }
 		public void DrawImage(Image p0, Rectangle p1, int p2, int p3, int p4, int p5, GraphicsUnit p6, System.Drawing.Imaging.ImageAttributes p7) { throw new NotSupportedException(); }
 		public void DrawImage(Image p0, RectangleF p1) { throw new NotSupportedException(); }
-		public SizeF MeasureString(string p0, Font p1) { throw new NotSupportedException(); }
+		public SizeF MeasureString(string p0, Font p1) { return Graphics.MeasureString(p0, p1); }
 		public int GetFontHeight(Font p0) { throw new NotSupportedException(); }
 		public void Dispose() { }
 		public void FillEllipse(PathGradientBrush p0, int p1, int p2, int p3, int p4) { throw new NotSupportedException(); }
@@ -326,6 +326,40 @@ namespace SysaVo.ChartFX.Tests
 				Assert.Equal(7.25, ((IDataArray) chart.abp.Values)[1, 2]);
 				Assert.False(editor.SetValue(1, 2, "abc"));
 				Assert.Equal(7.25, ((IDataArray) chart.abp.Values)[1, 2]);
+			}
+		}
+	}
+
+	public class TitleLayoutTests
+	{
+		static TitleDockable Title(string text, DockArea side, TitleFlag flags = 0)
+		{
+			TitleDockable t = new TitleDockable();
+			t.Text = text;
+			t.DockArea = side;
+			t.flagsValue |= flags;
+			return t;
+		}
+
+		[Fact]
+		public void DockedTitlesReserveTheirBreadthOnTheirOwnSide()
+		{
+			TitleCollection titles = new TitleCollection();
+			System.Collections.IList list = titles;
+			list.Add(Title("Leistung", DockArea.Top));
+			list.Add(Title("kW", DockArea.Left));
+			list.Add(Title("Zeit", DockArea.Bottom, TitleFlag.Detached));
+			list.Add(Title("rechts", DockArea.Right));
+
+			using (Bitmap bmp = new Bitmap(1, 1))
+			using (Graphics g = Graphics.FromImage(bmp))
+			{
+				int h = (int) g.MeasureString("Leistung", DrawingUtils.CreateDefaultFont()).Height;
+				Rectangle r = Rectangle.Empty;
+				titles.LB(SetPropFlag.Top | SetPropFlag.Left | SetPropFlag.Bottom, ref r, new GraphicsOnly(g));
+
+				// left, top, right, bottom: the detached title and the one on an unasked side take nothing
+				Assert.Equal(new Rectangle(h, h, 0, 0), r);
 			}
 		}
 	}
