@@ -31,6 +31,18 @@ namespace SysaVo.ChartFX
 	  private EventHandler		m_virtual_OnLostFocus;
 	  private KeyEventHandler	m_virtual_OnKeyDown;
 
+	  // The defaults the property attributes name: empty text, centred, on top at the outer edge
+	  // (Far), inside the drawing area, a line gap of 2.
+	  public Title()
+	  {
+		 textValue = string.Empty;
+		 alignmentValue = StringAlignment.Center;
+		 lineAlignmentValue = defaultLineAlignment = StringAlignment.Far;
+		 dockAreaValue = defaultDockArea = DockArea.Top;
+		 flagsValue = TitleFlag.Clientarea;
+		 marginSize.Height = 2;
+	  }
+
       void IDisposable.Dispose()
       {
          DrawingUtils.DisposeFont(ref fontOverride, false);
