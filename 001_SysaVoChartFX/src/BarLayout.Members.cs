@@ -84,6 +84,10 @@ namespace SysaVo.ChartFX
 				r.Height -= h;
 			}
 
+			// A docked bar keeps its place too (PaintBar with the Height flag paints there); its
+			// size stays the wanted one, so that a hand-set extent survives a small window.
+			if (!bFloat)
+				DockedSize.Location = rBar.Location;
 			e.m_rect = r;
 			e.m_rectLastBar = rBar;
 			e.m_rectLastBarClient = rBar;

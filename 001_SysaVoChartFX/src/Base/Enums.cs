@@ -643,7 +643,8 @@ namespace SysaVo.ChartFX.Base
 		Printer = 1L << 1,
 		Paint = 1L << 2,
 		AdornmentsAndEvaluator = 1L << 3,
-		BorderAndClient = 1L << 4,
+		// A bar control paints itself whole: background, border adornment and client.
+		BorderAndClient = Paint | DrawAdornment | DrawBack | Draw,
 		IsFixed = 1L << 5,
 		IsFloat = 1L << 6,
 		InNCPaint = 1L << 7,
