@@ -142,6 +142,23 @@ namespace SysaVo.ChartFX.Tests
 		}
 
 		[Fact]
+		public void CombinedDockValuesDockByTheirSideBits()
+		{
+			using (FrameHost host = new FrameHost())
+			{
+				ContainerFrame frame = MakeFrame(host);
+				// the program's centred bottom legend, and the legend's own default (right)
+				BarControl bottom = Dock(frame, Docked.Bottom | Docked.HCenter, new Size(50, 20));
+				BarControl legend = Dock(frame, Docked.Top | Docked.Right | Docked.Limits, new Size(90, 40));
+				frame.RecalcLayout(null, LayoutFlag.None);
+
+				Assert.Equal(new Rectangle(0, 280, 400, 20), bottom.Bounds);
+				Assert.Equal(new Rectangle(310, 0, 90, 280), legend.Bounds);
+				Assert.Equal(new Rectangle(0, 0, 310, 280), host.ClientArea);
+			}
+		}
+
+		[Fact]
 		public void AFlatBorderIsReservedAroundBarsAndPlot()
 		{
 			using (FrameHost host = new FrameHost())
