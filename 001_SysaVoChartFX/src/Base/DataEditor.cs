@@ -188,7 +188,8 @@ namespace SysaVo.ChartFX.Base
 		}
 
 		/// <summary>
-		/// A value cell answers with Point(point, series) in oConfig.
+		/// A value cell answers as a data point with Point(series, point) in oConfig, the form
+		/// MouseEventArgsX reads Series and Point from.
 		/// </summary>
 		public object HitTest(bool bMoving, int xTest, int yTest, ref object oConfig, ref HitType htReturn)
 		{
@@ -196,7 +197,7 @@ namespace SysaVo.ChartFX.Base
 			htReturn = HitType.None;
 			if (GetCell(xTest, yTest, out nSeries, out nPoint))
 			{
-				oConfig = new Point(nPoint, nSeries);
+				oConfig = new Point(nSeries, nPoint);
 				htReturn = HitType.DataPoint;
 			}
 			return this;
