@@ -3,17 +3,6 @@ Partial Public Class SLMRead
     Inherits System.Windows.Forms.Form
 
     ''' <summary>
-    ''' Each ByRef Byte gives the native call the address of one byte, so the requested count must
-    ''' stay 1; a larger count would let the call write past that single field.
-    ''' </summary>
-    <DllImport("SLABHIDtoUART.dll", CharSet:=CharSet.Auto, SetLastError:=True)> _
-    Public Shared Function HidUart_Read(ByVal deviceNum As Integer, _
-                                     ByRef readBuffer As Byte, _
-                                     ByVal Bytesread As Integer, _
-                                     ByRef bytes As Integer) As Integer
-    End Function
-
-    ''' <summary>
     ''' Runs as the reader loop and stops on status 18, a 76 or 86 byte, a 35-69 pair, or the code-2
     ''' "E" test. It needs sw open and intdeviceID set before it starts. Any exception is swallowed
     ''' by the outer Catch.

@@ -1,19 +1,6 @@
 Partial Public Class SLMRead
     Inherits System.Windows.Forms.Form
 
-    Public Declare Auto Function HidUart_Write Lib "SLABHIDtoUART.dll" (ByVal deviceNum As Integer, ByRef schreibeBuffer() As Byte, ByVal Byteswrite As Integer, ByRef bytes As Integer) As Integer
-    ''' <summary>
-    ''' This overload takes a single Byte ByRef, so a call with length 1 sends exactly that one
-    ''' byte. All write calls shown use this form.
-    ''' </summary>
-    Public Declare Auto Function HidUart_Write Lib "SLABHIDtoUART.dll" (ByVal deviceNum As Integer, ByRef schreibeBuffer As Byte, ByVal Byteswrite As Integer, ByRef bytes As Integer) As Integer
-    ''' <summary>
-    ''' Reads one byte into the ByRef target. The read* fields exist so each of the 15 bytes per
-    ''' pass has its own target.
-    ''' </summary>
-    Public Declare Auto Function HidUart_Read Lib "SLABHIDtoUART.dll" (ByVal deviceNum As Integer, ByRef readBuffer As Byte, ByVal Bytesread As Integer, ByRef bytes As Integer) As Integer
-    Public Declare Auto Function HidUart_FlushBuffers Lib "SLABHIDtoUART.dll" (ByVal deviceNum As Integer, ByVal transmitt As Boolean, ByVal receive As Boolean) As Integer
-    Public Declare Auto Function HidUart_SetTimeouts Lib "SLABHIDtoUART.dll" (ByVal deviceNum As Integer, ByVal readtimeout As Integer, ByVal writetimeout As Integer) As Integer
     '++++++++++++++++ Bytes Zeichen ++++++++++++++++++++++++++
 
     Private Sub btnset_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles btnset.Click

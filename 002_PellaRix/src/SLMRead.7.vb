@@ -2,13 +2,6 @@ Imports System.Math
 Partial Public Class SLMRead
     Inherits System.Windows.Forms.Form
 
-    ''' <summary>
-    ''' Reset receives the device number by reference, so the native call can write back into
-    ''' intdeviceID; Close receives only a copy of it.
-    ''' </summary>
-    Declare Auto Function HidUart_Reset Lib "SLABHIDtoUART.dll" (ByRef deviceNum As Integer) As Integer
-    Declare Auto Function HidUart_Close Lib "SLABHIDtoUART.dll" (ByVal deviceNum As Integer) As Integer
-
     Private Sub cbübertragung_SelectedIndexChanged(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles cbübertragung.SelectedIndexChanged
         ' Items are matched against their German, English, Spanish and Italian captions exactly as
         ' spelled, so a changed caption in the resources must be changed here too or it falls into

@@ -34,6 +34,7 @@ Public Class splashscreen
             System.Threading.Thread.Sleep(5)
         Next
 
+        Me.Invoke(New MethodInvoker(AddressOf Me.Close)) ' schließt den Dialog auf seinem Thread (Mono bricht ShowDialog mit Abort nicht ab)
         Try
             Thread1.Abort()
         Catch ex As Exception

@@ -167,6 +167,7 @@ Partial Public Class frmPellaRix
         ' Add the DataGridTableStyle instances to 
         ' the GridTableStylesCollection of the DataGrid. 
         dgSmaltable2.Enabled = True
+        dgSmaltable2.TableStyles.Clear() ' Mono nimmt keinen zweiten TableStyle gleichen MappingNames an
         dgSmaltable2.TableStyles.Add(ts1)
 
     End Sub
@@ -257,6 +258,7 @@ Partial Public Class frmPellaRix
         ts1.RowHeadersVisible = True
         ts1.AllowSorting = False
 
+        dgResultAllTable.TableStyles.Clear() ' Mono nimmt keinen zweiten TableStyle gleichen MappingNames an
         dgResultAllTable.TableStyles.Add(ts1)
         ' Add the DataGridTableStyle instances to 
         ' the GridTableStylesCollection of the DataGrid. 
@@ -344,6 +346,7 @@ Partial Public Class frmPellaRix
 
         ' Unlike the full summary grid, this grid also turns off navigation and sorting at grid
         ' level.
+        dgResultPartTable.TableStyles.Clear() ' Mono nimmt keinen zweiten TableStyle gleichen MappingNames an
         dgResultPartTable.TableStyles.Add(ts1)
         ' Add the DataGridTableStyle instances to 
         ' the GridTableStylesCollection of the DataGrid. 

@@ -1,0 +1,55 @@
+Partial Public Class frmPellaRix
+    Inherits System.Windows.Forms.Form
+
+    ' Routinen, deren Verhalten eine spätere Aufgabe festlegt; keine liegt auf dem Startweg.
+
+    ''' <summary>
+    ''' Sonnenwerte ermitteln: Auswertung der angezeigten Seite (resultPartTable).
+    ''' </summary>
+    Sub smalAnalyse()
+        Throw New NotImplementedException()
+    End Sub
+
+    ''' <summary>
+    ''' Setzt chc1String / chcStringa nach den angekreuzten Größen für Diagramm.
+    ''' </summary>
+    Sub checkboxcheck()
+        Throw New NotImplementedException()
+    End Sub
+
+    ''' <summary>
+    ''' Färbt die angekreuzten Größen wie ihre Achsen.
+    ''' </summary>
+    Sub checkcolor()
+        Throw New NotImplementedException()
+    End Sub
+
+    ''' <summary>
+    ''' Eingabe geändert (Aufstellung).
+    ''' </summary>
+    Sub eingabeAenderung()
+        Throw New NotImplementedException()
+    End Sub
+
+    ''' <summary>
+    ''' Projekt (.prj) speichern.
+    ''' </summary>
+    Sub ProjektSpeichern()
+        Throw New NotImplementedException()
+    End Sub
+
+    ''' <summary>
+    ''' Projektdatei anlegen oder öffnen.
+    ''' </summary>
+    Sub Projekt_erstellen(ByVal strDatei As String)
+        Throw New NotImplementedException()
+    End Sub
+
+    ''' <summary>
+    ''' Export der Tabelle: 1 = nur Nummer, Zeit, Ptot, Tmes (nicht berechnet), 0 = alle Spalten.
+    ''' </summary>
+    Sub Table_datei_erstellen(ByVal modus As Integer)
+        Throw New NotImplementedException()
+    End Sub
+
+End Class
