@@ -22,6 +22,7 @@ namespace SysaVo.ChartFX
 		internal ChartDisplayInfo( Chart chart )
 		{
 			OwnerChart = chart ;
+			m_Container = chart ;
 			m_nValidated = 0 ;
 			m_nLogX = m_nLogY = 0 ;
 			m_nScrollPos = 0 ;

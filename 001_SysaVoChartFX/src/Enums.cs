@@ -19,26 +19,29 @@ namespace SysaVo.ChartFX
 
 	public enum AxisFormat
 	{
-		Date = 0,
-		None = 1,
-		Percent = 2,
-		Percentage = 3,
-		Scientific = 4,
-		Time = 5,
-		DateTime = 6,
-		LongDate = 7,
-		FreeFloatingPoint = 8,
-		FreeDecimal = 9,
-		Currency = 10,
-		ShortDate = 11,
-		Both = 12,
-		DoublePrecision = 13,
+		// Number kinds first, date kinds from Date on: ScaleFactory, ValueFormat.IsDateFormat and
+		// the axis page (0..4 numbers, 5..8 dates) compare against that order.
+		FreeFloatingPoint = 0,
+		None = 0,
+		FreeDecimal = 1,
+		Currency = 2,
+		Scientific = 3,
+		DoublePrecision = 3,
+		Percent = 4,
+		Percentage = 4,
+		Date = 5,
+		ShortDate = 5,
+		LongDate = 6,
+		Time = 7,
+		DateTime = 8,
+		Both = 8,
 	}
 
 	public enum AxisItem
 	{
-		AxisX = 0,
-		PRIMARY_Y = 1,
+		PRIMARY_Y = 0,
+		SECONDARY_Y = 1,
+		AxisX = 2,
 	}
 
 	public enum AxisPosition
@@ -50,30 +53,32 @@ namespace SysaVo.ChartFX
 	[Flags]
 	public enum AxisStyle
 	{
+		// The bits of the default style 0xE03828 (AxisBase) are AutoScale, ForceZeroInScaling,
+		// KeepConstantStep, AutomaticTextOrientation, KeepGridStep, Fixed, PaintZero, FloatAtZero.
 		NonNegativeStart = 0x1,
-		KeepConstantStep = 0x2,
-		KeepGridStep = 0x4,
-		AutomaticTextOrientation = 0x8,
-		HideLabels = 0x10,
-		TicksMinor = 0x20,
-		AutoScale = 0x40,
-		Notify = 0x80,
-		Hide = 0x100,
-		ForceZeroInScaling = 0x200,
-		Staggered = 0x400,
-		Interlaced = 0x800,
-		Inverted = 0x1000,
-		DiagonalX = 0x2000,
+		HideLabels = 0x2,
+		TicksMinor = 0x4,
+		AutoScale = 0x8,
+		Notify = 0x10,
+		ForceZeroInScaling = 0x20,
+		Hide = 0x40,
+		Staggered = 0x80,
+		Interlaced = 0x100,
+		Inverted = 0x200,
+		DiagonalX = 0x400,
+		KeepConstantStep = 0x800,
+		AutomaticTextOrientation = 0x1000,
+		KeepGridStep = 0x2000,
 		YConstant = 0x4000,
 		FullRoundScale = 0x8000,
-		FloatAtZero = 0x10000,
-		HideText = 0x20000,
-		IgnoreLabels = 0x40000,
-		NoAxis = 0x80000,
-		ReverseStack = 0x100000,
+		HideText = 0x10000,
+		IgnoreLabels = 0x20000,
+		NoAxis = 0x40000,
+		ReverseStack = 0x80000,
+		GridFront = 0x100000,
 		Fixed = 0x200000,
-		GridFront = 0x400000,
-		PaintZero = 0x800000,
+		PaintZero = 0x400000,
+		FloatAtZero = 0x800000,
 		InvertAxis = Inverted,
 		WaveProc = 0x1000000,
 		None = 0,
@@ -550,6 +555,7 @@ namespace SysaVo.ChartFX
 		NotSet = 2,
 		Outside = 3,
 		Inside = 4,
+		Cross = 5,
 	}
 
 	[Flags]
@@ -582,7 +588,13 @@ namespace SysaVo.ChartFX
 
 	public enum YAxis
 	{
+		// The value is the index of the Y axis in the chart's axis collection.
 		YAxis = 0,
+		Main = 0,
+		Primary = 0,
+		PrimaryY = 0,
+		Secondary = 1,
+		SecondaryY = 1,
 	}
 
 	public enum EvaluatorFlags

@@ -8,6 +8,11 @@ using SysaVo.ChartFX.Base;
 
 namespace SysaVo.ChartFX.Base
 {
+	/// <summary>
+	/// The scale and layout state of a chart that axes, galleries and painters read: the chart and
+	/// control rectangles, pixel origins and signs of both directions, the 3D depth, the visible
+	/// series and points. ChartDisplayInfo fills it in.
+	/// </summary>
 	internal partial class ScaleInfoBase
 	{
 		internal ScaleFlags m_dwFlags;
@@ -20,8 +25,6 @@ namespace SysaVo.ChartFX.Base
 		internal int m_nScrollPos;
 		internal int m_nVisibleSeries;
 		internal ChartCore m_Container;
-		internal void Q4(SetPropFlag p0) { throw new NotImplementedException(); }
-		internal void UpdateMargin(SetPropFlag p0) { throw new NotImplementedException(); }
 		internal int m_nDepth;
 		internal int m_nFirstSer;
 		internal int m_nLastSer;
@@ -33,16 +36,11 @@ namespace SysaVo.ChartFX.Base
 		internal int m_nLogX;
 		internal int m_nLogY;
 		internal int m_nRemainder;
-		internal void PW(IGraphicsEx p0, ref Rectangle p1, bool p2) { throw new NotImplementedException(); }
 		internal int m_xyIncre;
 		internal int m_zIncre;
 		internal int m_nSideBySide;
 		internal int m_nFirstVal;
 		internal int m_nLastVal;
-		public virtual string GetInfoString(PaintMarkBase pms, string mask, HitType hitType, int nSeriesInfo, int nPointInfo, GetInfoStringFlag flags, object tag) { throw new NotImplementedException(); }
-		public virtual Color GetSeriesColor(int series) { throw new NotImplementedException(); }
-		public virtual Color GetElementColor(ElementColor elem, Color color) { throw new NotImplementedException(); }
-		public virtual string GetPostBackURL(string sArgs) { throw new NotImplementedException(); }
 		internal int m_xyMin;
 		internal int m_iSig;
 		internal int m_xyXMin;
@@ -54,5 +52,59 @@ namespace SysaVo.ChartFX.Base
 		internal int m_xyMax;
 		internal int m_xyXMax;
 		internal int m_xWall;
+
+		/// <summary>
+		/// Something beside the plot changed (a bar shown or hidden, labels): the scale is
+		/// recalculated at the next paint and the chart is told what changed.
+		/// </summary>
+		internal void Q4(SetPropFlag flags)
+		{
+			m_dwFlags |= ScaleFlags.Recalc;
+			if (m_Container != null)
+				m_Container.OnSetProp(flags);
+		}
+
+		/// <summary>
+		/// The room of the sides named in flags must be measured again before the next paint.
+		/// </summary>
+		internal void UpdateMargin(SetPropFlag flags)
+		{
+			m_dwFlags |= ScaleFlags.Recalc;
+			if (m_Container != null)
+				m_Container.OnSetProp(flags | SetPropFlag.CalcMargins | SetPropFlag.Invalidate);
+		}
+
+		/// <summary>
+		/// The first paint pass: the control rectangle becomes known, so scale and margins, which
+		/// could not be computed before it, are marked for calculation.
+		/// </summary>
+		internal void PW(IGraphicsEx gx, ref Rectangle rc, bool bShowValScale)
+		{
+			m_rcControl = new RECT(rc.Left, rc.Top, rc.Right, rc.Bottom);
+			m_dwFlags |= ScaleFlags.Validate | ScaleFlags.CalcScale | ScaleFlags.Recalc;
+			m_dwFlags &= ~ScaleFlags.Decimate;
+		}
+
+		/// <summary>Without a chart to read data from, the mask is the text.</summary>
+		public virtual string GetInfoString(PaintMarkBase pms, string mask, HitType hitType, int nSeriesInfo, int nPointInfo, GetInfoStringFlag flags, object tag)
+		{
+			return mask ?? string.Empty;
+		}
+
+		public virtual Color GetSeriesColor(int series)
+		{
+			return Color.Empty;
+		}
+
+		/// <summary>Without a palette the colour asked for is the colour given.</summary>
+		public virtual Color GetElementColor(ElementColor elem, Color color)
+		{
+			return color;
+		}
+
+		public virtual string GetPostBackURL(string sArgs)
+		{
+			return null;
+		}
 	}
 }
