@@ -8,22 +8,220 @@ using SysaVo.ChartFX.Base;
 
 namespace SysaVo.ChartFX
 {
-	internal partial class AxisCollection
+	/// <summary>
+	/// The axes of a chart. The Y axes come first, so that a YAxis value (a series' axis) is
+	/// their index: 0 the primary, 1 the secondary Y axis; the X axis follows (AxisItem.AxisX).
+	/// </summary>
+	internal partial class AxisCollection : IEnumerable
 	{
-		internal Axis KB(short p0) { throw new NotImplementedException(); }
-		internal void K2(bool p0) { throw new NotImplementedException(); }
-		internal void K1() { throw new NotImplementedException(); }
-		internal void K6() { throw new NotImplementedException(); }
-		internal IUIObject KA(MarkerPaint p0, Rectangle[] p1, int p2, int p3, ref object p4) { throw new NotImplementedException(); }
-		internal void K8(SetPropFlag p0, ref Rectangle p1, IGraphicsEx p2) { throw new NotImplementedException(); }
-		internal void K7() { throw new NotImplementedException(); }
+		private ArrayList m_axes = new ArrayList();
+		private int m_nSuspend;
+		private bool m_bPending;
+
+		internal AxisCollection()
+		{
+		}
+
+		/// <summary>The standard set: primary Y, secondary Y and X axis.</summary>
+		internal static AxisCollection CreateStandard()
+		{
+			AxisCollection axes = new AxisCollection();
+			axes.Add(new Axis(true, true, (int)YAxis.Primary));
+			axes.Add(new Axis(true, false, (int)YAxis.Secondary));
+			axes.Add(new Axis(false, true, (int)AxisItem.AxisX));
+			return axes;
+		}
+
+		internal int Add(Axis axis)
+		{
+			return m_axes.Add(axis);
+		}
+
+		internal int Count
+		{
+			get { return m_axes.Count; }
+		}
+
+		internal void SetDisplayInfo(IDisplayInfo displayInfo)
+		{
+			foreach (Axis axis in m_axes)
+				((IRequiresDisplayInfo)axis).SetDisplayInfo(displayInfo);
+		}
+
+		/// <summary>The axis a series or point names by its YAxis value; null for none.</summary>
+		internal Axis KB(short n)
+		{
+			return Item(n);
+		}
+
+		/// <summary>
+		/// After a pass over the data (fNotify) or a change of the stacking: the auto-scaled
+		/// ranges are rounded again and the chart re-lays out the axes.
+		/// </summary>
+		internal void K2(bool fNotify)
+		{
+			if (m_nSuspend != 0)
+			{
+				m_bPending = true;
+				return;
+			}
+			K7();
+			if (!fNotify)
+				return;
+			SetPropFlag flags = SetPropFlag.Scale | SetPropFlag.Repaint;
+			ChartDisplayInfo displayInfo = null;
+			foreach (Axis axis in m_axes)
+			{
+				flags |= axis.pendingChanges;
+				if (axis.DisplayInfo != null)
+					displayInfo = axis.DisplayInfo;
+			}
+			if (displayInfo != null && displayInfo.OwnerChart != null)
+				displayInfo.NotifySetProp(flags);
+		}
+
+		/// <summary>
+		/// Before the data is scanned: every auto-scaled axis forgets its range, so the values
+		/// seen next set it anew; ForceZero puts zero into it from the start.
+		/// </summary>
+		internal void K1()
+		{
+			foreach (Axis axis in m_axes)
+			{
+				if ((axis.style & AxisStyle.AutoScale) == 0)
+					continue;
+				axis.scaledMin = axis.minValue = double.MaxValue;
+				axis.scaledMax = axis.maxValue = -double.MaxValue;
+				// Only value axes: an X axis with X data (years, dates) must not stretch to zero.
+				if (axis.isYAxis && (axis.style & AxisStyle.ForceZeroInScaling) != 0 && axis.logBase == 0)
+					axis.scaledMin = axis.minValue = axis.scaledMax = axis.maxValue = 0;
+			}
+		}
+
+		/// <summary>
+		/// The gallery changed: orientation and sides may have changed, so each axis works out
+		/// again which edge it changes, and the margins are measured anew.
+		/// </summary>
+		internal void K6()
+		{
+			foreach (Axis axis in m_axes)
+			{
+				if (axis.DisplayInfo == null || axis.DisplayInfo.OwnerChart == null)
+					continue;
+				axis.MarkChanged(false);
+				if (axis.title != null)
+					axis.UpdateTitleLayout();
+			}
+			foreach (Axis axis in m_axes)
+				if (axis.DisplayInfo != null && axis.DisplayInfo.OwnerChart != null)
+				{
+					axis.DisplayInfo.NotifySetProp(SetPropFlag.SetMarginsMask | SetPropFlag.Layout | SetPropFlag.Repaint);
+					break;
+				}
+		}
+
+		/// <summary>Rounds the ranges of the auto-scaled axes, as the layout needs them.</summary>
+		internal void K7()
+		{
+			foreach (Axis axis in m_axes)
+				axis.RecalculateScale();
+		}
+
+		/// <summary>
+		/// The layout pass: rc (left, top, right, bottom as X, Y, Width, Height) grows by the room
+		/// each visible axis needs on its side.
+		/// </summary>
+		internal void K8(SetPropFlag spf, ref Rectangle rc, IGraphicsEx gx)
+		{
+			foreach (Axis axis in m_axes)
+			{
+				if (axis.DisplayInfo == null || (axis.style & AxisStyle.Hide) != 0)
+					continue;
+				axis.MarkChanged(false);
+				axis.AdjustRect(gx, ref rc, ref spf);
+			}
+		}
+
+		/// <summary>
+		/// The hit test: the axis whose band beside the plot holds the point, with the value there
+		/// as tag. A point on an axis's scroll bar starts the axis tracking it.
+		/// </summary>
+		internal IUIObject KA(MarkerPaint paint, Rectangle[] clips, int x, int y, ref object objTag)
+		{
+			int[] offsets = new int[4];
+			foreach (Axis axis in m_axes)
+			{
+				if (axis.DisplayInfo == null || !axis.HasValidRange())
+					continue;
+				ChartDisplayInfo di = axis.DisplayInfo;
+				int nExtent = axis.MeasureExtent(paint.m_gx, SetPropFlag.Draw);
+				bool fHorizontal = axis.IsHorizontal();
+				bool fFar = axis.IsReversedPosition();
+				int side = (fHorizontal ? 1 : 0) + (fFar ? 2 : 0);
+				int nOffset = offsets[side];
+				offsets[side] += nExtent;
+				RECT rc = di.m_rcChart;
+				Rectangle band;
+				if (fHorizontal)
+					band = new Rectangle(rc.left, fFar ? rc.top - nOffset - nExtent : rc.bottom + nOffset, rc.Width, nExtent);
+				else
+					band = new Rectangle(fFar ? rc.right + nOffset : rc.left - nOffset - nExtent, rc.top, nExtent, rc.Height);
+				axis.paintBounds = band;
+				axis.isTracking = axis.scrollBar != null && axis.tickCount != 0 && axis.scrollBar.ContainsPoint(x, y);
+				if (axis.isTracking || band.Contains(x, y))
+				{
+					objTag = axis.PixelToValue(fHorizontal ? x : y);
+					return axis;
+				}
+			}
+			return null;
+		}
+
 		[System.Runtime.CompilerServices.IndexerName("Axes")]
-		internal Axis this[int p0] { get { throw new NotImplementedException(); } set { throw new NotImplementedException(); } }
-		public System.Collections.IEnumerator GetEnumerator() { throw new NotImplementedException(); }
-		internal void SuspendUpdate() { throw new NotImplementedException(); }
-		internal void ResumeUpdate() { throw new NotImplementedException(); }
-		internal void Recalculate() { throw new NotImplementedException(); }
-		internal Axis Item(int p0) { throw new NotImplementedException(); }
-		internal AxisBase Category(int p0) { throw new NotImplementedException(); }
+		internal Axis this[int n]
+		{
+			get { return (Axis)m_axes[n]; }
+			set { m_axes[n] = value; }
+		}
+
+		public System.Collections.IEnumerator GetEnumerator()
+		{
+			return m_axes.GetEnumerator();
+		}
+
+		/// <summary>While suspended (data binding), scale updates wait for ResumeUpdate.</summary>
+		internal void SuspendUpdate()
+		{
+			m_nSuspend++;
+		}
+
+		internal void ResumeUpdate()
+		{
+			if (m_nSuspend > 0)
+				m_nSuspend--;
+		}
+
+		/// <summary>Rounds the ranges again and, if one was held back while suspended, tells the chart.</summary>
+		internal void Recalculate()
+		{
+			if (m_nSuspend != 0)
+				return;
+			bool fPending = m_bPending;
+			m_bPending = false;
+			K2(fPending);
+		}
+
+		/// <summary>The axis at n, or null where the chart has none.</summary>
+		internal Axis Item(int n)
+		{
+			if (n < 0 || n >= m_axes.Count)
+				return null;
+			return (Axis)m_axes[n];
+		}
+
+		internal AxisBase Category(int n)
+		{
+			return Item(n);
+		}
 	}
 }
