@@ -1,4 +1,5 @@
 using System;
+using System.Collections.Generic;
 using System.Drawing;
 using SysaVo.ChartFX.Base;
 
@@ -74,6 +75,294 @@ namespace SysaVo.ChartFX
 			nLabels = 0;
 			sizeText = MeasureAxisSize(gx, font, fAll);
 			return null;
+		}
+		/// <summary>
+		/// Lays the axis over nLength pixels of the plot: the step (unless set by hand), the
+		/// scroll range and view, and the pixels per unit.
+		/// </summary>
+		internal void UpdateLayout(PaintMarkBase pm, int nLength)
+		{
+			if (!HasValidRange())
+			{
+				tickCount = firstLabelIndex = 0;
+				return;
+			}
+			CalculateStep(pm, nLength);
+			UpdateScroll(nLength);
+			UpdateFactor(nLength);
+		}
+
+		/// <summary>
+		/// The major (or minor) step positions in view, ascending, in scale units (decades on a
+		/// log axis). The scale strategy places the first one and walks on, so dates step by
+		/// calendar months and quarters and data-driven axes by their data.
+		/// </summary>
+		internal IEnumerable<double> GetStepValues(bool fMajor)
+		{
+			double lo = Math.Min(visibleMin, visibleMax);
+			double hi = Math.Max(visibleMin, visibleMax);
+			double step = Math.Abs(fMajor ? stepBase : minorStep);
+			if (step == 0 || !(hi > lo) || scaledMin == double.MaxValue)
+				yield break;
+			double tolerance = (hi - lo) * 1e-9;
+			if (logBase != 0)
+			{
+				for (double d = Math.Floor(lo); d <= hi + tolerance; d++)
+				{
+					if (fMajor)
+					{
+						if (d >= lo - tolerance)
+							yield return d;
+						continue;
+					}
+					for (int k = 1; k < logBase; k++)
+					{
+						double v = d + DrawingUtils.LogBase(k, logBase);
+						if (v >= lo - tolerance && v <= hi + tolerance)
+							yield return v;
+					}
+				}
+				yield break;
+			}
+			if (scaleStrategy == null)
+				scaleStrategy = ScaleFactory.Create(this);
+			bool bLabelGrid = false;
+			double value = lo + scaleStrategy.ComputeStep(fMajor, lo, hi, 0, ref bLabelGrid);
+			double lastValue = value;
+			// The guard stops a walk that a strategy would not end (a step far below a pixel).
+			for (int n = 0; value <= hi + tolerance && n < 2000; n++)
+			{
+				yield return value;
+				bool valueIsMajor, lineIsMajor;
+				double advance = scaleStrategy.ResolveRange(value, hi, out valueIsMajor, out lineIsMajor, ref lastValue);
+				if (!(advance > 0))
+					yield break;
+				value += advance;
+			}
+		}
+
+		/// <summary>
+		/// The text of the label at a value: a text label where the axis has them (categories
+		/// from the middle of the first slot, other axes from the minimum, one per LabelValue),
+		/// else the value formatted, both passed through the GetAxisLabel event.
+		/// </summary>
+		internal string GetLabelText(LabelList list, int lines, double dValue)
+		{
+			string text;
+			if (lines != 0)
+			{
+				double dBase = Math.Min(scaledMin, scaledMax);
+				if (IsDependent() && !DisplayInfo.m_bUseXData)
+					dBase += 0.5;
+				int index = (int)Math.Round((dValue - dBase) / labelValue) + firstLabel;
+				text = list[index];
+			}
+			else
+			{
+				if (scaleStrategy == null)
+					scaleStrategy = ScaleFactory.Create(this);
+				text = scaleStrategy.FormatValue(dValue / scaleUnit, labelsFormat);
+			}
+			return GetAxisLabelX(text);
+		}
+
+		/// <summary>
+		/// The band beside the plot the axis takes, nOffset pixels out from the plot edge (axes
+		/// on the same side stack outwards).
+		/// </summary>
+		internal Rectangle GetBand(int nExtent, int nOffset)
+		{
+			RECT rc = DisplayInfo.m_rcChart;
+			bool fFar = IsReversedPosition();
+			if (IsHorizontal())
+				return new Rectangle(rc.left, fFar ? rc.top - nOffset - nExtent : rc.bottom + nOffset, rc.Width, nExtent);
+			return new Rectangle(fFar ? rc.right + nOffset : rc.left - nOffset - nExtent, rc.top, nExtent, rc.Height);
+		}
+
+		/// <summary>
+		/// The grid pass, before the series: section backgrounds, interlaced stripes between
+		/// every other major step, then minor and major gridlines.
+		/// </summary>
+		internal void PaintGrid(MarkerPaint paint)
+		{
+			if (!HasValidRange() || (style & AxisStyle.NoAxis) != 0)
+				return;
+			bool fHorizontal = IsHorizontal();
+			Axis axis = (Axis)this;
+			bool fSections = sections != null && sections.Count != 0 && !paint.m_bDetecting;
+			Font font = EffectiveFont;
+			DrawText text = null;
+			Pen pen = null;
+			TickMark tick = MinorTickMarkKind;
+			Color tickColor = Color.Empty;
+
+			if (fSections || minorGridlinesValue)
+			{
+				if (fSections)
+					sections.ResetState(this, false);
+				foreach (double v in GetStepValues(false))
+				{
+					bool fGrid = minorGridlinesValue;
+					if (fSections)
+						sections.FindSectionForValue(paint, false, ScaleToValue(v), ref font, ref text, ref fGrid, ref pen, ref tick, ref tickColor);
+					if (fGrid)
+						paint.PaintGridLine(false, ScaleToValue(v), axis, fHorizontal, MinorGridLine, ElementColor.Grid, true, -1, -1);
+				}
+				if (fSections)
+					sections.ReleaseResources();
+			}
+
+			Stripe stripe = CreateStripe(paint);
+			if (stripe != null)
+			{
+				stripe.Color = AlternateColor;
+				bool fOdd = false;
+				double dPrev = double.NaN;
+				foreach (double v in GetStepValues(true))
+				{
+					if (fOdd && !double.IsNaN(dPrev))
+						stripe.DrawRange(paint, ScaleToValue(dPrev), ScaleToValue(v), false);
+					fOdd = !fOdd;
+					dPrev = v;
+				}
+			}
+
+			if (gridlinesValue || fSections)
+			{
+				if (fSections)
+					sections.ResetState(this, false);
+				foreach (double v in GetStepValues(true))
+				{
+					bool fGrid = gridlinesValue;
+					if (fSections)
+						sections.FindSectionForValue(paint, true, ScaleToValue(v), ref font, ref text, ref fGrid, ref pen, ref tick, ref tickColor);
+					if (fGrid)
+						paint.PaintGridLine(false, ScaleToValue(v), axis, fHorizontal, GridLine, ElementColor.Grid, true, -1, -1);
+				}
+				if (fSections)
+					sections.ReleaseResources();
+			}
+		}
+
+		/// <summary>
+		/// The axis pass: tick marks and labels along the plot edge, then the title and the
+		/// scroll bar in the band beside it, nOffset pixels out. Returns the band's breadth.
+		/// </summary>
+		internal int PaintAxis(MarkerPaint paint, int nOffset)
+		{
+			if (!HasValidRange() || (style & AxisStyle.NoAxis) != 0)
+				return 0;
+			IGraphicsEx gx = paint.m_gx;
+			int nExtent = MeasureExtent(gx, SetPropFlag.Draw);
+			Rectangle band = GetBand(nExtent, nOffset);
+			paintBounds = band;
+			LayoutMetrics metrics;
+			GetLayoutMetrics(gx, false, null, SetPropFlag.Draw, out metrics);
+			bool fHorizontal = metrics.IsVisible;
+			bool fFar = metrics.IsVertical;
+			int nLine = fHorizontal ? (fFar ? band.Bottom : band.Top) : (fFar ? band.Left : band.Right);
+			int nDir = fHorizontal ? (fFar ? -1 : 1) : (fFar ? 1 : -1);
+			int nTick = DisplayInfo.XScrToPrn(TickLength);
+
+			object oldObject = gx.CurrentObject;
+			gx.CurrentObject = this;
+			Pen pen = paint.CreateAxisPen(axisLine, ElementColor.AxesHor);
+			if (!paint.m_bDetecting)
+			{
+				if (fHorizontal)
+					gx.DrawLine(pen, band.Left, nLine, band.Right, nLine);
+				else
+					gx.DrawLine(pen, nLine, band.Top, nLine, band.Bottom);
+			}
+
+			// Minor ticks first, half as long, only where no major tick falls.
+			if (MinorTickMarkKind != TickMark.None && MinorTickMarkKind != TickMark.NotSet && minorStep != stepBase)
+				foreach (double v in GetStepValues(false))
+					DrawTick(gx, pen, MinorTickMarkKind, ValueToPixel(ScaleToValue(v)), nLine, nDir, nTick / 2, fHorizontal);
+
+			int lines;
+			LabelList list = GetLabelList(out lines);
+			Font font = EffectiveFont;
+			bool fSections = sections != null && sections.Count != 0 && !paint.m_bDetecting;
+			DrawText textStyle = new DrawText(TextColor, fHorizontal ? StringAlignment.Center : (fFar ? StringAlignment.Near : StringAlignment.Far), fHorizontal ? (fFar ? StringAlignment.Far : StringAlignment.Near) : StringAlignment.Center);
+			if (fSections)
+				sections.ResetState(this, false);
+			int nGap = metrics.Left + metrics.Spacing;
+			int nRow = 0;
+			foreach (double v in GetStepValues(true))
+			{
+				double dValue = ScaleToValue(v);
+				int xy = ValueToPixel(dValue);
+				Font fontLabel = font;
+				DrawText textLabel = textStyle;
+				Pen penTick = pen;
+				TickMark tick = MajorTickMark;
+				Color tickColor = Color.Empty;
+				bool fGrid = false;
+				if (fSections)
+					sections.FindSectionForValue(paint, true, dValue, ref fontLabel, ref textLabel, ref fGrid, ref penTick, ref tick, ref tickColor);
+				DrawTick(gx, penTick, tick, xy, nLine, nDir, nTick, fHorizontal);
+				if ((style & AxisStyle.HideText) != 0)
+					continue;
+				string text = GetLabelText(list, lines, dValue);
+				if (text == null || text.Length == 0)
+					continue;
+				Size size = gx.MeasureString(text, fontLabel).ToSize();
+				size.Width++;
+				int nOut = nGap;
+				if ((style & AxisStyle.Staggered) != 0 && (nRow++ & 1) != 0)
+					nOut += fHorizontal ? size.Height : size.Width;
+				Rectangle rect;
+				if (fHorizontal)
+					rect = new Rectangle(xy - size.Width / 2, fFar ? nLine - nOut - size.Height : nLine + nOut, size.Width, size.Height);
+				else
+					rect = new Rectangle(fFar ? nLine + nOut + metrics.Right : nLine - nOut - size.Width, xy - size.Height / 2, size.Width, size.Height);
+				if (paint.m_bDetecting)
+					gx.FillRectangle(Brushes.Black, rect);
+				else
+					textLabel.DrawString(gx, fontLabel, text, ref rect);
+			}
+			if (fSections)
+				sections.ReleaseResources();
+			textStyle.Dispose();
+			pen.Dispose();
+
+			DrawTitle(paint, band, ref metrics);
+			if (tickCount != 0 && ReservesLabelSpace)
+			{
+				Rectangle rcBar = band;
+				DrawScrollBar(paint, rcBar, ref metrics);
+			}
+			gx.CurrentObject = oldObject;
+			return nExtent;
+		}
+
+		private void DrawTick(IGraphicsEx gx, Pen pen, TickMark tick, int xy, int nLine, int nDir, int nLength, bool fHorizontal)
+		{
+			int nOut, nIn;
+			switch (tick)
+			{
+				case TickMark.Outside:
+				case TickMark.Line:
+					nOut = nLength;
+					nIn = 0;
+					break;
+				case TickMark.Inside:
+					nOut = 0;
+					nIn = nLength;
+					break;
+				case TickMark.Cross:
+					nOut = nIn = nLength;
+					break;
+				default:
+					return;
+			}
+			int a = nLine - nDir * nIn;
+			int b = nLine + nDir * nOut;
+			if (fHorizontal)
+				gx.DrawLine(pen, xy, a, xy, b);
+			else
+				gx.DrawLine(pen, a, xy, b, xy);
 		}
 	}
 }

@@ -28,7 +28,11 @@ namespace SysaVo.ChartFX
 			AxisCollection axes = new AxisCollection();
 			axes.Add(new Axis(true, true, (int)YAxis.Primary));
 			axes.Add(new Axis(true, false, (int)YAxis.Secondary));
-			axes.Add(new Axis(false, true, (int)AxisItem.AxisX));
+			Axis x = new Axis(false, true, (int)AxisItem.AxisX);
+			// Categories are numbered from 1; ChartDisplayInfo.ComputeAxisRange centres the slots
+			// on them.
+			x.scaledMin = x.minValue = 1;
+			axes.Add(x);
 			return axes;
 		}
 
@@ -88,7 +92,7 @@ namespace SysaVo.ChartFX
 		{
 			foreach (Axis axis in m_axes)
 			{
-				if ((axis.style & AxisStyle.AutoScale) == 0)
+				if ((axis.style & AxisStyle.AutoScale) == 0 || IsCategoryAxis(axis))
 					continue;
 				axis.scaledMin = axis.minValue = double.MaxValue;
 				axis.scaledMax = axis.maxValue = -double.MaxValue;
@@ -124,7 +128,20 @@ namespace SysaVo.ChartFX
 		internal void K7()
 		{
 			foreach (Axis axis in m_axes)
-				axis.RecalculateScale();
+				if (!IsCategoryAxis(axis))
+					axis.RecalculateScale();
+		}
+
+		/// <summary>
+		/// The chart's X axis without X values counts categories: its range comes from the point
+		/// count (ChartDisplayInfo.ComputeAxisRange), not from scanning values.
+		/// </summary>
+		private static bool IsCategoryAxis(Axis axis)
+		{
+			if (!axis.IsDependent())
+				return false;
+			ChartCore chart = axis.DisplayInfo != null ? axis.DisplayInfo.OwnerChart : null;
+			return chart == null || chart.abp == null || chart.abp.XValues2 == null || !chart.abp.XValues2.HasData;
 		}
 
 		/// <summary>
@@ -153,19 +170,11 @@ namespace SysaVo.ChartFX
 			{
 				if (axis.DisplayInfo == null || !axis.HasValidRange())
 					continue;
-				ChartDisplayInfo di = axis.DisplayInfo;
 				int nExtent = axis.MeasureExtent(paint.m_gx, SetPropFlag.Draw);
 				bool fHorizontal = axis.IsHorizontal();
-				bool fFar = axis.IsReversedPosition();
-				int side = (fHorizontal ? 1 : 0) + (fFar ? 2 : 0);
-				int nOffset = offsets[side];
+				int side = Side(axis);
+				Rectangle band = axis.GetBand(nExtent, offsets[side]);
 				offsets[side] += nExtent;
-				RECT rc = di.m_rcChart;
-				Rectangle band;
-				if (fHorizontal)
-					band = new Rectangle(rc.left, fFar ? rc.top - nOffset - nExtent : rc.bottom + nOffset, rc.Width, nExtent);
-				else
-					band = new Rectangle(fFar ? rc.right + nOffset : rc.left - nOffset - nExtent, rc.top, nExtent, rc.Height);
 				axis.paintBounds = band;
 				axis.isTracking = axis.scrollBar != null && axis.tickCount != 0 && axis.scrollBar.ContainsPoint(x, y);
 				if (axis.isTracking || band.Contains(x, y))
@@ -175,6 +184,57 @@ namespace SysaVo.ChartFX
 				}
 			}
 			return null;
+		}
+
+		private static int Side(Axis axis)
+		{
+			return (axis.IsHorizontal() ? 1 : 0) + (axis.IsReversedPosition() ? 2 : 0);
+		}
+
+		/// <summary>
+		/// The scale pass, once the plot rectangle (m_rcChart) is known and before anything is
+		/// painted: pixel origins, then each axis's step, scroll view and pixels per unit over
+		/// its length.
+		/// </summary>
+		internal void UpdateScale(PaintMarkBase pm)
+		{
+			foreach (Axis axis in m_axes)
+				if (axis.DisplayInfo != null)
+				{
+					ChartDisplayInfo di = axis.DisplayInfo;
+					if (di.OwnerChart != null && di.OwnerChart.abp != null && di.OwnerChart.adb != null && di.OwnerChart.ade != null)
+						di.ComputeAxisRange();
+					di.SetAxisOrigins();
+					break;
+				}
+			foreach (Axis axis in m_axes)
+			{
+				if (axis.DisplayInfo == null)
+					continue;
+				RECT rc = axis.DisplayInfo.m_rcChart;
+				axis.UpdateLayout(pm, axis.IsHorizontal() ? rc.Width : rc.Height);
+			}
+		}
+
+		/// <summary>Grids of all visible axes; painted before the series.</summary>
+		internal void PaintGrid(MarkerPaint paint)
+		{
+			foreach (Axis axis in m_axes)
+				if (axis.DisplayInfo != null)
+					axis.PaintGrid(paint);
+		}
+
+		/// <summary>Ticks, labels, titles and scroll bars of all visible axes beside the plot.</summary>
+		internal void PaintAxes(MarkerPaint paint)
+		{
+			int[] offsets = new int[4];
+			foreach (Axis axis in m_axes)
+			{
+				if (axis.DisplayInfo == null || !axis.HasValidRange())
+					continue;
+				int side = Side(axis);
+				offsets[side] += axis.PaintAxis(paint, offsets[side]);
+			}
 		}
 
 		[System.Runtime.CompilerServices.IndexerName("Axes")]

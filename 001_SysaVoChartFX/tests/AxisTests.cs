@@ -1,5 +1,6 @@
 using System;
 using System.Collections;
+using System.Collections.Generic;
 using System.Drawing;
 using System.Drawing.Drawing2D;
 using System.Globalization;
@@ -139,6 +140,55 @@ namespace SysaVo.ChartFX.Tests
 			y.maxValue = y.scaledMax = 365;
 			y.CalculateStep(Painter(), 300);
 			Assert.Equal(20, y.Step);
+		}
+
+		[Fact]
+		public void ScalePassMapsEachAxisOntoThePlot()
+		{
+			AxisCollection axes = Axes();
+			Axis y = axes.KB((short)YAxis.Primary);
+			Axis y2 = axes.KB((short)YAxis.Secondary);
+			axes.K1();
+			y.ExpandRange(96);
+			y2.ExpandRange(950);
+			axes.K2(false);
+			Info().m_rcChart = new RECT(50, 20, 450, 320);
+			axes.UpdateScale(Painter());
+
+			Assert.Equal(170, y.ValueToPixel(50));
+			Assert.Equal(170, y2.ValueToPixel(500));
+			Assert.Equal(50, y.PixelToValue(170), 10);
+			Assert.Equal(20, y.ValueToPixel(100));
+
+			y.LabelsFormat.Culture = CultureInfo.InvariantCulture;
+			List<string> labels = new List<string>();
+			foreach (double v in y.GetStepValues(true))
+				labels.Add(y.GetLabelText(null, 0, y.ScaleToValue(v)));
+			Assert.Equal(11, labels.Count);
+			Assert.Equal("0.00", labels[0]);
+			Assert.Equal("50.00", labels[5]);
+			Assert.Equal("100.00", labels[10]);
+		}
+
+		[Fact]
+		public void DateAxisLabelsFallOnMonthEnds()
+		{
+			AxisCollection axes = Axes();
+			Axis y = axes[0];
+			y.style &= ~AxisStyle.ForceZeroInScaling;
+			y.DisplayInfo = null;
+			y.LabelsFormat.Culture = CultureInfo.InvariantCulture;
+			y.LabelsFormat.Format = AxisFormat.Date;
+			y.DisplayInfo = Info();
+			Scan(axes, y, new DateTime(2024, 1, 1).ToOADate(), new DateTime(2024, 12, 31).ToOADate());
+			Info().m_rcChart = new RECT(50, 20, 450, 320);
+			axes.UpdateScale(Painter());
+
+			List<double> values = new List<double>(y.GetStepValues(true));
+			Assert.Equal(new DateTime(2024, 1, 31), DateTime.FromOADate(values[0]));
+			Assert.Equal(new DateTime(2024, 2, 29), DateTime.FromOADate(values[1]));
+			Assert.Equal("Jan `24", y.GetLabelText(null, 0, values[0]));
+			Assert.Equal("Feb", y.GetLabelText(null, 0, values[1]));
 		}
 
 		[Fact]

@@ -85,6 +85,33 @@ namespace SysaVo.ChartFX.Base
 			m_dwFlags &= ~ScaleFlags.Decimate;
 		}
 
+		/// <summary>
+		/// The pixel where each axis's minimum lies and the direction values grow from the plot
+		/// rectangle: values up and categories to the right, or on a horizontal chart values to
+		/// the right and categories up.
+		/// </summary>
+		internal void SetAxisOrigins()
+		{
+			if (!m_bHorizontal)
+			{
+				m_xyMin = m_rcChart.bottom;
+				m_xyMax = m_rcChart.top;
+				m_iSig = -1;
+				m_xyXMin = m_rcChart.left;
+				m_xyXMax = m_rcChart.right;
+				m_iXsig = 1;
+			}
+			else
+			{
+				m_xyMin = m_rcChart.left;
+				m_xyMax = m_rcChart.right;
+				m_iSig = 1;
+				m_xyXMin = m_rcChart.bottom;
+				m_xyXMax = m_rcChart.top;
+				m_iXsig = -1;
+			}
+		}
+
 		/// <summary>Without a chart to read data from, the mask is the text.</summary>
 		public virtual string GetInfoString(PaintMarkBase pms, string mask, HitType hitType, int nSeriesInfo, int nPointInfo, GetInfoStringFlag flags, object tag)
 		{
