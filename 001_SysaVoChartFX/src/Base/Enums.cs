@@ -751,17 +751,19 @@ namespace SysaVo.ChartFX.Base
 	public enum SetPropFlag : long
 	{
 		Full = -1,
-		RowColsize = 1L << 0,
-		aw = 1L << 1,
-		ax = 1L << 2,
+		RowColsize = 1L << 26,
+		aw = 1L << 27,
+		ax = 1L << 28,
 		av = 1L << 3,
-		ai = 1L << 4,
+		ai = 1L << 29,
 		al = 1L << 5,
 		ar = 1L << 6,
-		X = 1L << 7,
-		Y = 1L << 8,
-		Width = 1L << 9,
-		Height = 1L << 10,
+		// The four edges are the bits DrawingUtils.DockAreaToFlag makes of a DockArea
+		// (1 << Right, Bottom, Left, Top).
+		X = 1L << 2,
+		Y = 1L << 4,
+		Width = 1L << 0,
+		Height = 1L << 1,
 		All = -1,
 		NewLayout = 1L << 11,
 		Layout = 1L << 12,
