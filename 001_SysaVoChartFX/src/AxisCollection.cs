@@ -211,7 +211,19 @@ namespace SysaVo.ChartFX
 			{
 				if (axis.DisplayInfo == null)
 					continue;
-				RECT rc = axis.DisplayInfo.m_rcChart;
+				ChartDisplayInfo di = axis.DisplayInfo;
+				// A value axis in a pane spans only the pane: the pane's insets from both ends of
+				// the plot become the axis's margins, as MarkerPaint offsets the pane's series.
+				PaneCollection panes = di.ayg != null ? di.ayg : di.Panes;
+				if (axis.isYAxis && panes != null && panes.Count > 1)
+				{
+					Pane pane = panes[axis.pane % panes.Count];
+					axis.leftMargin = pane.LeftInset;
+					axis.rightMargin = pane.RightInset;
+				}
+				else if (axis.isYAxis)
+					axis.leftMargin = axis.rightMargin = 0;
+				RECT rc = di.m_rcChart;
 				axis.UpdateLayout(pm, axis.IsHorizontal() ? rc.Width : rc.Height);
 			}
 		}
