@@ -6,6 +6,10 @@ namespace SysaVo.ChartFX
 {
 	public partial class HighlightToolSettings
 	{
-		internal IHighlightManager CurrentHighlight { get { throw new NotImplementedException(); } set { throw new NotImplementedException(); } }
+		internal IHighlightManager CurrentHighlight
+		{
+			get { return HighlightManager; }
+			set { HighlightManager = value; }
+		}
 	}
 }

@@ -6,7 +6,14 @@ namespace SysaVo.ChartFX
 {
 	public sealed partial class PointAttributesCollection
 	{
-		internal PointAttributes I0(int series, int point) { throw new NotImplementedException(); }
-		internal bool HZ(int series, int point, AttributesBase attributes) { throw new NotImplementedException(); }
+		internal PointAttributes I0(int series, int point)
+		{
+			return GetPointAttributes(series, point);
+		}
+
+		internal bool HZ(int series, int point, AttributesBase attributes)
+		{
+			return HasAttributeSet(series, point, attributes);
+		}
 	}
 }

@@ -6,7 +6,21 @@ namespace SysaVo.ChartFX
 {
 	public partial class SeriesAttributes
 	{
-		internal int yz;
-		internal bool DL(AttributesBase attributes) { throw new NotImplementedException(); }
+		/// <summary>
+		/// The series' place in the collection: its series index.
+		/// </summary>
+		internal int yz
+		{
+			get { return SeriesIndex; }
+			set { SeriesIndex = value; }
+		}
+
+		/// <summary>
+		/// Writes the values this series overrides into attributes; false when it overrides none.
+		/// </summary>
+		internal bool DL(AttributesBase attributes)
+		{
+			return ApplyToBase(attributes);
+		}
 	}
 }

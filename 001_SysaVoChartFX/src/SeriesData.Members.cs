@@ -6,10 +6,16 @@ namespace SysaVo.ChartFX
 {
 	internal sealed partial class SeriesData
 	{
-		internal IDataArrayEx DataArray { get { throw new NotImplementedException(); } }
-		internal IDataArrayEx DataArrayEx { get { throw new NotImplementedException(); } }
-		internal IDataArrayEx DataYEx { get { throw new NotImplementedException(); } }
-		internal string aqb { get { throw new NotImplementedException(); } }
-		internal int aqc { get { throw new NotImplementedException(); } }
+		internal IDataArrayEx DataArray { get { return Values2; } }
+		internal IDataArrayEx DataArrayEx { get { return XValues2; } }
+		internal IDataArrayEx DataYEx { get { return IniValues2; } }
+
+		/// <summary>
+		/// The highest item number a legend row can show; its text sets the width of the number
+		/// column.
+		/// </summary>
+		internal int aqb { get { return Math.Max(SeriesCount, PointCount); } }
+
+		internal int aqc { get { return SeriesCount; } }
 	}
 }

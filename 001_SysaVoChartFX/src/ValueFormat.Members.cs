@@ -6,6 +6,10 @@ namespace SysaVo.ChartFX
 {
 	public sealed partial class ValueFormat
 	{
-		internal bool bfg { get { throw new NotImplementedException(); } }
+		/// <summary>
+		/// True when values are shown as percentages: they are then fractions, so a percentage
+		/// stack is not scaled to 0..100.
+		/// </summary>
+		internal bool bfg { get { return IsPercentFormat; } }
 	}
 }

@@ -8,26 +8,25 @@ using SysaVo.ChartFX.Base;
 
 namespace SysaVo.ChartFX.Base
 {
+	/// <summary>
+	/// Style state of the chart, a series or a point. The painter works on clones of it, so a
+	/// change for one series or point never reaches the chart's own attributes.
+	/// </summary>
 	public partial class AttributesBase
 	{
-		internal ChartCore auv;
 		internal GalleryProp m_dwTypeProp;
 		internal IGalleryType m_pGalleryType;
 		internal IGalleryTypeEx m_pGalleryTypeEx;
-		internal void MX(Gallery p0, out IGalleryType p1, out IGalleryTypeEx p2) { throw new NotImplementedException(); }
 		internal Gallery m_nGallery;
-		internal void MZ(SeriesAttributes p0, int p1, Gallery p2, bool p3, bool p4) { throw new NotImplementedException(); }
 		internal Axis m_axis;
 		internal Stacked m_nStacked;
 		internal short m_nMarkerStep;
 		internal SmoothFlags m_nSmoothFlags;
-		internal bool IsType(ChartType p0) { throw new NotImplementedException(); }
 		internal short m_nMarkerSize;
 		internal int m_nGalleryIndex;
 		internal LineInfo m_Border;
 		internal ChartType m_dwTypeMask;
 		internal Font m_fontLabel;
-		public virtual int GetReqSeries() { throw new NotImplementedException(); }
 		internal short m_nVolume;
 		internal BorderEffect m_nBorderEffect;
 		internal short m_nLabelAngle;
@@ -39,21 +38,128 @@ namespace SysaVo.ChartFX.Base
 		internal ILink m_link;
 		internal Color m_clrLabel;
 		internal MultiFlag aut;
-		internal MultiFlag MT(AttributeCode p0) { throw new NotImplementedException(); }
 		internal object m_source;
 		internal Color m_clrFore;
 		internal Color m_clrBack;
 		internal short m_nPattern;
-		internal void SetTypeFlag(ChartType p0, bool p1) { throw new NotImplementedException(); }
 		internal short m_nSeparateSlice;
-		internal Color N1(int p0, int p1) { throw new NotImplementedException(); }
-		internal int MV() { throw new NotImplementedException(); }
-		internal bool N0() { throw new NotImplementedException(); }
-		internal void GetGalleryType(Gallery p0, out IGalleryType p1, out IGalleryTypeEx p2) { throw new NotImplementedException(); }
-		internal AttributesBase GetClone() { throw new NotImplementedException(); }
 		internal int m_nSeries;
 		internal int m_nPoint;
-		internal void MY(int p0, Gallery p1, bool p2, bool p3) { throw new NotImplementedException(); }
-		internal AttributesBase() { throw new NotImplementedException(); }
+
+		/// <summary>
+		/// The defaults are those GlobalAttributes reads when a file leaves a value out.
+		/// </summary>
+		internal AttributesBase()
+		{
+			m_dwTypeMask = ChartType.Std;
+			m_nVolume = 75;
+			m_nMarkerSize = 3;
+			m_nMarkerStep = 1;
+			m_nMarkerShape = MarkerShape.Round;
+			m_nBorderEffect = BorderEffect.Vertical;
+			m_wLabelAlign = DT.BottomCenter;
+			m_nScheme = Scheme.None;
+			m_nStacked = Stacked.None;
+			m_nSmoothFlags = SmoothFlags.ZValue | SmoothFlags.IgnoreWrap;
+			m_Border.Width = 1;
+			m_Border.Color = Color.Empty;
+			m_clrLabel = Color.Empty;
+			m_nSeries = -1;
+			m_nPoint = -1;
+		}
+
+		/// <summary>
+		/// The chart these attributes belong to. Only the chart's GlobalAttributes knows it; its
+		/// clones are GlobalAttributes too and so share it.
+		/// </summary>
+		internal ChartCore auv
+		{
+			get
+			{
+				GlobalAttributes global = this as GlobalAttributes;
+				return global != null ? global.Chart : null;
+			}
+		}
+
+		GlobalAttributes Global
+		{
+			get { return (GlobalAttributes)this; }
+		}
+
+		internal bool IsType(ChartType type)
+		{
+			return (m_dwTypeMask & type) != 0;
+		}
+
+		internal void SetTypeFlag(ChartType type, bool bSet)
+		{
+			if (bSet)
+				m_dwTypeMask |= type;
+			else
+				m_dwTypeMask &= ~type;
+		}
+
+		/// <summary>
+		/// A shallow copy: the line settings (a struct) are copied, fonts, images, axis and gallery
+		/// objects are shared.
+		/// </summary>
+		internal AttributesBase GetClone()
+		{
+			return (AttributesBase)MemberwiseClone();
+		}
+
+		public virtual int GetReqSeries()
+		{
+			return m_pGalleryType != null ? m_pGalleryType.GetNumSeries(m_nGalleryIndex) : 1;
+		}
+
+		internal void GetGalleryType(Gallery gallery, out IGalleryType galleryType, out IGalleryTypeEx galleryTypeEx)
+		{
+			Global.ResolveGalleryType(gallery, out galleryType, out galleryTypeEx);
+		}
+
+		internal void MX(Gallery gallery, out IGalleryType galleryType, out IGalleryTypeEx galleryTypeEx)
+		{
+			Global.ResolveGalleryType(gallery, out galleryType, out galleryTypeEx);
+		}
+
+		internal void MY(int series, Gallery gallery, bool bCheck, bool bReset)
+		{
+			Global.SetSeriesGallery(series, gallery, bCheck, bReset);
+		}
+
+		internal void MZ(SeriesAttributes series, int index, Gallery gallery, bool bCheck, bool bReset)
+		{
+			Global.SetSeriesGalleryCore(series, index, gallery, bCheck, bReset);
+		}
+
+		/// <summary>
+		/// The multi flag that marks the attribute as set for some series or point.
+		/// </summary>
+		internal MultiFlag MT(AttributeCode code)
+		{
+			return GlobalAttributes.FlagFor(code);
+		}
+
+		/// <summary>
+		/// Series per cluster: the gallery's pie count, else its required series.
+		/// </summary>
+		internal int MV()
+		{
+			return Global.GetSeriesCountAttribute();
+		}
+
+		/// <summary>
+		/// True when colors go by point rather than by series.
+		/// </summary>
+		internal bool N0()
+		{
+			return Global.HasMultipleColors();
+		}
+
+		internal Color N1(int series, int point)
+		{
+			return Global.GetSeriesColor(series, point);
+		}
 	}
 }

@@ -8,14 +8,13 @@ using SysaVo.ChartFX.Base;
 
 namespace SysaVo.ChartFX.Base
 {
-	public partial class PaintMarkBase
+	public abstract partial class PaintMarkBase
 	{
 		internal IGraphicsEx m_gx;
 		internal int m_nCurSer;
 		internal int m_nCurVal;
 		internal AttributesBase m_attributesThis;
 		internal I3DX m_px3D;
-		internal bool IsTypeEx(ChartTypeEx p0) { throw new NotImplementedException(); }
 		internal CultureInfo m_cultureInfo;
 		internal PaintMarkFlags m_flags;
 		internal bool m_bDetecting;
@@ -24,14 +23,12 @@ namespace SysaVo.ChartFX.Base
 		internal Pen m_penMarker;
 		internal Pen m_penMarkerLeft;
 		internal bool m_b3DViewVal;
-		internal bool IsType(ChartType p0) { throw new NotImplementedException(); }
 		internal HighlightModes m_modeHighlight;
-		public virtual void EndPaint() { throw new NotImplementedException(); }
-		public virtual void Restore() { throw new NotImplementedException(); }
-		internal bool IsMulti(MultiFlag p0) { throw new NotImplementedException(); }
+		public abstract void EndPaint();
+		public abstract void Restore();
 		internal int m_nHighlightPoint;
 		internal int m_nHighlightSeries;
-		public virtual void DrawMarkerAsLegend(int xMarker, int yMarker, int nMarkerSize, int nMarkerHeight, bool bLine) { throw new NotImplementedException(); }
+		public abstract void DrawMarkerAsLegend(int xMarker, int yMarker, int nMarkerSize, int nMarkerHeight, bool bLine);
 		internal int m_nFirstSer;
 		internal int m_nLastSer;
 		internal bool m_bAxis;
@@ -43,7 +40,7 @@ namespace SysaVo.ChartFX.Base
 		internal Point3D m_p3DMarker;
 		internal int m_zWidth;
 		internal Font m_fontLabels;
-		public virtual Color DimmedColor(Color clr) { throw new NotImplementedException(); }
+		public abstract Color DimmedColor(Color clr);
 		internal ScaleInfoBase m_scaleInfo;
 		internal IData m_data;
 		internal int m_nDepth;
@@ -58,7 +55,7 @@ namespace SysaVo.ChartFX.Base
 		internal Axis m_axisX;
 		internal int m_nSerie;
 		internal int m_nPoint;
-		public virtual bool BeginPaint(bool bAxis) { throw new NotImplementedException(); }
+		public abstract bool BeginPaint(bool bAxis);
 		internal Rectangle m_rcChart;
 		internal bool m_bFirst;
 		internal int m_nOldSer;
@@ -83,11 +80,11 @@ namespace SysaVo.ChartFX.Base
 		internal DrawText m_udtLabelsInvert;
 		internal Bitmap m_bitmapDetect;
 		internal GraphicsEx m_gxUtil;
-		public virtual bool DimNonHighlighted(int nSeries, int nPoint, bool bNext) { throw new NotImplementedException(); }
-		public virtual IUIObject GetDefaultUIObject() { throw new NotImplementedException(); }
-		public virtual bool IsHighlighted(int nSeries, int nPoint, bool bNext) { throw new NotImplementedException(); }
+		public abstract bool DimNonHighlighted(int nSeries, int nPoint, bool bNext);
+		public abstract IUIObject GetDefaultUIObject();
+		public abstract bool IsHighlighted(int nSeries, int nPoint, bool bNext);
 		internal bool m_bConnected;
-		public virtual void BeginLoop() { throw new NotImplementedException(); }
+		public abstract void BeginLoop();
 		internal Outside m_nClipped;
 		internal Outside m_nOldClipped;
 		internal int m_nHidden;
@@ -106,44 +103,41 @@ namespace SysaVo.ChartFX.Base
 		internal int m_xyZero;
 		internal double m_dValue;
 		internal int m_zDist;
-		public virtual void EndLoop(int nChangeSeries, int nChangePoint) { throw new NotImplementedException(); }
+		public abstract void EndLoop(int nChangeSeries, int nChangePoint);
 		internal Region m_regionClip;
 		internal Region m_regionFull;
 		internal int m_dFactor;
 		internal int m_xyLastIndex;
 		internal int m_xyLastValue;
 		internal int m_nOldHidden;
-		public virtual void ShowPointLabel(ref Point p2D, bool bDelayedLabel) { throw new NotImplementedException(); }
+		public abstract void ShowPointLabel(ref Point p2D, bool bDelayedLabel);
 		internal int m_xLabelOffset;
 		internal int m_xLabelUserOffset;
 		internal int m_yLabelOffset;
 		internal int m_yLabelUserOffset;
 		internal DT m_wLabelAlign;
-		public virtual int GetMarkerPos(int dataIndex, int series, int point, out double dataValue) { throw new NotImplementedException(); }
-		internal void ClipSkylineY(ref RECT p0, ref RECT p1, ref IntPoint[] p2, ref int p3, int p4) { throw new NotImplementedException(); }
-		internal void ClipSkylineX(ref RECT p0, ref RECT p1, ref IntPoint[] p2, ref int p3, int p4) { throw new NotImplementedException(); }
-		public virtual void GetPointPos() { throw new NotImplementedException(); }
+		public abstract int GetMarkerPos(int dataIndex, int series, int point, out double dataValue);
+		public abstract void GetPointPos();
 		internal double m_dMarkerValue;
-		public virtual void InitPercentageLabel(out PercLabelInfo percLabel) { throw new NotImplementedException(); }
-		public virtual string GetPercentageLabel(PercLabelInfo percLabel, double dRel) { throw new NotImplementedException(); }
-		public virtual void SelectSeries(int nSeries) { throw new NotImplementedException(); }
-		public virtual bool SelectPoint(int nSeries, int nPoint, bool bNext) { throw new NotImplementedException(); }
+		public abstract void InitPercentageLabel(out PercLabelInfo percLabel);
+		public abstract string GetPercentageLabel(PercLabelInfo percLabel, double dRel);
+		public abstract void SelectSeries(int nSeries);
+		public abstract bool SelectPoint(int nSeries, int nPoint, bool bNext);
 		internal int m_cyLabel;
-		public virtual void SelectObjects(bool trueChange) { throw new NotImplementedException(); }
+		public abstract void SelectObjects(bool trueChange);
 		internal bool m_bBorders;
-		public virtual Color GetBorderColor(BorderEffect borderEffect, Color clr) { throw new NotImplementedException(); }
-		public virtual Pen CreateBorderPen(Color clr, BorderEffect borderEffect, out bool bDisposePen) { throw new NotImplementedException(); }
-		public virtual IAxisBase MultiAxis(PaintMarkBase pms, int axis) { throw new NotImplementedException(); }
-		public virtual Color BackColor { get; }
-		public virtual Color AreaColor { get; }
-		public virtual void DrawMarker(int x, int y, int z, int nRadius) { throw new NotImplementedException(); }
-		public virtual void DrawMarker(int x, int y, int z) { throw new NotImplementedException(); }
-		internal MarkerShape GetMarkerShape(int p0, MarkerShape p1) { throw new NotImplementedException(); }
-		public virtual Pen CreatePen(ref LineInfo line, ElementColor elem) { throw new NotImplementedException(); }
-		public virtual int GetReqSeries(int nSeries) { throw new NotImplementedException(); }
-		public virtual int XScrToPrn(int n) { throw new NotImplementedException(); }
-		public virtual bool DetectCheck() { throw new NotImplementedException(); }
-		public virtual void ResetDetect() { throw new NotImplementedException(); }
+		public abstract Color GetBorderColor(BorderEffect borderEffect, Color clr);
+		public abstract Pen CreateBorderPen(Color clr, BorderEffect borderEffect, out bool bDisposePen);
+		public abstract IAxisBase MultiAxis(PaintMarkBase pms, int axis);
+		public abstract Color BackColor { get; }
+		public abstract Color AreaColor { get; }
+		public abstract void DrawMarker(int x, int y, int z, int nRadius);
+		public abstract void DrawMarker(int x, int y, int z);
+		public abstract Pen CreatePen(ref LineInfo line, ElementColor elem);
+		public abstract int GetReqSeries(int nSeries);
+		public abstract int XScrToPrn(int n);
+		public abstract bool DetectCheck();
+		public abstract void ResetDetect();
 		internal int m_xDetect;
 		internal int m_yDetect;
 		internal bool m_bHitMarker;
@@ -152,5 +146,68 @@ namespace SysaVo.ChartFX.Base
 		internal BrushPenProvider m_provider;
 		internal Brush m_brushFill2;
 		internal Pen m_penBorder2;
+
+		internal bool IsType(ChartType type)
+		{
+			return (m_attributesThis.m_dwTypeMask & type) != 0;
+		}
+
+		internal bool IsTypeEx(ChartTypeEx type)
+		{
+			return (m_dwTypeExVal & type) != 0;
+		}
+
+		internal bool IsMulti(MultiFlag flag)
+		{
+			return (m_dwMultiMask & flag) != 0;
+		}
+
+		// The shapes MarkerShape.Many hands out, one per series in turn.
+		static readonly MarkerShape[] s_seriesShapes = new MarkerShape[] {
+			MarkerShape.Square, MarkerShape.Circle, MarkerShape.Triangle, MarkerShape.Diamond,
+			MarkerShape.Cross, MarkerShape.TriangleUp, MarkerShape.Linecross, MarkerShape.Solid_Circle };
+
+		internal MarkerShape GetMarkerShape(int nSeries, MarkerShape shape)
+		{
+			if (shape != MarkerShape.Many)
+				return shape;
+			return s_seriesShapes[Math.Abs(nSeries) % s_seriesShapes.Length];
+		}
+
+		/// <summary>
+		/// Adds the point where the segment from (seg.left, seg.top) to (seg.right, seg.bottom)
+		/// crosses the horizontal line at y, when it lies inside the bounds (right and bottom
+		/// exclusive).
+		/// </summary>
+		internal void ClipSkylineY(ref RECT seg, ref RECT bounds, ref IntPoint[] pInfo, ref int nInfoCnt, int y)
+		{
+			if (seg.bottom == seg.top || nInfoCnt >= pInfo.Length - 1)
+				return;
+
+			int x = seg.left + (int)Math.Round((double)(y - seg.top) * (seg.right - seg.left) / (seg.bottom - seg.top));
+			if (x < bounds.left || x >= bounds.right || y < bounds.top || y >= bounds.bottom)
+				return;
+
+			pInfo[nInfoCnt].X = x;
+			pInfo[nInfoCnt].Y = y;
+			nInfoCnt++;
+		}
+
+		/// <summary>
+		/// As ClipSkylineY, for the vertical line at x.
+		/// </summary>
+		internal void ClipSkylineX(ref RECT seg, ref RECT bounds, ref IntPoint[] pInfo, ref int nInfoCnt, int x)
+		{
+			if (seg.right == seg.left || nInfoCnt >= pInfo.Length - 1)
+				return;
+
+			int y = seg.top + (int)Math.Round((double)(x - seg.left) * (seg.bottom - seg.top) / (seg.right - seg.left));
+			if (x < bounds.left || x >= bounds.right || y < bounds.top || y >= bounds.bottom)
+				return;
+
+			pInfo[nInfoCnt].X = x;
+			pInfo[nInfoCnt].Y = y;
+			nInfoCnt++;
+		}
 	}
 }

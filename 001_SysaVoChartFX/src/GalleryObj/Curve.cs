@@ -434,7 +434,7 @@ namespace SysaVo.ChartFX.GalleryObj
 				else
 					clip = pb.m_bDetecting ? Face.Down : Face.Up;
 				
-				if (pb.m_attributesThis.m_nGallery == Gallery.Area)
+				if (pb.m_attributesThis.m_nGallery == Gallery.CurveArea)
 					dir = Face.F3 | Face.F34; 
 				else
 				{
@@ -459,7 +459,7 @@ namespace SysaVo.ChartFX.GalleryObj
 					point2.x = xIndex;										// end x
 					yPos = GetY(xIndex, nIndex, pb);			// end y
 					
-					if (pb.m_attributesThis.m_nGallery == Gallery.Area)
+					if (pb.m_attributesThis.m_nGallery == Gallery.CurveArea)
 					{
 						// Here m_xyMin is the lower pixel bound and m_xyMax the upper, since
 						// screen y grows downward.
@@ -528,7 +528,7 @@ namespace SysaVo.ChartFX.GalleryObj
 					}
 				}
 							
-				if (pb.m_attributesThis.m_nGallery == Gallery.Area &&
+				if (pb.m_attributesThis.m_nGallery == Gallery.CurveArea &&
 					(pb.IsType(ChartType.OneSerie) || pb.m_nCurVal == pb.m_nFirstVal + 1))
 				{
 					pb.m_px3D.MoveTo3D(pb.m_gx, xPos1, pb.m_xyZero, zPos1);
@@ -590,13 +590,13 @@ namespace SysaVo.ChartFX.GalleryObj
 						xtmp = xPos;
 						ytmp = yPos;
 					}
-					if (pb.m_attributesThis.m_nGallery == Gallery.Area)
+					if (pb.m_attributesThis.m_nGallery == Gallery.CurveArea)
 						pb.m_gx.FillRectangle(pb.m_brushFill, xPos, yPos, 1/*width*/, pb.m_xyZero - yPos);
 					first = bb;
 				}
 				pb.m_gx.Smooth = mode;
 				
-				if (pb.m_attributesThis.m_nGallery == Gallery.Area)
+				if (pb.m_attributesThis.m_nGallery == Gallery.CurveArea)
 				{
 					pb.m_gx.DrawLine(pb.m_penBorder, xPos1, pb.m_xyZero, xPos2, pb.m_xyZero);
 					if (pb.m_nCurVal == pb.m_nFirstVal + 1)
