@@ -187,7 +187,9 @@ namespace SysaVo.ChartFX
 				sSub = s[1];
 				sSubPalette = sName.Substring(i+1);
 			}
-			byte[] b1 = (byte[])DrawingUtils.GetResourceString(sSub, true);
+			byte[] b1 = ChartCore.acv != null ? (byte[])DrawingUtils.GetResourceString(sSub, true) : null;
+			if (b1 == null)
+				b1 = ReadEmbeddedPalette(sSub);
 			if (b1 == null)
 			{	// Try to find in an external assembly
 				try

@@ -83,7 +83,8 @@ namespace SysaVo.ChartFX
 
 	public enum BorderEffect
 	{
-		Sunken = 0,
+		None = 0,
+		NONE = None,
 		Flat = 1,
 		Raised = 2,
 		Highlighted = 3,
@@ -92,8 +93,7 @@ namespace SysaVo.ChartFX
 		ThreeD = 6,
 		Shadow = 7,
 		Dark = 8,
-		None = 9,
-		NONE = 10,
+		Sunken = 9,
 		Etched = 11,
 		FlatShadow = 12,
 	}
@@ -389,37 +389,42 @@ namespace SysaVo.ChartFX
 		Title = 0x20,
 	}
 
+	/// <summary>
+	/// The built-in galleries run from 1 to Gantt (20): the chart caches one gallery object per
+	/// value in a table of 20. Names that spell the same gallery share its value. Surface is 10,
+	/// the row Surface.GetProperties tells apart from Contour.
+	/// </summary>
 	public enum Gallery
 	{
-		Bar = 1,
-		Gantt = 2,
-		Line = 3,
-		Step = 4,
-		Area = 5,
-		Scatter = 6,
-		Pie = 7,
-		Doughnut = 8,
-		Bubble = 9,
-		Radar = 10,
-		HighLow = 11,
-		OpenHighLowClose = 12,
-		Candlestick = 13,
-		Curve = 14,
-		CurveArea = 15,
-		Pareto = 16,
-		Surface = 17,
-		Contour = 18,
-		Pyramid = 19,
-		PointFigure = 20,
-		OpenHL = 21,
-		Candle = 22,
-		Error = 23,
-		PyramidRect = 24,
-		Lines = 25,
-		HiLow = 26,
-		HiLowOpen = 27,
-		StepLine = 28,
-		Cylinder = 29,
+		Line = 1,
+		Lines = Line,
+		Area = 2,
+		Scatter = 3,
+		Error = Scatter,
+		Pie = 4,
+		Curve = 5,
+		Pareto = 6,
+		Step = 7,
+		StepLine = Step,
+		HighLow = 8,
+		HiLow = HighLow,
+		Cylinder = 9,
+		Surface = 10,
+		Radar = 11,
+		Doughnut = 12,
+		Pyramid = 13,
+		PyramidRect = Pyramid,
+		Bubble = 14,
+		OpenHighLowClose = 15,
+		Candle = OpenHighLowClose,
+		PointFigure = OpenHighLowClose,
+		Candlestick = 16,
+		HiLowOpen = Candlestick,
+		OpenHL = Candlestick,
+		Contour = 17,
+		CurveArea = 18,
+		Bar = 20,
+		Gantt = Bar,
 	}
 
 	public enum HighlightSpeed
@@ -478,10 +483,10 @@ namespace SysaVo.ChartFX
 
 	public enum MarkerShape
 	{
-		Round = 0,
-		Rect = 1,
-		Picture = 2,
-		None = 3,
+		None = 0,
+		Round = Circle,
+		Rect = Square,
+		Picture = Image,
 		Many = 4,
 		Square = 5,
 		Circle = 6,
@@ -515,7 +520,7 @@ namespace SysaVo.ChartFX
 	public enum Scheme
 	{
 		None = 0,
-		Solid = 1,
+		Solid = None,
 		Hatch = 2,
 		WhiteOut = 3,
 		Pattern = 4,
@@ -535,12 +540,12 @@ namespace SysaVo.ChartFX
 
 	public enum Stacked
 	{
-		Stacked = 0,
-		Full = 1,
-		None = 2,
-		Simple = 3,
-		Percent = 4,
-		NotStacked = 5,
+		None = 0,
+		NotStacked = None,
+		Stacked = 1,
+		Simple = Stacked,
+		Percent = 2,
+		Full = Percent,
 	}
 
 	public enum TickMark
