@@ -163,7 +163,7 @@ namespace SysaVo.ChartFX {
         // The flag for this attribute goes straight to the chart when one is attached and not
         // discarded. Otherwise it is accumulated in the table under AttributeCode.Multi until
         // ApplyDisplayInfo merges it.
-        MultiFlag mf = GlobalAttributes.MT(attributeCode);
+        MultiFlag mf = GlobalAttributes.FlagFor(attributeCode);
         if (GlobalAttributes != null && !m_bDiscard)
           GlobalAttributes.aut |= mf;
         else {

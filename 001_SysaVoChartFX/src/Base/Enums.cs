@@ -907,13 +907,14 @@ namespace SysaVo.ChartFX.Base
 		COLOR = 20,
 	}
 
+	[Flags]
 	public enum ACCUMFLAG
 	{
 		NONE = 0,
 		TOTAL_SERIE = 1,
 		TOTAL_VALUE = 2,
-		ACUM_ALL_SERIES = 3,
-		PRIMARY_ACCUM_MODE = 4,
+		ACUM_ALL_SERIES = 4,
+		PRIMARY_ACCUM_MODE = 8,
 	}
 
 	public enum BorderCoreType

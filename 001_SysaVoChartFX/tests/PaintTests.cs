@@ -1,0 +1,339 @@
+using System;
+using System.Drawing;
+using System.Drawing.Drawing2D;
+using System.Drawing.Imaging;
+using System.Reflection;
+using System.Runtime.Serialization;
+using SysaVo.ChartFX;
+using SysaVo.ChartFX.Base;
+using SysaVo.ChartFX.GalleryObj;
+using Xunit;
+
+namespace SysaVo.ChartFX.Tests
+{
+	public class PaletteTests
+	{
+		[Fact]
+		public void TheDefaultPaletteLoadsByName()
+		{
+			ColorPalette palette = new ColorPalette("Default");
+			Assert.Equal(Color.FromArgb(31, 119, 180).ToArgb(), palette.SeriesColor(0).ToArgb());
+			// Series colours repeat every 16 series.
+			Assert.Equal(palette.SeriesColor(1), palette.SeriesColor(17));
+			Assert.Equal(Color.White.ToArgb(), palette.ResolveColor(ElementColor.Back, Color.Empty).ToArgb());
+		}
+
+		[Fact]
+		public void AnUnknownPaletteFallsBackToTheDefault()
+		{
+			ColorPalette palette = new ColorPalette("NoSuchPalette");
+			Assert.Equal("Default", palette.PaletteName);
+			Assert.Equal(new ColorPalette("Default").SeriesColor(2), palette.SeriesColor(2));
+		}
+	}
+
+	public class GalleryPropertyTests
+	{
+		static GalleryProp Props(IGalleryType gallery, Gallery index)
+		{
+			return gallery.GetProperties((int)index);
+		}
+
+		[Fact]
+		public void TheGalleriesLiteralPropertiesMeanWhatThePainterTests()
+		{
+			GalleryProp line = Props(new GalleryObj.Line(), Gallery.Line);
+			Assert.Equal(GalleryProp.Connected | GalleryProp.Line | GalleryProp.Marker | GalleryProp.XData | GalleryProp.HasAxes,
+				line & (GalleryProp.Connected | GalleryProp.Line | GalleryProp.Marker | GalleryProp.XData | GalleryProp.HasAxes | GalleryProp.Bar));
+
+			// A scatter chart is a line chart without the line.
+			GalleryProp scatter = Props(new Scatter(), Gallery.Scatter);
+			Assert.Equal(line & ~(GalleryProp.Connected | GalleryProp.Line), scatter);
+
+			// Pareto needs the series total for its cumulative line.
+			Assert.NotEqual(GalleryProp.None, Props(new Pareto(), Gallery.Pareto) & GalleryProp.ComputePercentage);
+
+			GalleryProp pie = Props(new Pie(), Gallery.Pie);
+			Assert.Equal(GalleryProp.Pie | GalleryProp.MultiInstance | GalleryProp.ComputePercentage | GalleryProp.AbsoluteValues,
+				pie & (GalleryProp.Pie | GalleryProp.MultiInstance | GalleryProp.ComputePercentage | GalleryProp.AbsoluteValues | GalleryProp.HasAxes));
+
+			GalleryProp bar = Props(new Bar(), Gallery.Bar);
+			Assert.Equal(GalleryProp.Bar | GalleryProp.SupportStacked | GalleryProp.HasAxes,
+				bar & (GalleryProp.Bar | GalleryProp.SupportStacked | GalleryProp.HasAxes | GalleryProp.Connected));
+			// A cylinder is a bar that does not stack.
+			Assert.Equal(GalleryProp.None, Props(new Bar(), Gallery.Cylinder) & GalleryProp.SupportStacked);
+		}
+	}
+
+	public class AttributeTests
+	{
+		[Fact]
+		public void ASeriesOverridePaintsOverTheChartAttributes()
+		{
+			SeriesAttributes series = new SeriesAttributes();
+			series.Stacked = true;
+			series.MarkerSize = 7;
+			series.PointLabels = true;
+
+			AttributesBase attributes = new AttributesBase();
+			Assert.True(series.DL(attributes));
+			Assert.Equal(Stacked.Stacked, attributes.m_nStacked);
+			Assert.Equal(7, attributes.m_nMarkerSize);
+			// The painter tests Label for the flag PointLabels sets.
+			Assert.True(attributes.IsType(ChartType.Label));
+		}
+
+		[Fact]
+		public void EachSeriesAttributeMarksTheFlagThePainterTests()
+		{
+			Assert.Equal(MultiFlag.Multiple, GlobalAttributes.FlagFor(AttributeCode.eGallery));
+			Assert.Equal(MultiFlag.Visible, GlobalAttributes.FlagFor(AttributeCode.eVisible));
+			Assert.Equal(MultiFlag.Stacked, GlobalAttributes.FlagFor(AttributeCode.eStacked));
+			Assert.Equal(MultiFlag.Marker, GlobalAttributes.FlagFor(AttributeCode.MarkerShape));
+			// Codes past the first 27 still have a place in the table.
+			GlobalAttributes.FlagFor(AttributeCode.LineEndCap);
+		}
+
+		[Fact]
+		public void RemovingASeriesRenumbersTheOnesAfterIt()
+		{
+			SeriesAttributesCollection collection = new SeriesAttributesCollection();
+			for (int i = 0; i < 3; i++)
+				collection.Add(new SeriesAttributes());
+
+			collection.RemoveAt(0);
+
+			Assert.Equal(2, collection.Count);
+			Assert.Equal(0, collection.GetSeriesOrNull(0).SeriesIndex);
+			Assert.Equal(1, collection.GetSeriesOrNull(1).SeriesIndex);
+		}
+	}
+
+	public class AccumulationTests
+	{
+		// A chart shell with only its data: the painter's value rules read nothing else.
+		static ChartCore ChartWith(int series, int points, params double[] values)
+		{
+			ChartCore chart = (ChartCore)FormatterServices.GetUninitializedObject(typeof(ChartCore));
+			GC.SuppressFinalize(chart);
+			SeriesData data = new SeriesData(chart);
+			data.SeriesCount = series;
+			data.PointCount = data.StoredPoints = points;
+			data.Values2 = new DataArray(data, DataAccessMode.AnyPtY, values);
+			chart.abp = data;
+			return chart;
+		}
+
+		static MarkerPaint Painter(ChartCore chart, GalleryProp props, Stacked stacked)
+		{
+			MarkerPaint paint = new MarkerPaint((IGraphicsEx)null);
+			paint.chart = chart;
+			paint.m_attributesThis = new AttributesBase();
+			paint.m_attributesThis.m_nStacked = stacked;
+			typeof(MarkerPaint).GetMethod("SetGalleryProps", BindingFlags.Instance | BindingFlags.NonPublic).Invoke(paint, new object[] { props });
+			return paint;
+		}
+
+		static double ValueAt(MarkerPaint paint, int series, int point)
+		{
+			paint.m_nIndex = paint.chart.abp.GetDataIndex(series, point);
+			typeof(MarkerPaint).GetMethod("ComputeMarkerValue", BindingFlags.Instance | BindingFlags.NonPublic).Invoke(paint, null);
+			return paint.m_dValue;
+		}
+
+		[Fact]
+		public void StackedValuesGrowSeparateStacksForPositiveAndNegative()
+		{
+			// Three series of one point each: 5, -2, 3.
+			ChartCore chart = ChartWith(3, 1, 5, -2, 3);
+			MarkerPaint paint = Painter(chart, ((IGalleryType)new Bar()).GetProperties((int)Gallery.Bar), Stacked.Stacked);
+
+			Assert.Equal(5, ValueAt(paint, 0, 0));
+			Assert.Equal(-2, ValueAt(paint, 1, 0));
+			Assert.Equal(8, ValueAt(paint, 2, 0));
+		}
+
+		[Fact]
+		public void APercentStackEndsAtAHundred()
+		{
+			ChartCore chart = ChartWith(2, 1, 1, 3);
+			MarkerPaint paint = Painter(chart, ((IGalleryType)new Bar()).GetProperties((int)Gallery.Bar), Stacked.Percent);
+			// As BeginLoop keeps it for a value axis without a percent format.
+			paint.m_dTotalValue = chart.abp.SumSeriesAtValue(0) / 100;
+
+			Assert.Equal(25, ValueAt(paint, 0, 0), 9);
+			Assert.Equal(100, ValueAt(paint, 1, 0), 9);
+		}
+
+		[Fact]
+		public void APieSliceIsItsShareOfTheSeriesTotal()
+		{
+			// One series of three points: 1, -3, 4. Slices use absolute values.
+			ChartCore chart = ChartWith(1, 3, 1, -3, 4);
+			MarkerPaint paint = Painter(chart, ((IGalleryType)new Pie()).GetProperties((int)Gallery.Pie), Stacked.None);
+			// A total per point left over from another pass must not rescale the slices.
+			paint.m_dTotalValue = 50;
+			paint.m_dTotalSeries = chart.abp.MaxSeriesSum(0);
+
+			Assert.Equal(1, ValueAt(paint, 0, 0));
+			Assert.Equal(4, ValueAt(paint, 0, 1));
+			Assert.Equal(3.0 / 8, paint.m_dMarkerValue / paint.m_dTotalSeries, 9);
+			Assert.Equal(8, ValueAt(paint, 0, 2));
+		}
+	}
+
+	public class MarkerTests
+	{
+		static Bitmap DrawMarker(MarkerShape shape, int series)
+		{
+			Bitmap bitmap = new Bitmap(21, 21);
+			using (Graphics g = Graphics.FromImage(bitmap))
+			{
+				g.Clear(Color.White);
+				MarkerPaint paint = new MarkerPaint(new BitmapGx(g));
+				paint.m_px3D = Chart3DRenderer.CreateDefault();
+				paint.m_attributesThis = new AttributesBase();
+				paint.m_attributesThis.m_nMarkerShape = shape;
+				paint.m_attributesThis.m_nMarkerSize = 3;
+				paint.m_nCurSer = series;
+				paint.m_brushFill = Brushes.Red;
+				paint.m_penMarker = paint.m_penMarkerLeft = Pens.Black;
+				paint.DrawMarker(10, 10, 0);
+			}
+			return bitmap;
+		}
+
+		static Rectangle InkBounds(Bitmap bitmap)
+		{
+			int left = int.MaxValue, top = int.MaxValue, right = -1, bottom = -1;
+			for (int y = 0; y < bitmap.Height; y++)
+				for (int x = 0; x < bitmap.Width; x++)
+					if (bitmap.GetPixel(x, y).ToArgb() != Color.White.ToArgb())
+					{
+						left = Math.Min(left, x);
+						top = Math.Min(top, y);
+						right = Math.Max(right, x);
+						bottom = Math.Max(bottom, y);
+					}
+			return Rectangle.FromLTRB(left, top, right + 1, bottom + 1);
+		}
+
+		[Fact]
+		public void ASquareMarkerSpansTwiceItsSizePlusTheBorder()
+		{
+			using (Bitmap bitmap = DrawMarker(MarkerShape.Rect, 0))
+				Assert.Equal(new Rectangle(7, 7, 7, 7), InkBounds(bitmap));
+		}
+
+		[Fact]
+		public void TheManyShapeGivesEachSeriesItsOwnMarker()
+		{
+			// Series 0 gets a square, series 1 a circle, whose bounding corner stays empty.
+			using (Bitmap square = DrawMarker(MarkerShape.Many, 0))
+			using (Bitmap circle = DrawMarker(MarkerShape.Many, 1))
+			{
+				Assert.NotEqual(Color.White.ToArgb(), square.GetPixel(8, 8).ToArgb());
+				Assert.Equal(Color.White.ToArgb(), circle.GetPixel(7, 7).ToArgb());
+				Assert.NotEqual(Color.White.ToArgb(), circle.GetPixel(10, 10).ToArgb());
+			}
+		}
+
+		[Fact]
+		public void ASegmentLeavingThePlotIsCutAtItsEdge()
+		{
+			MarkerPaint paint = new MarkerPaint((IGraphicsEx)null);
+			RECT segment = new RECT(0, 0, 10, 20);
+			RECT bounds = new RECT(0, 0, 11, 21);
+			IntPoint[] points = new IntPoint[3];
+			int count = 0;
+
+			paint.ClipSkylineY(ref segment, ref bounds, ref points, ref count, 10);
+			Assert.Equal(1, count);
+			Assert.Equal(5, points[0].X);
+			Assert.Equal(10, points[0].Y);
+
+			// A crossing outside the bounds is not a point of the segment in the plot.
+			paint.ClipSkylineX(ref segment, ref bounds, ref points, ref count, 12);
+			Assert.Equal(1, count);
+		}
+	}
+
+	public class SplineTests
+	{
+		static int SplineY(Point[] points, int x, int segment)
+		{
+			Curve curve = new Curve();
+			Type t = typeof(Curve);
+			BindingFlags f = BindingFlags.Instance | BindingFlags.NonPublic;
+			t.GetField("m_points", f).SetValue(curve, points);
+			t.GetField("m_xp", f).SetValue(curve, new double[points.Length]);
+			t.GetField("m_yp", f).SetValue(curve, new double[points.Length]);
+			t.GetField("m_ypp", f).SetValue(curve, new double[points.Length]);
+			curve.ComputeSpline(null, 0, points.Length - 1);
+			return (int)t.GetMethod("GetY", f).Invoke(curve, new object[] { x, segment, null });
+		}
+
+		[Fact]
+		public void TheCurveIsTheNaturalSplineThroughThePoints()
+		{
+			// Through (0,0), (10,10), (20,0) the natural spline is 1.5x - 0.005x^3 on the first
+			// segment: 6.875 at x = 5, above the straight line's 5.
+			Point[] peak = { new Point(0, 0), new Point(10, 10), new Point(20, 0) };
+			Assert.Equal(6, SplineY(peak, 5, 0));
+			Assert.Equal(10, SplineY(peak, 10, 1));
+
+			// Points on a line give the line itself.
+			Point[] straight = { new Point(0, 0), new Point(10, 10), new Point(20, 20), new Point(30, 30) };
+			Assert.Equal(15, SplineY(straight, 15, 1));
+		}
+
+		[Fact]
+		public void RepeatedXValuesDoNotBreakTheSpline()
+		{
+			Point[] repeated = { new Point(0, 0), new Point(10, 10), new Point(10, 20), new Point(20, 0) };
+			int y = SplineY(repeated, 15, 2);
+			Assert.InRange(y, -100, 100);
+		}
+	}
+
+	/// <summary>
+	/// The graphics interface over a plain Graphics, for the marker tests.
+	/// </summary>
+	sealed class BitmapGx : IGraphicsEx
+	{
+		Graphics g;
+		public BitmapGx(Graphics g) { this.g = g; }
+		public SmoothFlags Smooth { get; set; }
+		public void FillRectangle(Brush b, Rectangle r) { g.FillRectangle(b, r); }
+		public void FillRectangle(SolidBrush b, Rectangle r) { g.FillRectangle(b, r); }
+		public void FillRectangle(Brush b, int x, int y, int w, int h) { g.FillRectangle(b, x, y, w, h); }
+		public void FillRectangle(HatchBrush b, int x, int y, int w, int h) { g.FillRectangle(b, x, y, w, h); }
+		public void FillRectangle(LinearGradientBrush b, int x, int y, int w, int h) { g.FillRectangle(b, x, y, w, h); }
+		public void DrawImage(Image i, Rectangle r) { g.DrawImage(i, r); }
+		public void DrawImage(Image i, int x, int y) { g.DrawImage(i, x, y); }
+		public void DrawImage(Image i, Rectangle r, int x, int y, int w, int h, GraphicsUnit u, ImageAttributes a) { g.DrawImage(i, r, x, y, w, h, u, a); }
+		public void DrawImage(Image i, RectangleF r) { g.DrawImage(i, r); }
+		public Graphics Graphics { get { return g; } set { g = value; } }
+		public SizeF MeasureString(string s, Font f) { return g.MeasureString(s, f); }
+		public object CurrentObject { get; set; }
+		public int GetFontHeight(Font f) { return f.Height; }
+		public void Dispose() { }
+		public void FillEllipse(PathGradientBrush b, int x, int y, int w, int h) { g.FillEllipse(b, x, y, w, h); }
+		public void FillEllipse(Brush b, int x, int y, int w, int h) { g.FillEllipse(b, x, y, w, h); }
+		public void DrawString(string s, Font f, Brush b, Rectangle r, StringFormat sf) { g.DrawString(s, f, b, r, sf); }
+		public void DrawString(string s, Font f, Brush b, int x, int y, StringFormat sf) { g.DrawString(s, f, b, x, y, sf); }
+		public GraphicsExCaps Caps { get; set; }
+		public void FillPolygon(Brush b, Point[] p) { g.FillPolygon(b, p); }
+		public void FillPolygon(LinearGradientBrush b, Point[] p) { g.FillPolygon(b, p); }
+		public void DrawLine(Pen p, int x1, int y1, int x2, int y2) { g.DrawLine(p, x1, y1, x2, y2); }
+		public void DrawPolygon(Pen p, Point[] pts) { g.DrawPolygon(p, pts); }
+		public void DrawRectangle(Pen p, int x, int y, int w, int h) { g.DrawRectangle(p, x, y, w, h); }
+		public void DrawEllipse(Pen p, int x, int y, int w, int h) { g.DrawEllipse(p, x, y, w, h); }
+		public void FillPath(Brush b, GraphicsPath p) { g.FillPath(b, p); }
+		public void DrawPath(Pen p, GraphicsPath path) { g.DrawPath(p, path); }
+		public void DrawArc(Pen p, int x, int y, int w, int h, double a, double s) { g.DrawArc(p, x, y, w, h, (float)a, (float)s); }
+		public void DrawArc(Pen p, int x, int y, int w, int h, float a, double s) { g.DrawArc(p, x, y, w, h, a, (float)s); }
+		public void DrawArc(Pen p, int x, int y, int w, int h, int a, int s) { g.DrawArc(p, x, y, w, h, a, s); }
+		public Region Clip { get { return g.Clip; } set { g.Clip = value; } }
+	}
+}
