@@ -424,7 +424,7 @@ namespace SysaVo.ChartFX.Base
 		DoubleY = 1L << 30,
 		InitialNone = 1L << 31,
 		HasVariations = 1L << 32,
-		HASGAP = 1L << 33,
+		HASGAP = HasAxes,			// painted point by point along the X axis
 		Palette = 1L << 34,
 		ExtPal = Palette,
 		Polar = 1L << 35,
