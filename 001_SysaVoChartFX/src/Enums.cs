@@ -103,7 +103,7 @@ namespace SysaVo.ChartFX
 		FlatShadow = 10,
 		ThreeDEdged = 11,
 		Vertical = 12,
-		NONE = 13,
+		NONE = None,
 	}
 
 	[Flags]
@@ -130,14 +130,25 @@ namespace SysaVo.ChartFX
 		TickMarks = 0x40000,
 	}
 
+	/// <summary>
+	/// The type mask of the chart and of each series. PointAttributes and the legacy persistence
+	/// read it as a 32-bit value, so every flag a series can set lies below bit 32; the spellings
+	/// different files use for one flag share its value.
+	/// </summary>
 	[Flags]
 	public enum ChartType : long
 	{
 		Std = 1L << 0,
 		Custom = 1L << 1,
-		Border = 1L << 2,
+		Border = 1L << 2,			// persisted inverted: the "Border" setting is true when this bit is clear
+		NoBorder = Border,
 		PointLabels = 1L << 3,
+		Label = PointLabels,
+		eLess3DAngle = PointLabels,
 		Gallery3D = 1L << 4,
+		Chart3D = Gallery3D,
+		Z = Gallery3D,
+		Area = Gallery3D,
 		ToolBar = 1L << 5,
 		MenuBar = 1L << 6,
 		SerLegBox = 1L << 7,
@@ -147,46 +158,40 @@ namespace SysaVo.ChartFX
 		MultipleColors = 1L << 11,
 		Ascending = 1L << 12,
 		eNoDraw = 1L << 13,
+		HiddenInLegend = eNoDraw,
 		Surface = 1L << 14,
-		mLegendBox = 1L << 15,
-		mToolBar = 1L << 16,
-		mDataLegendBox = 1L << 17,
-		mDataEditor = 1L << 18,
-		mUserLegendBox = 1L << 19,
-		mAnnEditToolBar = 1L << 20,
-		HiddenInLegend = 1L << 21,
-		ExtendedAttributes = 1L << 22,
-		InternalBorder = 1L << 23,
-		Area = 1L << 24,
-		Gantt = 1L << 25,
-		Mesh = 1L << 26,
-		Manhattan = 1L << 27,
-		Scatter = 1L << 28,
-		Bar = 1L << 29,
-		XY = 1L << 30,
-		Categorized = 1L << 31,
-		Connector = 1L << 32,
-		Z = 1L << 33,
-		SideBySide = 1L << 34,
-		PaintOverride = 1L << 35,
-		Label = 1L << 36,
-		Exemption = 1L << 37,
-		ZValue = 1L << 38,
-		NoBorder = 1L << 39,
-		Data = 1L << 40,
-		Line = 1L << 41,
-		eNoMarkers = 1L << 42,
-		eLess3DAngle = 1L << 43,
-		NoPy3D = 1L << 44,
-		NoLg3D = 1L << 45,
-		Picture = 1L << 46,
-		Chart3D = 1L << 47,
-		OneSerie = 1L << 48,
-		Horizontal = 1L << 49,
-		Polar = 1L << 50,
-		Radar = 1L << 51,
-		Pie3D = 1L << 52,
-		Pie = 1L << 53,
+		ExtendedAttributes = 1L << 15,
+		eNoMarkers = ExtendedAttributes,
+		SideBySide = 1L << 16,
+		Bar = 1L << 17,
+		Horizontal = Bar,
+		Gantt = Bar,
+		PaintOverride = 1L << 18,
+		Mesh = 1L << 19,
+		Manhattan = 1L << 20,
+		OneSerie = 1L << 21,
+		Scatter = 1L << 22,
+		Line = 1L << 23,
+		Data = Line,
+		ZValue = 1L << 24,
+		Picture = 1L << 25,
+		Connector = 1L << 26,
+		Exemption = 1L << 27,
+		XY = 1L << 28,
+		Categorized = 1L << 29,
+		Polar = 1L << 30,
+		InternalBorder = 1L << 31,
+		Radar = 1L << 32,
+		Pie3D = 1L << 33,
+		Pie = 1L << 34,
+		NoPy3D = 1L << 35,
+		NoLg3D = 1L << 36,
+		mLegendBox = 1L << 37,
+		mToolBar = 1L << 38,
+		mDataLegendBox = 1L << 39,
+		mDataEditor = 1L << 40,
+		mUserLegendBox = 1L << 41,
+		mAnnEditToolBar = 1L << 42,
 	}
 
 	[Flags]
@@ -400,37 +405,42 @@ namespace SysaVo.ChartFX
 		Title = 0x20,
 	}
 
+	/// <summary>
+	/// The built-in galleries run from 1 to Gantt (20): the chart caches one gallery object per
+	/// value in a table of 20. Names that spell the same gallery share its value. Surface is 10,
+	/// the row Surface.GetProperties tells apart from Contour.
+	/// </summary>
 	public enum Gallery
 	{
-		Bar = 1,
-		Gantt = 2,
-		Line = 3,
-		Step = 4,
-		Area = 5,
-		Scatter = 6,
-		Pie = 7,
-		Doughnut = 8,
-		Bubble = 9,
-		Radar = 10,
-		HighLow = 11,
-		OpenHighLowClose = 12,
-		Candlestick = 13,
-		Curve = 14,
-		CurveArea = 15,
-		Pareto = 16,
-		Surface = 17,
-		Contour = 18,
-		Pyramid = 19,
-		PointFigure = 20,
-		OpenHL = 21,
-		Candle = 22,
-		Error = 23,
-		PyramidRect = 24,
-		Lines = 25,
-		HiLow = 26,
-		HiLowOpen = 27,
-		StepLine = 28,
-		Cylinder = 29,
+		Line = 1,
+		Lines = Line,
+		Area = 2,
+		Scatter = 3,
+		Error = Scatter,
+		Pie = 4,
+		Curve = 5,
+		Pareto = 6,
+		Step = 7,
+		StepLine = Step,
+		HighLow = 8,
+		HiLow = HighLow,
+		Cylinder = 9,
+		Surface = 10,
+		Radar = 11,
+		Doughnut = 12,
+		Pyramid = 13,
+		PyramidRect = Pyramid,
+		Bubble = 14,
+		OpenHighLowClose = 15,
+		Candle = OpenHighLowClose,
+		PointFigure = OpenHighLowClose,
+		Candlestick = 16,
+		HiLowOpen = Candlestick,
+		OpenHL = Candlestick,
+		Contour = 17,
+		CurveArea = 18,
+		Bar = 20,
+		Gantt = Bar,
 	}
 
 	public enum HighlightSpeed
@@ -489,10 +499,10 @@ namespace SysaVo.ChartFX
 
 	public enum MarkerShape
 	{
-		Round = 0,
-		Rect = 1,
-		Picture = 2,
-		None = 3,
+		None = 0,
+		Round = Circle,
+		Rect = Square,
+		Picture = Image,
 		Many = 4,
 		Square = 5,
 		Circle = 6,
@@ -526,7 +536,7 @@ namespace SysaVo.ChartFX
 	public enum Scheme
 	{
 		None = 0,
-		Solid = 1,
+		Solid = None,
 		Hatch = 2,
 		WhiteOut = 3,
 		Pattern = 4,
@@ -546,12 +556,12 @@ namespace SysaVo.ChartFX
 
 	public enum Stacked
 	{
-		Stacked = 0,
-		Full = 1,
-		None = 2,
-		Simple = 3,
-		Percent = 4,
-		NotStacked = 5,
+		None = 0,
+		NotStacked = None,
+		Stacked = 1,
+		Simple = Stacked,
+		Percent = 2,
+		Full = Percent,
 	}
 
 	public enum TickMark

@@ -249,7 +249,7 @@ namespace SysaVo.ChartFX.Tests
 			section.fromValue = 10;
 			section.toValue = 20;
 			AxisSectionCollection sections = new AxisSectionCollection(y);
-			sections.items = new ArrayList { section };
+			sections.items.Add(section);
 			sections.ResetState(y, false);
 
 			MarkerPaint pm = Painter();
