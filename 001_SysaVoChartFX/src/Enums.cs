@@ -352,11 +352,11 @@ namespace SysaVo.ChartFX
 
 	public enum DockArea
 	{
-		Right = 0,
-		Bottom = 1,
-		Left = 2,
-		None = 3,
-		Top = 4,
+		Left = 0,
+		Top = 1,
+		Right = 2,
+		Bottom = 3,
+		None = 4,
 	}
 
 	[Flags]

@@ -238,7 +238,7 @@ namespace SysaVo.ChartFX.Base
 		VWrap = 0x4,
 		EndEllipsis = 0x8,
 		NoClip = 0x10,
-		BottomCenter = 0x20,
+		BottomCenter = Bottom | Center,
 		VCenter = 0x40,
 		Center = 0x80,
 		Top = 0x100,
@@ -836,8 +836,8 @@ namespace SysaVo.ChartFX.Base
 		QualityMode = 0x8,
 		Fill = 0x10,
 		None = 0,
-		Smoothing = 0x20,
-		Markers = 0x40,
+		Smoothing = ZValue,
+		Markers = IgnoreWrap,
 	}
 
 	public enum UIString
