@@ -83,7 +83,7 @@ namespace SysaVo.ChartFX.Tests
 		}
 
 		[Fact]
-		public void WrittenGraphicsIsDisposedWithTheWrapperButAPaintsIsNot()
+		public void OwnGraphicsIsDisposedWithTheWrapperButAPaintsIsNot()
 		{
 			using (Bitmap bmp = new Bitmap(4, 4))
 			{
@@ -96,6 +96,45 @@ namespace SysaVo.ChartFX.Tests
 					new GraphicsEx(paint, false, null).Dispose();
 					paint.Clear(Color.Red);
 				}
+			}
+		}
+
+		[Fact]
+		public void ClipComesBackToThePaintsAndStaysTheCallers()
+		{
+			using (Bitmap bmp = White(40, 40))
+			using (Graphics paint = Graphics.FromImage(bmp))
+			{
+				// OnPaint: the paint's Graphics is clipped to the invalid area
+				paint.SetClip(new Rectangle(0, 0, 30, 40));
+				GraphicsEx gx = new GraphicsEx(paint, false, null);
+
+				// MarkerPaint.PaintAllMarkers: keep the full clip, clip to the plot
+				Region full = gx.Clip;
+				gx.Clip = new Region(new Rectangle(10, 10, 30, 30));
+
+				// BarLayout inside it: back up, clip to the bar, restore, dispose both regions
+				Region cliprgn = gx.Clip;
+				Region saveclip = new Region(new Rectangle(10, 10, 5, 5));
+				gx.Clip = saveclip;
+				gx.FillRectangle(Brushes.Red, 0, 0, 40, 40);
+				gx.Clip = cliprgn;
+				cliprgn.Dispose();
+				saveclip.Dispose();
+				gx.FillRectangle(Brushes.Blue, 16, 16, 24, 24);
+
+				// the plot clip is still there to back up, and the full one comes back
+				gx.Clip.Dispose();
+				gx.Clip = full;
+				gx.FillRectangle(Brushes.Green, 0, 0, 40, 8);
+				gx.Dispose();
+
+				Assert.Equal(Color.Red.ToArgb(), bmp.GetPixel(12, 12).ToArgb());
+				Assert.Equal(Color.White.ToArgb(), bmp.GetPixel(5, 12).ToArgb());
+				Assert.Equal(Color.Blue.ToArgb(), bmp.GetPixel(25, 25).ToArgb());
+				Assert.Equal(Color.White.ToArgb(), bmp.GetPixel(35, 35).ToArgb());
+				Assert.Equal(Color.Green.ToArgb(), bmp.GetPixel(5, 5).ToArgb());
+				Assert.Equal(Color.White.ToArgb(), bmp.GetPixel(35, 5).ToArgb());
 			}
 		}
 

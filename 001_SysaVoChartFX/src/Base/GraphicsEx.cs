@@ -27,7 +27,7 @@ namespace SysaVo.ChartFX.Base
 
 		private Graphics m_graphics;
 		private bool m_bOwnGraphics;
-		private Region m_clip;
+		private bool m_bClipped;
 		private Region m_clipInitial;
 		private SmoothFlags m_smooth;
 		private GraphicsExCaps m_caps;
@@ -85,21 +85,22 @@ namespace SysaVo.ChartFX.Base
 		}
 
 		/// <summary>
-		/// The region last set (null: none). The Graphics keeps using it, so a caller must not
-		/// dispose it before setting another one.
+		/// null while no clip was set (or after null was set), else a copy of the clip that the
+		/// caller owns. The Graphics keeps its own copy of a region set, so the caller may
+		/// dispose that one after setting it. A paint's own clip stays in force under any region.
 		/// </summary>
 		public Region Clip
 		{
-			get { return m_clip; }
+			get { return m_bClipped ? m_graphics.Clip : null; }
 			set
 			{
-				m_clip = value;
-				if (value == null && m_clipInitial == null)
-					m_graphics.ResetClip();
-				else if (value == null)
+				m_bClipped = value != null;
+				if (m_clipInitial != null)
 					m_graphics.Clip = m_clipInitial;
 				else
-					m_graphics.Clip = value;
+					m_graphics.ResetClip();
+				if (value != null)
+					m_graphics.SetClip(value, CombineMode.Intersect);
 			}
 		}
 
