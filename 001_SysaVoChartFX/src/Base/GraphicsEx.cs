@@ -16,8 +16,9 @@ namespace SysaVo.ChartFX.Base
 {
 	/// <summary>
 	/// Wraps a Graphics for all chart drawing. The wrapper owns the Graphics and disposes it with
-	/// itself, unless made with the flag false: a control's OnPaint (ChartPanel) hands in
-	/// e.Graphics, which the paint event owns.
+	/// itself, unless made with the flag false: ChartPanel.OnPaint hands in e.Graphics, which the
+	/// paint event owns, and names itself as the control painted (the paint's clip, taken from
+	/// the Graphics, is all the wrapper needs of it).
 	/// </summary>
 	internal partial class GraphicsEx : IGraphicsEx, IDisposable
 	{
