@@ -861,8 +861,8 @@ namespace SysaVo.ChartFX.Base
 		QualityMode = 0x8,
 		Fill = 0x10,
 		None = 0,
-		Smoothing = 0x20,
-		Markers = 0x40,
+		Smoothing = ZValue,
+		Markers = IgnoreWrap,
 	}
 
 	public enum UIString
