@@ -241,7 +241,7 @@ namespace SysaVo.ChartFX
 			m_bFirst = true;
 			m_nOldSer = m_nOldVal = -1;
 			hasStackedPass = false;
-			m_provider = new BrushPenProvider();
+			m_provider = new BrushPenProvider(this);
 
 			// Non-axis galleries iterate all marks from 0 with a step of 1 and always report
 			// something to paint.

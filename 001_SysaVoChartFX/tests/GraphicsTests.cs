@@ -282,7 +282,7 @@ namespace SysaVo.ChartFX.Tests
 		[Fact]
 		public void ProviderMakesSeriesBrushesAndFreesThemOnPop()
 		{
-			PaintMarkBase paint = new PaintMarkBase();
+			PaintMarkBase paint = (PaintMarkBase)System.Runtime.Serialization.FormatterServices.GetUninitializedObject(typeof(MarkerPaint));
 			// not through its constructor, which belongs to the attribute model
 			paint.m_attributesThis = (AttributesBase)System.Runtime.Serialization.FormatterServices.GetUninitializedObject(typeof(AttributesBase));
 			paint.m_attributesThis.m_clrFore = Color.FromArgb(200, 100, 40);

@@ -776,12 +776,12 @@ namespace SysaVo.ChartFX.Base
 		RowColsize = 1L << 26,
 		aw = 1L << 27,
 		ax = 1L << 28,
-		av = 1L << 3,
+		av = 1L << 4,
 		ai = 1L << 29,
 		al = 1L << 5,
 		ar = 1L << 6,
 		// The margin sides are the bits DrawingUtils.DockAreaToFlag makes from a DockArea
-		// (1 << ordinal: Right 0, Bottom 1, Left 2, Top 4); X, Y, Width and Height name the same
+		// (1 << ordinal: Left 0, Top 1, Right 2, Bottom 3); X, Y, Width and Height name the same
 		// sides as fields of the margin rectangle (left, top, right, bottom).
 		X = Left,
 		Y = Top,
@@ -804,10 +804,10 @@ namespace SysaVo.ChartFX.Base
 		RunTimeFlags = Repaint | Invalidate,
 		Data = 1L << 24,
 		Repaint = 1L << 25,
-		Bottom = 1L << 1,
-		Left = 1L << 2,
-		Top = 1L << 4,
-		Right = 1L << 0,
+		Bottom = 1L << 3,
+		Left = 1L << 0,
+		Top = 1L << 1,
+		Right = 1L << 2,
 		LabelsMask = Labels,
 		AxisProp = AxisMax | AxisMin | Axis | AxisFormat | ScaleInterval | AxisXProps | AxisYProps,
 		MainProp = Gallery | Series | Legend | Title,
