@@ -18,8 +18,8 @@ namespace SysaVo.ChartFX
 		Label = 3,
 		Grid = 4,
 		Custom = 5,
-		MouseX = 6,
-		Data = 7,
+		MouseX = 2,
+		Data = 4,
 	}
 
 	[Flags]

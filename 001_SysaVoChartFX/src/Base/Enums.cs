@@ -176,8 +176,8 @@ namespace SysaVo.ChartFX.Base
 
 	public enum CommandMenuPos
 	{
-		View = 0,
-		View_ShowValuesOnPoints = 1,
+		View = 30,
+		View_ShowValuesOnPoints = 93,
 	}
 
 	[Flags]
@@ -196,10 +196,11 @@ namespace SysaVo.ChartFX.Base
 		bShowFrame = 0x400,
 	}
 
+	[Flags]
 	public enum CommandState
 	{
-		TriState = 0,
-		bExpanded = 1,
+		TriState = 0x1,
+		bExpanded = 0x2,
 	}
 
 	[Flags]
@@ -214,6 +215,7 @@ namespace SysaVo.ChartFX.Base
 		eldevexSubMenu = 0x40,
 		eldevexShowInMenu = 0x80,
 		eldevexValidList = 0x100,
+		eldevexOwnerDraw = 0x200,
 	}
 
 	[Flags]

@@ -8,21 +8,28 @@ using SysaVo.ChartFX.Base;
 
 namespace SysaVo.ChartFX.Extensions
 {
+	/// <summary>
+	/// An extension attached to a chart; null detaches it. It may add its own commands.
+	/// </summary>
 	internal interface IExtensionX
 	{
-		void Attach(object p0);
-		void Attach(ChartCore p0);
-		void Attach(IContainerX p0);
-		void InitializeCommands(CommandBar p0);
-		void InitializeCommands(ICommandBar p0);
+		void Attach(IContainerX chart);
+		void InitializeCommands(ICommandBar commands);
 	}
 
+	/// <summary>
+	/// Hooks called by name through ExtensionManager.InvokeExtensionMethod; each returns true
+	/// when it handled the call, which stops the other extensions from getting it.
+	/// </summary>
 	public interface IPaintX
 	{
 	}
 
 	public interface IMouseX
 	{
+		bool OnMouseDown(MouseEventArgs e);
+		bool OnMouseUp(MouseEventArgs e);
+		bool OnMouseMove(MouseEventArgs e);
 	}
 
 	public interface IKeyboardX
@@ -31,5 +38,6 @@ namespace SysaVo.ChartFX.Extensions
 
 	public interface IDataX
 	{
+		bool DataChanged(DataAccessMode channel);
 	}
 }

@@ -1,0 +1,164 @@
+using System;
+using System.Drawing;
+using System.Reflection;
+using System.Resources;
+using System.Runtime.Serialization;
+using System.Windows.Forms;
+using SysaVo.ChartFX;
+using SysaVo.ChartFX.Base;
+using SysaVo.ChartFX.Extensions;
+using Xunit;
+using ToolBar = SysaVo.ChartFX.Base.ToolBar;
+
+namespace SysaVo.ChartFX.Tests
+{
+	public class CommandTests
+	{
+		static CommandBar LoadTable()
+		{
+			ResourceSet res = new ResourceSet(typeof(ChartCore).Assembly.GetManifestResourceStream("SysaVo.ChartFX.Tools.Commands.resources"));
+			CommandBar bar = new CommandBar();
+			((ICommandBar) bar).Init(res, 16, 0x7300, 0x75ff, 0x7500);
+			return bar;
+		}
+
+		// A chart without its constructor: the engine is not needed for the command layer.
+		static Chart MakeChart(CommandBar bar)
+		{
+			Chart chart = (Chart) FormatterServices.GetUninitializedObject(typeof(Chart));
+			GC.SuppressFinalize(chart);
+			chart.aeb = bar;
+			chart.ael = new ChartCommandHandler(chart);
+			return chart;
+		}
+
+		[Fact]
+		public void TheTableHoldsEveryCommandTheCodeNamesWithItsText()
+		{
+			ICommandBar bar = LoadTable();
+			foreach (CommandID id in Enum.GetValues(typeof(CommandID))) {
+				if (id == CommandID.UserLast)
+					continue;
+				Command cmd = bar.GetCommandFromPos(id - CommandID.LegendBox);
+				Assert.True(cmd != null && cmd.ID == (int) id && cmd.Text.Length > 0, id.ToString());
+			}
+			Assert.Equal("Bar", ChartBarHelper.GetGalleryCommand(bar, Gallery.Bar).Text);
+			Assert.Equal("Line", ChartBarHelper.GetGalleryCommand(bar, Gallery.Line).Text);
+			foreach (int menu in new int[] { 0x1e, 0x25, 42, 102, (int) CommandMenu.PointCtx, (int) CommandMenu.Stripe, (int) CommandID.TitleMenu - 0x7300 })
+				Assert.NotEqual(0, bar.GetCommandFromPos(menu).SubCommandID.Count);
+			Assert.Equal(CommandID.View_ShowValuesOnPoints, (CommandID) bar.GetCommandFromPos((int) CommandMenuPos.View_ShowValuesOnPoints).ID);
+		}
+
+		[Fact]
+		public void TheListsOfTheDialogCombosEndWhereTheNextListBegins()
+		{
+			CommandBar bar = LoadTable();
+			CommandComboBox galleries = new CommandComboBox(bar);
+			galleries.FillItems(30, 44, -1);
+			Assert.Equal(20, galleries.Items.Count);
+			CommandComboBox stacked = new CommandComboBox(bar);
+			stacked.FillItems(-1, 64, -1);
+			Assert.Equal(3, stacked.Items.Count);
+		}
+
+		[Fact]
+		public void AToolbarCommandReachesTheHandlerAndChangesTheChart()
+		{
+			CommandBar bar = LoadTable();
+			Chart chart = MakeChart(bar);
+			int reported = 0;
+			chart.InternalCommand += delegate(object sender, CommandUIEventArgs e) { reported = e.ID; };
+			ICommandBar commands = bar;
+			int pos = commands.GetCommandPosFromID((int) CommandID.Palette);
+			commands.PushCommand(null, pos, commands.GetCommandFromPos(pos), true, null);
+			Assert.Equal((int) CommandID.Palette, reported);
+			Assert.True(chart.abw);
+			Assert.True(commands.GetCommandFromPos(pos).Checked);
+			Assert.NotEqual((ChartPaintFlags) 0, chart.acj & ChartPaintFlags.SetProp);
+		}
+
+		[Fact]
+		public void ACommandTheApplicationHandlesOrThatIsDisabledDoesNothing()
+		{
+			CommandBar bar = LoadTable();
+			Chart chart = MakeChart(bar);
+			ICommandBar commands = bar;
+			int pos = commands.GetCommandPosFromID((int) CommandID.Palette);
+			Command zoom = commands.GetCommandFromPos(pos);
+			CommandUIEventHandler handled = delegate(object sender, CommandUIEventArgs e) { e.Handled = true; };
+			chart.InternalCommand += handled;
+			commands.PushCommand(null, pos, zoom, true, null);
+			Assert.False(chart.abw);
+			chart.InternalCommand -= handled;
+
+			bool reported = false;
+			chart.InternalCommand += delegate(object sender, CommandUIEventArgs e) { reported = true; };
+			zoom.Enabled = false;
+			commands.PushCommand(null, pos, zoom, true, null);
+			chart.ael.OnCommand(null, new CommandsEventArgs((int) CommandID.Palette, 0));
+			Assert.False(chart.abw);
+			Assert.False(reported);
+		}
+
+		[Fact]
+		public void AColourListItemIsDrawnByTheOwnerAndReportsItsPaletteIndex()
+		{
+			CommandBar bar = LoadTable();
+			ICommandBar commands = bar;
+			Command colors = commands[(int) CommandID.SeriesColor];
+			CommandsEventArgs pushed = null;
+			bar.CommandEvent += delegate(object sender, CommandsEventArgs e) { pushed = e; };
+			commands.PushCommand(null, -5, colors, true, null);
+			Assert.Equal((int) CommandID.SeriesColor, pushed.nID);
+			Assert.Equal(5, pushed.nID2);
+
+			DrawItemCmdEventArgs drawn = null;
+			bar.DrawItem += delegate(object sender, DrawItemCmdEventArgs e) { drawn = e; };
+			using (Bitmap bmp = new Bitmap(20, 20))
+			using (Graphics g = Graphics.FromImage(bmp)) {
+				DrawItemCmdEventArgs args = new DrawItemCmdEventArgs(g, null, new Rectangle(0, 0, 20, 20), 5, DrawItemState.None, 5, 0);
+				bar.Painter.OnDrawItem(bar, args, CommandPaintFlags.bVisible | CommandPaintFlags.bChecked, colors, 5);
+			}
+			Assert.Equal(CommandID.SeriesColor, drawn.Index);
+			Assert.Equal(5, drawn.SubIndex);
+		}
+
+		[Fact]
+		public void RemoveAtTakesButtonsOffTheToolbar()
+		{
+			CommandBar bar = LoadTable();
+			Chart chart = MakeChart(bar);
+			ToolBar toolBar = new ToolBar();
+			typeof(ChartBarHelper).GetMethod("InitToolBar", BindingFlags.Static | BindingFlags.NonPublic)
+				.Invoke(null, new object[] { chart, toolBar, ChartType.mToolBar });
+			Assert.Equal(21, toolBar.Count);
+			toolBar.RemoveAt(5, 11);
+			Assert.Equal(10, toolBar.Count);
+			Assert.Equal((int) CommandID.GalleryList, toolBar[4]);
+			Assert.Equal((int) CommandID.Palette, toolBar[5]);
+			Assert.Equal((int) CommandID.Print, toolBar[9]);
+		}
+
+		class MouseExtension : IExtensionX, IMouseX
+		{
+			internal int Downs;
+			public void Attach(IContainerX chart) { }
+			public void InitializeCommands(ICommandBar commands) { }
+			public bool OnMouseDown(MouseEventArgs e) { Downs++; return true; }
+			public bool OnMouseUp(MouseEventArgs e) { return false; }
+			public bool OnMouseMove(MouseEventArgs e) { return false; }
+		}
+
+		[Fact]
+		public void AMouseExtensionGetsTheMouseThroughItsChannel()
+		{
+			ExtensionManager manager = new ExtensionManager();
+			MouseExtension extension = new MouseExtension();
+			manager.Add(extension);
+			MouseEventArgs e = new MouseEventArgs(MouseButtons.Left, 1, 3, 4, 0);
+			Assert.True(manager.InvokeExtensionMethod(TickKind.MouseX, IMouseXMethod.OnMouseDown, e));
+			Assert.False(manager.InvokeExtensionMethod(TickKind.MouseX, IMouseXMethod.OnMouseUp, e));
+			Assert.Equal(1, extension.Downs);
+		}
+	}
+}
