@@ -863,6 +863,8 @@ namespace SysaVo.ChartFX
 				case Docked.Hidden:
 					break;
 			}
+			for (int id = (int)CommandID.BarOptionsTop; id <= (int)CommandID.BarOptionsRight; id++)
+				commands.GetCommandFromPos(id-29440).Checked = false;
 			commands.GetCommandFromPos(toHighlight-29440).Checked = true;
 			commands.ShowCommandMenu(null, 102, bar.Control, point, ceHandler, CommandMenuFlags.Right, null);
 		}
