@@ -1,164 +1,1159 @@
 using System;
 using System.Collections;
+using System.ComponentModel;
 using System.Drawing;
+using System.Drawing.Imaging;
 using System.Globalization;
 using System.IO;
+using System.Reflection;
+using System.Resources;
 using System.Windows.Forms;
 using SysaVo.ChartFX.Base;
 using ToolBar = SysaVo.ChartFX.Base.ToolBar;
 
 namespace SysaVo.ChartFX
 {
+	/// <summary>
+	/// The chart's engine: it creates and owns the parts (data, attributes, axes, titles, bars,
+	/// settings), routes property changes to them and persists them.
+	/// </summary>
 	public partial class ChartCore : UserControl, IContainerX, IFrameClient, IAdornmentHost
 	{
+		// for internal use only, see api_chartcore (prefix according to file of usage)
+		internal const int FileVersionCurrent = 30;
+		internal const string FileSignature = "CHARTFX";
+
 		internal ColorPalette acd;
 		internal GlobalAttributes ade;
 		internal AxisCollection adc;
 		internal ChartPaintFlags acj;
-		internal CultureInfo acr;
-		void IAdornmentHost.RecalcLayout(bool bRepaint) { throw new NotImplementedException(); }
-		void IAdornmentHost.PaintBackground(ref PaintInfo pi, ref Rectangle r, ToolBorder border) { throw new NotImplementedException(); }
-		internal new ChartCore Layout { get { return this; } }
-		internal void Invoke(IAdornment adornment, bool bBack) { throw new NotImplementedException(); }
-		internal new void OnMouseEnter(EventArgs e) { base.OnMouseEnter(e); }
-		internal new void OnMouseLeave(EventArgs e) { base.OnMouseLeave(e); }
-		internal CultureInfo CultureInfo { get { return acr; } }
-		internal CultureInfo CurrentCulture { get { return acr; } }
-		internal CultureInfo m_ci { get { return acr; } }
-		public CultureInfo Culture { get { return acr; } set { acr = value; } }
-		internal string F9(string p0) { throw new NotImplementedException(); }
-		internal LabelList SerLeg;
+		internal CultureInfo acr = CultureInfo.CurrentCulture;
 		internal ChartDisplayInfo acx;
-		internal IFormatProvider NumberTranslator;
-		internal ChartPaintFlags ItemStatus;
-		internal void OnSetProp(object p0) { throw new NotImplementedException(); }
-		internal void OnSetProp(SetPropFlag p0) { throw new NotImplementedException(); }
-		internal ChartProp Prop;
-		internal SeriesData ChartArea;
-		internal Axis AxisXDepth;
-		internal Axis AxisX;
-		internal LabelList Legend;
-		internal LabelList SerKey;
-		internal LabelList KeyLeg;
-		internal AxisCollection XAxes;
-		internal void OpenData(DataAccessMode p0, int p1, int p2) { throw new NotImplementedException(); }
-		internal void CloseData(DataAccessMode p0) { throw new NotImplementedException(); }
 		internal SeriesData abp;
-		internal bool IsDesignMode;
-		internal int NSeries;
-		internal static System.Resources.ResourceSet acv;
-		internal CommandBar Commands;
-		internal IHighlightManager Highlight;
-		internal Axis ada;
-		internal void F4(InteractionFlags p0) { throw new NotImplementedException(); }
-		internal Axis adb;
+		internal Axis ada;				// main Y axis
+		internal Axis adb;				// X axis
+		internal Axis m_axisY2;
+		internal Axis m_axisZ;
 		internal Line acf;
-		internal void EJ(int p0, GalleryProp p1, bool p2, bool p3, int p4) { throw new NotImplementedException(); }
-		internal void EK(int p0, bool p1, bool p2) { throw new NotImplementedException(); }
-		internal bool F0(object p0, MultiFlag p1) { throw new NotImplementedException(); }
-		internal bool F0(PaintMarkBase p0, MultiFlag p1) { throw new NotImplementedException(); }
-		internal Axis F3(object p0, int p1) { throw new NotImplementedException(); }
-		internal Axis F3(PaintMarkBase p0, int p1) { throw new NotImplementedException(); }
-		internal DataEditor adn;
-		internal SeriesData abo;
+		internal ColorPalette m_palette;
 		internal ExtensionManager adr;
-		internal SeriesAttributes F2(int p0, MultiFlag p1) { throw new NotImplementedException(); }
-		internal SeriesAttributes F2(int p0, int p1) { throw new NotImplementedException(); }
-		internal object DataSource;
 		internal ChartTypeEx abt;
-		internal LegendBox adw;
+		internal LegendBox adw;			// values legend (ChartType.mLegendBox)
+		internal LegendBox adx;			// series legend (ChartType.mDataLegendBox)
 		internal ToolBar aec;
-		internal LegendBox adx;
-		internal FrameBase aea;
+		internal ToolBar aed;
 		internal DataEditor adz;
 		internal UserLegendBox ady;
-		internal ToolBar aed;
 		internal CommandBar aeb;
-		internal System.Resources.ResourceSet F7(string p0, object p1) { throw new NotImplementedException(); }
-		internal System.Resources.ResourceSet F7(string p0, Type p1) { throw new NotImplementedException(); }
-		internal void EI() { throw new NotImplementedException(); }
-		internal void EH(SetPropFlag p0) { throw new NotImplementedException(); }
+		internal FrameBase aea;
 		internal Link acs;
 		internal IGalleryType[] adf;
 		internal SeriesAttributesCollection adg;
-		internal PointAttributesCollection Point;
-		internal IData dataobj;
-		internal UserLegendBox UserLegendBoxObj;
-		internal void OnAttributesChanged(EventArgs p0) { throw new NotImplementedException(); }
-		internal void OnConditionalAttributes(ConditionalAttributesEventArgs p0) { throw new NotImplementedException(); }
-		internal string G2(Link p0, int p1, int p2) { throw new NotImplementedException(); }
-		internal Color BorderColor;
-		internal Color PointLabelColor;
-		internal ChartCore m_chart { get { return this; } }
-		internal void Recalculate() { throw new NotImplementedException(); }
-		internal void RefreshLegendContents() { throw new NotImplementedException(); }
 		internal PointAttributesCollection adh;
-		internal bool ShowTips;
-		internal SeriesAttributes F1(MarkerPaint p0, int p1, MultiFlag p2) { throw new NotImplementedException(); }
-		internal SeriesAttributes F1(PaintMarkBase p0, int p1, MultiFlag p2) { throw new NotImplementedException(); }
-		internal I3DX abz;
-		internal Color InsideColor;
-		internal bool EY(ChartStyle p0) { throw new NotImplementedException(); }
-		internal bool Chart3D;
-		internal Stacked Stacked;
-		internal bool View3D;
-		internal Image Export(FileFormat p0, Stream p1) { throw new NotImplementedException(); }
-		internal Image Export(FileFormat p0, System.IO.IsolatedStorage.IsolatedStorageFileStream p1) { throw new NotImplementedException(); }
-		internal Image Export(string p0) { throw new NotImplementedException(); }
-		internal int abx;
-		internal bool Scrollable;
-		internal IDisplayInfo m_DisplayInfo;
-		internal ICommandBar m_oCommandBar;
 		internal TitleCollection ias;
-		internal string lcl_GetLocalRes(string p0) { throw new NotImplementedException(); }
-		internal ChartTypeEx m_nChartType;
-		internal ChartStyle m_ChartStyle;
-		internal ICollection awcAll;
-		internal ChartDisplayInfo pDisplayInfo;
+		internal ConstantLineCollection adi;
+		internal StripeCollection m_stripes;
+		internal PaneCollection adk;
+		internal ConditionalAttributesCollection m_conditional;
+		internal HighlightSettings m_highlightSettings;
+		internal HighlightGridSettings m_highlightGrid;
+		internal RealTimeSettings m_realTime;
+		internal DataSourceSettings m_dataSourceSettings;
+		internal Printer m_printer;
+		internal DevStudioAdornment m_devStudio;
+		internal DataLabelList m_dataLabels;
 		internal GraphStd pGraphStd;
-		internal Axis pcAxisX;
-		internal ContainerFrame Area;
-		internal string GetLocalizedString(string p0) { throw new NotImplementedException(); }
-		internal ChartLicense m_licenseMgr;
-		internal void ApplyLicense() { throw new NotImplementedException(); }
-		internal ChartDisplayInfo m_protected;
-		internal Color m_backColor;
-		internal Size ExportSize;
-		internal Image GetExportedImage(string p0) { throw new NotImplementedException(); }
-		internal void OnProcessUrl(IUIObject p0) { throw new NotImplementedException(); }
-		internal object PointLabels;
-		internal SeriesAttributesCollection Series;
-		internal string acm;
-		internal void EG(int p0, int p1) { throw new NotImplementedException(); }
-		internal bool AllowDrag;
-		internal void OnDataChangedByUser(PointLabelEventArgs p0) { throw new NotImplementedException(); }
-		internal void EL(string p0) { throw new NotImplementedException(); }
-		internal ILink Link;
-		internal int abs;
-		internal void OnPrePaintMarker(PaintMarkerEventArgs p0) { throw new NotImplementedException(); }
-		internal void OnPaintMarker(PaintMarkerEventArgs p0) { throw new NotImplementedException(); }
-		internal string acg;
-		internal Font ES(Font p0) { throw new NotImplementedException(); }
-		internal int acq;
-		internal int acp;
-		internal Font aby;
+		internal ChartProp Prop;
+		internal I3DX abz;
+		internal ChartLicense act;
+		internal ChartStyle m_ChartStyle;
+		internal ChartStyleEx m_ChartStyleEx;
 		internal IAdornment acz;
-		internal void FQ(AttributeCode p0) { throw new NotImplementedException(); }
+		internal Color InsideColor = Color.White;
+		internal Color BorderColor = Color.Black;
+		internal Color PointLabelColor = Color.Black;
+		internal Color m_backColor = Color.White;
+		internal Color aca = Color.White;
+		internal Color acb = Color.White;
+		internal Size ExportSize;
+		internal bool ShowTips = true;
+		internal bool AllowDrag;
+		internal bool Scrollable;
 		internal bool Cluster;
+		internal int abx = 10;			// 3D depth offset of the axes
+		internal int abs = 100;			// 3D depth in percent
+		internal int acp;
+		internal int acq;
+		internal string acg;
+		internal string acm;
+		internal Font aby;
+		internal object PointLabels;
+		internal bool IsDesignMode;
+		internal string m_designTimeData;
+		internal bool m_chart3D;
 		internal AxesStyle AxesStyle;
-		internal int AngleX;
-		internal int AngleY;
 		internal SmoothFlags SmoothFlags;
-		internal string Palette;
-		internal Color aca;
-		internal Color acb;
+		internal string m_paletteName = "Default";
+		internal IDisplayInfo m_displayInfoOverride;
+		internal static ResourceSet acv = LoadResources();
+
+		internal new ChartCore Layout { get { return this; } }
+		internal ChartCore m_chart { get { return this; } }
+		internal new void OnMouseEnter(EventArgs e) { base.OnMouseEnter(e); }
+		internal new void OnMouseLeave(EventArgs e) { base.OnMouseLeave(e); }
+
+		// one state, several names: the callers of each file reach it under their own name
+		internal ChartDisplayInfo m_chi { get { return acx; } set { acx = value; } }
+		internal ChartDisplayInfo pDisplayInfo { get { return acx; } }
+		internal ChartDisplayInfo m_protected { get { return acx; } }
+		internal IDisplayInfo m_DisplayInfo { get { return acx; } }
+		internal ContainerFrame m_form { get { return aea as ContainerFrame; } set { aea = value; } }
+		internal ContainerFrame Area { get { return aea as ContainerFrame; } }
+		internal GlobalAttributes GlobalAttributes { get { return ade; } }
+		internal SeriesData abo { get { return abp; } }
+		internal SeriesData ChartArea { get { return abp; } }
+		internal SeriesData Data { get { return abp; } }
+		internal SeriesData seriesData { get { return abp; } }
+		internal SeriesData ValueStore { get { return abp; } }
+		internal IData dataobj { get { return abp; } }
+		internal CultureInfo CultureInfo { get { return acr; } }
+		internal CultureInfo CurrentCulture { get { return acr; } }
+		internal CultureInfo m_ci { get { return acr; } }
+		internal IFormatProvider NumberTranslator { get { return acr; } }
+		internal ChartPaintFlags ItemStatus { get { return acj; } set { acj = value; } }
+		internal AxisCollection XAxes { get { return adc; } }
+		internal AxisCollection axes { get { return adc; } }
+		internal AxisCollection m_rgAxis { get { return adc; } }
+		internal ICollection awcAll { get { return new Axis[] { adb, ada, m_axisY2 }; } }
+		internal Axis pcAxisX { get { return adb; } }
+		internal AxisBase AxisXInternal { get { return adb; } }
+		internal AxisBase AxisYInternal { get { return ada; } }
+		internal Axis AxisXDepth { get { return ada; } }
+		internal Axis AxisZ { get { return m_axisZ; } }
+		internal ChartLicense m_lic { get { return act; } set { act = value; } }
+		internal ChartLicense m_licenseMgr { get { return act; } }
+		internal IHighlightManager Highlight { get { return m_highlightSettings; } }
+		internal IHighlightManager m_highlighter { get { return m_highlightSettings; } }
+		internal CommandBar Commands { get { return ChartBarHelper.GetOrCreateCommandBar(this, false); } }
+		internal ICommandBar m_oCommandBar { get { return Commands; } }
+		internal ChartTypeEx m_nChartType { get { return abt; } set { abt = value; } }
+		internal ChartTypeEx TypeEx { get { return abt; } set { abt = value; } }
+		internal TitleCollection adj { get { return ias; } }
+		internal ColorPalette palette { get { return acd; } }
+		internal DataEditor adn { get { return adz; } }
+		internal LabelList SerLeg { get { return abp.SeriesLabels; } }
+		internal LabelList SerKey { get { return abp.ValueLabels; } }
+		internal LabelList Legend { get { return adb.labels; } }
+		internal LabelList KeyLeg { get { return adb.keyLabels; } }
+		internal LabelList SeriesLabels { get { return abp.SeriesLabels; } }
+		internal LabelList SeriesKeyLabels { get { return abp.ValueLabels; } }
+		internal LabelList adu { get { return abp.SeriesLabels; } }
+		internal UserLegendBox UserLegendBoxObj { get { return ady; } }
+		internal ILink Link { get { return acs; } }
+		internal Font DefaultAxisFont { get { return Font; } }
+		internal Font defaultFont { get { return Font; } }
+		internal Font adt { get { return Font; } }
+		internal LegendBox LegendBox { get { return adw; } }
+		internal string PointLabelFormat { get { return ada.LabelsFormat.CustomFormat; } }
+		internal int AxesFlags { get { return (int) AxesStyle; } }
+		internal int StyleFlags { get { return (int) m_ChartStyle; } }
+		internal object PlotObject { get { return acx; } }
+
+		#region construction
+
+		/// <summary>
+		/// Creates the parts nothing else constructs. Axes and the display info come first, since
+		/// the attributes and the data read them when they are built.
+		/// </summary>
+		internal void CreateCoreComponents()
+		{
+			if (acx == null)
+				acx = new ChartDisplayInfo((Chart) this);
+			acd = new ColorPalette();
+			m_palette = acd;
+			adb = NewAxis(false);
+			ada = NewAxis(true);
+			m_axisY2 = NewAxis(true);
+			m_axisY2.position = AxisPosition.Far;
+			m_axisZ = NewAxis(false);
+			adc = new AxisCollection();
+			adc[0] = adb;
+			adc[1] = ada;
+			adc[2] = m_axisY2;
+			abz = new Chart3DRenderer();
+			m_highlightSettings = new HighlightSettings(this);
+			ade = new GlobalAttributes(this);
+			abp = new SeriesData(this);
+			m_realTime = new RealTimeSettings(abp);
+			abp.RealTime = m_realTime;
+			adg = new SeriesAttributesCollection(ade);
+			adh = new PointAttributesCollection(ade);
+			ias = new TitleCollection();
+			adi = new ConstantLineCollection();
+			m_stripes = new StripeCollection();
+			adk = new PaneCollection();
+			m_conditional = new ConditionalAttributesCollection();
+			m_dataSourceSettings = new DataSourceSettings(this);
+			adr = new ExtensionManager(this);
+			pGraphStd = new GraphStd(this);
+			Prop = new ChartProp();
+			abp.SeriesLabels = new LabelList(acx);
+			abp.ValueLabels = new LabelList(acx);
+			abp.PointLabels = adb.labels;
+			acx.Panes = adk;
+			acx.ayg = adk;
+			acx.m_Container = this;
+			foreach (object part in new object[] { adb, ada, m_axisY2, m_axisZ, adg, adh, ias, adi, m_stripes, adk, m_conditional, abp.SeriesLabels, abp.ValueLabels })
+				DrawingUtils.SetDisplayInfoRecursive(part, acx);
+			acx.UpdateHorizontalFlag();
+		}
+
+		/// <summary>
+		/// An axis as AxisBase(bool) builds it; Axis declares only the default (Y) constructor,
+		/// so the category settings of the X axis are applied here.
+		/// </summary>
+		internal static Axis NewAxis(bool bYData)
+		{
+			Axis axis = new Axis();
+			if (!bYData)
+			{
+				axis.isYAxis = false;
+				axis.pixPerUnit = 40.0;
+				axis.labelsFormat.Decimals = 0;
+			}
+			return axis;
+		}
+
+		internal void CreateLazyParts()
+		{
+			if (m_printer == null)
+				m_printer = new Printer(this);
+			if (m_highlightGrid == null)
+				m_highlightGrid = new HighlightGridSettings(adx);
+		}
+
+		#endregion
+
+		#region resources
+
+		/// <summary>
+		/// The library's embedded resources, keyed by name: strings, images and palette blobs.
+		/// </summary>
+		static ResourceSet LoadResources()
+		{
+			Assembly asm = typeof(ChartCore).Assembly;
+			Stream s = asm.GetManifestResourceStream("SysaVo.ChartFX.Resources.resources");
+			if (s == null)
+				return null;
+			return new ResourceSet(s);
+		}
+
+		internal string F9(string key)
+		{
+			return GetLocalizedString(key);
+		}
+
+		internal string GetResourceString(string key)
+		{
+			return GetLocalizedString(key);
+		}
+
+		internal string lcl_GetLocalRes(string key)
+		{
+			return GetLocalizedString(key);
+		}
+
+		/// <summary>
+		/// A key that no resource holds comes back as the key itself, so a missing string shows
+		/// its name rather than nothing.
+		/// </summary>
+		internal string GetLocalizedString(string key)
+		{
+			if (acv == null || key == null)
+				return key;
+			string s = acv.GetString(key);
+			return s != null ? s : key;
+		}
+
+		internal ResourceSet F7(string name, object type)
+		{
+			return F7(name, type as Type);
+		}
+
+		/// <summary>
+		/// A named sub-resource (a dialog layout, the command table) is an embedded resource of
+		/// its own; with a type, that ResourceSet type reads it.
+		/// </summary>
+		internal ResourceSet F7(string name, Type type)
+		{
+			Stream s = typeof(ChartCore).Assembly.GetManifestResourceStream("SysaVo.ChartFX." + name + ".resources");
+			if (s == null)
+				return null;
+			if (type == null || type == typeof(ResourceSet))
+				return new ResourceSet(s);
+			return (ResourceSet) Activator.CreateInstance(type, BindingFlags.Instance | BindingFlags.Public | BindingFlags.NonPublic, null, new object[] { s }, null);
+		}
+
+		#endregion
+
+		#region data
+
+		internal int NSeries
+		{
+			get { return abp.SeriesCount; }
+			set
+			{
+				if (value == abp.SeriesCount)
+					return;
+				OpenData(DataAccessMode.Values, value, abp.PointCount);
+				CloseData(DataAccessMode.Values);
+			}
+		}
+
+		internal int NValues
+		{
+			get { return abp.PointCount; }
+			set
+			{
+				if (value == abp.PointCount)
+					return;
+				OpenData(DataAccessMode.Values, abp.SeriesCount, value);
+				CloseData(DataAccessMode.Values);
+			}
+		}
+
+		internal void OpenData(DataAccessMode mode, int nSeries, int nPoints)
+		{
+			abp.OpenData(mode, nSeries, nPoints);
+		}
+
+		internal void CloseData(DataAccessMode mode)
+		{
+			abp.CloseData(mode);
+			adg.EnsureSeriesCount(Math.Max(0, abp.SeriesCount - 1));
+		}
+
+		internal void ClearData(ClearDataFlag flags)
+		{
+			abp.ClearData(flags);
+			OnSetProp(SetPropFlag.DataProp | SetPropFlag.AxisProp);
+		}
+
+		/// <summary>
+		/// SeriesData reports its interaction state here: data that was set or resized asks for
+		/// a new scale and layout at the next paint.
+		/// </summary>
+		internal void F4(InteractionFlags flags)
+		{
+			if ((flags & (InteractionFlags.DataSet | InteractionFlags.PointChanged | InteractionFlags.DataChanged | InteractionFlags.Cleared)) != 0)
+				acx.m_dwFlags |= ScaleFlags.CalcScale | ScaleFlags.Recalc | ScaleFlags.Decimate;
+		}
+
+		internal object DataSource
+		{
+			get { return m_dataSourceSettings.DataSource; }
+			set { m_dataSourceSettings.DataSource = value; }
+		}
+
+		#endregion
+
+		#region attributes
+
+		internal bool F0(object paint, MultiFlag flag)
+		{
+			PaintMarkBase pm = paint as PaintMarkBase;
+			return F0(pm, flag);
+		}
+
+		/// <summary>
+		/// True when some series overrides the attribute; the painter carries its own mask.
+		/// </summary>
+		internal bool F0(PaintMarkBase pm, MultiFlag flag)
+		{
+			MultiFlag mask = pm != null ? pm.m_dwMultiMask : (ade.aut | ade.MultiMask);
+			return (mask & flag) != 0;
+		}
+
+		internal SeriesAttributes F1(MarkerPaint pm, int nSeries, MultiFlag flag)
+		{
+			return F1((PaintMarkBase) pm, nSeries, flag);
+		}
+
+		/// <summary>
+		/// The attributes that decide the flag for a series: its own when the flag is set per
+		/// series, the chart's default series otherwise.
+		/// </summary>
+		internal SeriesAttributes F1(PaintMarkBase pm, int nSeries, MultiFlag flag)
+		{
+			if (nSeries >= 0 && F0(pm, flag))
+				return adg.GetSeriesOrDefault(nSeries);
+			SeriesAttributes sa = adg.GetSeriesOrNull(nSeries < 0 ? 0 : nSeries);
+			return sa != null ? sa : ade.DefaultSeries;
+		}
+
+		internal SeriesAttributes F2(int nSeries, MultiFlag flag)
+		{
+			return nSeries < 0 ? ade.DefaultSeries : adg[nSeries];
+		}
+
+		internal SeriesAttributes F2(int nSeries, int flag)
+		{
+			return F2(nSeries, (MultiFlag) flag);
+		}
+
+		internal SeriesAttributes GetSeriesAttributes(int nSeries, MultiFlag flag)
+		{
+			return F1(null, nSeries, flag);
+		}
+
+		internal SeriesAttributes GetAttributes(int nSeries, MultiFlag flag)
+		{
+			return F1(null, nSeries, flag);
+		}
+
+		internal bool GetFlag(object paint, MultiFlag flag)
+		{
+			return F0(paint, flag);
+		}
+
+		internal Axis F3(object paint, int nSeries)
+		{
+			return F3(paint as PaintMarkBase, nSeries);
+		}
+
+		/// <summary>The Y axis a series is drawn against.</summary>
+		internal Axis F3(PaintMarkBase pm, int nSeries)
+		{
+			SeriesAttributes sa = nSeries >= 0 ? adg.GetSeriesOrNull(nSeries) : null;
+			Axis axis = sa != null ? adc.KB((short) sa.YAxis) : null;
+			if (axis != null)
+				return axis;
+			return ada;
+		}
+
+		/// <summary>
+		/// Clears the per-series bits of every attribute up to last that no series overrides any
+		/// more.
+		/// </summary>
+		internal void FQ(AttributeCode last)
+		{
+			foreach (AttributeCode ac in Enum.GetValues(typeof(AttributeCode)))
+			{
+				if (ac > last || (int) ac < 0)
+					continue;
+				MultiFlag f;
+				try
+				{
+					f = GlobalAttributes.FlagFor(ac);
+				}
+				catch (IndexOutOfRangeException)
+				{
+					continue;
+				}
+				if (f == 0)
+					continue;
+				bool used = false;
+				foreach (SeriesAttributes sa in adg)
+				{
+					if (sa.GetAttribute(ac) != null)
+					{
+						used = true;
+						break;
+					}
+				}
+				if (!used)
+				{
+					ade.aut &= ~f;
+					ade.MultiMask &= ~f;
+				}
+			}
+		}
+
+		/// <summary>Gallery of one series, or of all series with -1.</summary>
+		internal void EG(int nSeries, int gallery)
+		{
+			if (nSeries < 0)
+				ade.SetSeriesGalleryCore(ade.DefaultSeries, -1, (Gallery) gallery, false, false);
+			else
+				ade.SetSeriesGallery(nSeries, (Gallery) gallery, true, false);
+		}
+
+		internal bool EY(ChartStyle style)
+		{
+			return (m_ChartStyle & style) != 0;
+		}
+
+		internal bool EX(ChartTypeEx type)
+		{
+			return (abt & type) != 0;
+		}
+
+		internal bool EZ(ChartStyleEx style)
+		{
+			return (m_ChartStyleEx & style) != 0;
+		}
+
+		internal Font ES(Font font)
+		{
+			return font != null ? font : Font;
+		}
+
+		/// <summary>
+		/// The chart keeps no URL table of its own (ImgMap and PostBackURL are read and dropped,
+		/// see Chart.SerializeOptions), so the link's own FinalUrl always decides.
+		/// </summary>
+		internal string G2(Link link, int nSeries, int nPoint)
+		{
+			return null;
+		}
+
+		internal EvaluatorFlags FA()
+		{
+			return EvaluatorFlags.None;
+		}
+
+		#endregion
+
+		#region property change routing
+
+		internal void OnSetProp(object flags)
+		{
+			OnSetProp((SetPropFlag) flags);
+		}
+
+		/// <summary>
+		/// Every change of a property ends here: the display info learns which margins and
+		/// scales to recompute, legends rebuild their contents, the frame lays out again and
+		/// the chart repaints.
+		/// </summary>
+		internal void OnSetProp(SetPropFlag flags)
+		{
+			if (acx == null)
+				return;
+			if ((flags & ~(SetPropFlag.Repaint | SetPropFlag.Invalidate | SetPropFlag.ChartRepaint | SetPropFlag.REPAINT)) != 0)
+			{
+				acx.PendingSetProp |= SetPropFlag.SetMarginsMask;
+				acx.m_dwFlags |= ScaleFlags.Recalc | ScaleFlags.Decimate;
+			}
+			if ((flags & (SetPropFlag.AxisProp | SetPropFlag.DataProp | SetPropFlag.Gallery | SetPropFlag.Scale)) != 0)
+				acx.m_dwFlags |= ScaleFlags.CalcScale;
+			if ((flags & (SetPropFlag.Gallery | SetPropFlag.AxisProp)) != 0)
+				acx.UpdateHorizontalFlag();
+			if ((flags & (SetPropFlag.Legend | SetPropFlag.Series | SetPropFlag.Labels | SetPropFlag.DataProp | SetPropFlag.Gallery)) != 0)
+				RefreshLegendContents();
+			if ((acj & ChartPaintFlags.DoingDataBinding) != 0)
+				return;
+			if (aea != null && (flags & (SetPropFlag.Layout | SetPropFlag.NewLayout | SetPropFlag.LegendBox)) != 0 && IsHandleCreated)
+				aea.RecalcLayout(null, LayoutFlag.None);
+			Repaint();
+		}
+
+		/// <summary>Pending property flags that the next layout must apply.</summary>
+		internal void EH(SetPropFlag flags)
+		{
+			acx.PendingSetProp |= flags;
+			acx.m_dwFlags |= ScaleFlags.Decimate;
+		}
+
+		/// <summary>The command table is about to be rebuilt: gallery commands are dropped.</summary>
+		internal void EI()
+		{
+			if (adr != null && aeb != null)
+				ChartBarHelper.RemoveCommandRange(this);
+		}
+
+		internal void RefreshLegendContents()
+		{
+			if (adw != null)
+				adw.ResetCache();
+			if (adx != null)
+				adx.ResetCache();
+		}
+
+		internal void Recalculate()
+		{
+			acx.m_dwFlags |= ScaleFlags.CalcScale | ScaleFlags.Recalc | ScaleFlags.Decimate;
+			adc.Recalculate();
+			Repaint();
+		}
+
+		internal virtual void Repaint()
+		{
+			if (IsHandleCreated)
+				base.Invalidate(true);
+		}
+
+		internal virtual void EL(string tip)
+		{
+		}
+
+		internal virtual void EJ(int nPoint, GalleryProp type, bool bAxis, bool bAbove, int size)
+		{
+			Repaint();
+		}
+
+		internal virtual void EK(int nIncr, bool bXData, bool bAxis)
+		{
+			Repaint();
+		}
+
+		#endregion
+
+		#region public properties
+
+		[Browsable(false)]
+		public CultureInfo Culture
+		{
+			get { return acr; }
+			set
+			{
+				acr = value != null ? value : CultureInfo.CurrentCulture;
+				OnSetProp(SetPropFlag.AxisFormat | SetPropFlag.Labels);
+			}
+		}
+
+		public Gallery Gallery
+		{
+			get { return ade.m_nGallery; }
+			set
+			{
+				if (value != ade.m_nGallery)
+					EG(-1, (int) value);
+			}
+		}
+
+		public TitleCollection Titles { get { return ias; } }
+		public Axis AxisX { get { return adb; } }
+		public Axis AxisY { get { return ada; } }
+		public Axis AxisY2 { get { return m_axisY2; } }
+		public SeriesAttributesCollection Series { get { return adg; } }
+		public PointAttributesCollection Point { get { return adh; } }
+		public ConstantLineCollection ConstantLines { get { return adi; } }
+		public StripeCollection Stripes { get { return m_stripes; } }
+		public PaneCollection Panes { get { return adk; } }
+		public ConditionalAttributesCollection ConditionalAttributes { get { return m_conditional; } }
+		public HighlightSettings HighlightSettings { get { return m_highlightSettings; } }
+		public RealTimeSettings RealTimeSettings { get { return m_realTime; } }
+		public DataSourceSettings DataSourceSettings { get { return m_dataSourceSettings; } }
+		public ExtensionManager Extensions { get { return adr; } }
+		public Printer Printer { get { CreateLazyParts(); return m_printer; } }
+		public LabelList SerLegList { get { return abp.SeriesLabels; } }
+
+		public DataTypeCollection DataType { get { return m_dataSourceSettings.DataType; } }
+
+		public DataStyle DataStyle
+		{
+			get { return m_dataSourceSettings.DataStyle; }
+			set { m_dataSourceSettings.DataStyle = value; }
+		}
+
+		public string DesignTimeData
+		{
+			get { return m_designTimeData; }
+			set { m_designTimeData = value; }
+		}
+
+		public MarkerShape MarkerShape
+		{
+			get { return ade.m_nMarkerShape; }
+			set { ade.m_nMarkerShape = value; OnSetProp(SetPropFlag.Series | SetPropFlag.Legend); }
+		}
+
+		public short MarkerSize
+		{
+			get { return ade.m_nMarkerSize; }
+			set { ade.m_nMarkerSize = value; OnSetProp(SetPropFlag.Series | SetPropFlag.Legend); }
+		}
+
+		public int LineWidth
+		{
+			get { return ade.m_Border.Width; }
+			set { ade.m_Border.Width = value; OnSetProp(SetPropFlag.Series); }
+		}
+
+		public BorderEffect BorderEffect
+		{
+			get { return ade.m_nBorderEffect; }
+			set { ade.m_nBorderEffect = value; OnSetProp(SetPropFlag.Series); }
+		}
+
+		public IAdornment BorderObject
+		{
+			get { return aea.Adornment; }
+			set { aea.Adornment = value; OnSetProp(SetPropFlag.Layout); }
+		}
+
+		public Stacked Stacked
+		{
+			get { return ade.m_nStacked; }
+			set { ade.m_nStacked = value; OnSetProp(SetPropFlag.AxisProp | SetPropFlag.Series); }
+		}
+
+		public bool Chart3D
+		{
+			get { return (ade.m_dwTypeMask & ChartType.Z) != 0; }
+			set
+			{
+				if (value)
+					ade.m_dwTypeMask |= ChartType.Z | ChartType.Gallery3D;
+				else
+					ade.m_dwTypeMask &= ~(ChartType.Z | ChartType.Gallery3D);
+				OnSetProp(SetPropFlag.AxisProp | SetPropFlag.Layout);
+			}
+		}
+
+		public bool View3D
+		{
+			get { return abz.Show3DView; }
+			set { abz.Show3DView = value; OnSetProp(SetPropFlag.AxisProp | SetPropFlag.Layout); }
+		}
+
+		public int AngleX
+		{
+			get { return abz.AngleX; }
+			set { abz.AngleX = value; OnSetProp(SetPropFlag.Layout); }
+		}
+
+		public int AngleY
+		{
+			get { return abz.AngleY; }
+			set { abz.AngleY = value; OnSetProp(SetPropFlag.Layout); }
+		}
+
+		public string Palette
+		{
+			get { return m_paletteName; }
+			set
+			{
+				m_paletteName = value;
+				acd = new ColorPalette(value);
+				OnSetProp(SetPropFlag.Series | SetPropFlag.Legend);
+			}
+		}
+
 		public string[] PaletteNames { get; set; }
-		public void NavigateToUrl(string str, string target, bool combine) { throw new NotImplementedException(); }
-		public void GetAdornmentInfo(ref AdornmentInfo p0) { throw new NotImplementedException(); }
-		public void LayoutClient(BarLayoutEventArgs p0, LayoutClientState p1) { throw new NotImplementedException(); }
-		public void Invalidate() { throw new NotImplementedException(); }
-		public IBar CreateKnownBar(int p0) { throw new NotImplementedException(); }
-		public void PaintClient(PaintBar p0, IGraphicsEx p1, ref Rectangle p2) { throw new NotImplementedException(); }
-		public IDisplayInfo DisplayInfo { get; set; }
+
+		public bool SerLegBox
+		{
+			get { return ChartBarHelper.IsBarVisible(adx); }
+			set { ChartBarHelper.UpdateBarType(this, value || adx != null, value, adx, ChartType.mDataLegendBox); }
+		}
+
+		public LegendBox SerLegBoxObj
+		{
+			get
+			{
+				if (adx == null)
+					ChartBarHelper.UpdateBarType(this, true, false, null, ChartType.mDataLegendBox);
+				return adx;
+			}
+		}
+
+		public bool LegendBoxVisible
+		{
+			get { return ChartBarHelper.IsBarVisible(adw); }
+			set { ChartBarHelper.UpdateBarType(this, value || adw != null, value, adw, ChartType.mLegendBox); }
+		}
+
+		public LegendBox LegendBoxObj
+		{
+			get
+			{
+				if (adw == null)
+					ChartBarHelper.UpdateBarType(this, true, false, null, ChartType.mLegendBox);
+				return adw;
+			}
+		}
+
+		public bool ToolBar
+		{
+			get { return ChartBarHelper.IsBarVisible(aec); }
+			set { ChartBarHelper.UpdateBarType(this, value || aec != null, value, aec, ChartType.mToolBar); }
+		}
+
+		/// <summary>The toolbar, created hidden on first use.</summary>
+		public object ToolBarObj
+		{
+			get
+			{
+				if (aec == null)
+					ChartBarHelper.UpdateBarType(this, true, false, null, ChartType.mToolBar);
+				return aec;
+			}
+		}
+
+		public bool DataEditor
+		{
+			get { return ChartBarHelper.IsBarVisible(adz); }
+			set { ChartBarHelper.UpdateBarType(this, value || adz != null, value, adz, ChartType.mDataEditor); }
+		}
+
+		internal IBarClient DataEditorObj
+		{
+			get { return adz; }
+		}
+
+		public override Color BackColor
+		{
+			get { return m_backColor; }
+			set
+			{
+				m_backColor = value;
+				OnSetProp(SetPropFlag.Repaint);
+			}
+		}
+
+		#endregion
+
+		#region layout and painting through the frame
+
+		void IAdornmentHost.RecalcLayout(bool bRepaint)
+		{
+			if (aea == null)
+				return;
+			aea.RecalcLayout(null, LayoutFlag.None);
+			if (bRepaint)
+				Repaint();
+		}
+
+		void IAdornmentHost.PaintBackground(ref PaintInfo pi, ref Rectangle r, ToolBorder border)
+		{
+			DrawingUtils.DrawAdornmentFallback(ref pi, ref r, aea != null ? aea.backAdornment : null, BackColor);
+		}
+
+		/// <summary>
+		/// Puts an adornment back into the frame: bBack selects the border, otherwise it becomes
+		/// the background.
+		/// </summary>
+		internal void Invoke(IAdornment adornment, bool bBack)
+		{
+			if (bBack)
+				aea.Adornment = adornment;
+			else
+				aea.AdornmentBack = adornment;
+			Repaint();
+		}
+
+		public void GetAdornmentInfo(ref AdornmentInfo info)
+		{
+			info.host = this;
+			info.clrBack = BackColor;
+			info.clrExternal = Parent != null ? Parent.BackColor : SystemColors.Control;
+			info.adornmentBack = aea != null ? aea.backAdornment : null;
+		}
+
+		public virtual void LayoutClient(BarLayoutEventArgs e, LayoutClientState state)
+		{
+			if (state != LayoutClientState.Begin)
+				acx.m_dwFlags |= ScaleFlags.Decimate;
+		}
+
+		public new void Invalidate()
+		{
+			base.Invalidate(true);
+		}
+
+		public IBar CreateKnownBar(int id)
+		{
+			return ChartBarHelper.CreateBar(this, (ChartType) id);
+		}
+
+		/// <summary>Draws the chart itself into r (export, printing, metafile).</summary>
+		public void PaintClient(PaintBar bars, IGraphicsEx gx, ref Rectangle r)
+		{
+			acx.m_dwFlags |= ScaleFlags.Decimate;
+			acx.PendingSetProp |= SetPropFlag.SetMarginsMask;
+			acx.RenderPendingLayers(gx, false, ref r, 0);
+			EM(bars, gx, ref r);
+		}
+
+		public IDisplayInfo DisplayInfo
+		{
+			get { return m_displayInfoOverride != null ? m_displayInfoOverride : acx; }
+			set { m_displayInfoOverride = value; }
+		}
+
+		internal virtual void EM(PaintBar bars, IGraphicsEx gx, ref Rectangle r)
+		{
+		}
+
+		public void NavigateToUrl(string str, string target, bool combine)
+		{
+			try
+			{
+				System.Diagnostics.Process.Start(str);
+			}
+			catch (Exception)
+			{
+			}
+		}
+
+		internal void ApplyLicense()
+		{
+			acx.m_dwFlags |= ScaleFlags.Decimate;
+			Repaint();
+		}
+
+		#endregion
+
+		#region persistence
+
+		internal void PersistChart(bool save, InfoDeserializer po, bool bAll)
+		{
+			PersistChart(save, (IPersistBase) po, bAll);
+		}
+
+		internal void PersistChart(bool save, InfoSerializer po, bool bAll)
+		{
+			PersistChart(save, (IPersistBase) po, bAll);
+		}
+
+		/// <summary>
+		/// One routine writes and reads, so the field order of both directions is the same. The
+		/// version comes first and decides the layout of what follows; bAll adds the data.
+		/// </summary>
+		internal void PersistChart(bool save, IPersistBase po, bool bAll)
+		{
+			if (acx == null || ade == null)
+				CreateCoreComponents();
+			int nVersion = FileVersionCurrent;
+			po.Serialize("FileVersion", ref nVersion, 0);
+			po.FileVersion = nVersion;
+			if (save)
+				po.FileMask = (int) (FileMask.Lines_n_Scales | FileMask.Labels | FileMask.Header | FileMask.Scale | FileMask.Title);
+			int nMask = po.FileMask;
+			po.Serialize("FileMask", ref nMask, 0);
+			po.FileMask = nMask;
+			po.Flags |= PersFlags.Properties;
+
+			po.Serialize("Global", ade, null, ObjFlags.None);
+			po.Serialize("AxisX", adb, null, ObjFlags.None);
+			po.Serialize("AxisY", ada, null, ObjFlags.None);
+			po.Serialize("AxisY2", m_axisY2, null, ObjFlags.None);
+			po.Serialize("Titles", ias, null, ObjFlags.NonIndexed);
+			po.Serialize("Series", adg, null, ObjFlags.NonIndexed);
+
+			Color clr = m_backColor;
+			po.Serialize("BackColor", ref clr, Color.White);
+			m_backColor = clr;
+			po.Serialize("InsideColor", ref InsideColor, Color.White);
+			int style = (int) m_ChartStyle;
+			po.Serialize("Style", ref style, 0);
+			m_ChartStyle = (ChartStyle) style;
+			string pal = m_paletteName;
+			po.Serialize("Palette", ref pal, "Default");
+			if (pal != m_paletteName)
+			{
+				m_paletteName = pal;
+				acd = new ColorPalette(pal);
+			}
+
+			bool bData = bAll;
+			po.Serialize("HasData", ref bData, false);
+			if (bData)
+			{
+				po.Serialize("Data", abp, null, ObjFlags.None);
+				po.Serialize("SeriesLabels", abp.SeriesLabels, null, ObjFlags.NonIndexed);
+				po.Serialize("PointLabels", adb.labels, null, ObjFlags.NonIndexed);
+			}
+			SerializeOptions(po, !save);
+			if (!save)
+			{
+				adg.EnsureSeriesCount(Math.Max(0, abp.SeriesCount - 1));
+				DrawingUtils.SetDisplayInfoRecursive(adg, acx);
+				DrawingUtils.SetDisplayInfoRecursive(ias, acx);
+				OnSetProp(SetPropFlag.General);
+			}
+		}
+
+		internal virtual void SerializeOptions(IPersistBase po, bool load)
+		{
+		}
+
+		/// <summary>
+		/// A reader creates no new part for a type the chart already owns: it reads into the
+		/// chart's own.
+		/// </summary>
+		void OnCreateSerializedObject(object sender, EventArgs args)
+		{
+			CreateSerializedObjectEventArgs e = args as CreateSerializedObjectEventArgs;
+			if (e == null || e.Type == null)
+				return;
+			if (e.Type == typeof(GlobalAttributes))
+				e.Object = ade;
+			else if (e.Type == typeof(SeriesData))
+				e.Object = abp;
+			else if (e.Type == typeof(TitleCollection))
+				e.Object = ias;
+			else if (e.Type == typeof(SeriesAttributesCollection))
+				e.Object = adg;
+			else if (e.Type == typeof(SeriesAttributes))
+				e.Object = new SeriesAttributes(ade, adg.Count);
+		}
+
+		internal Image Export(FileFormat format, System.IO.IsolatedStorage.IsolatedStorageFileStream stream)
+		{
+			return Export(format, (Stream) stream);
+		}
+
+		/// <summary>
+		/// Writes the chart in the format asked for; a picture format also gives the image back.
+		/// </summary>
+		internal Image Export(FileFormat format, Stream stream)
+		{
+			switch (format)
+			{
+				case FileFormat.Binary:
+				case FileFormat.BinaryTemplate:
+				{
+					BinaryPersister bp = new BinaryPersister(stream);
+					bp.Start(this, FileSignature, PersFlags.File, null);
+					PersistChart(true, bp, format == FileFormat.Binary);
+					bp.End();
+					return null;
+				}
+				case FileFormat.XML:
+				{
+					XmlPersistWriter xw = new XmlPersistWriter(stream, CultureInfo.InvariantCulture);
+					xw.Start(this, FileSignature, PersFlags.File | PersFlags.XmlFormat, null);
+					PersistChart(true, xw, true);
+					xw.End();
+					return null;
+				}
+				case FileFormat.Text:
+				{
+					StreamWriter sw = new StreamWriter(stream);
+					WriteText(sw);
+					sw.Flush();
+					return null;
+				}
+				case FileFormat.Metafile:
+				{
+					Image img = GetMetafile(stream);
+					return img;
+				}
+				default:
+				{
+					Image img = GetExportedImage(null);
+					img.Save(stream, ImageFormat.Png);
+					return img;
+				}
+			}
+		}
+
+		internal Image Export(string fileName)
+		{
+			Image img = GetExportedImage(null);
+			if (fileName != null)
+				img.Save(fileName, ImageFormat.Png);
+			return img;
+		}
+
+		/// <summary>
+		/// The chart drawn into a bitmap of ExportSize, or of the control's size when ExportSize
+		/// is empty.
+		/// </summary>
+		internal Image GetExportedImage(string unused)
+		{
+			Size sz = ExportSize.IsEmpty ? Size : ExportSize;
+			if (sz.Width <= 0 || sz.Height <= 0)
+				sz = new Size(Math.Max(1, sz.Width), Math.Max(1, sz.Height));
+			return aea.CreateBitmap(sz);
+		}
+
+		Image GetMetafile(Stream stream)
+		{
+			Size sz = ExportSize.IsEmpty ? Size : ExportSize;
+			using (Graphics g = CreateGraphics())
+			{
+				IntPtr hdc = g.GetHdc();
+				Metafile mf = new Metafile(stream, hdc, new Rectangle(0, 0, sz.Width, sz.Height), MetafileFrameUnit.Pixel);
+				g.ReleaseHdc(hdc);
+				return aea.DrawToMetafile(mf, sz);
+			}
+		}
+
+		/// <summary>
+		/// Tab separated: a header of series labels, then a row per point with its label and the
+		/// values of every series.
+		/// </summary>
+		void WriteText(TextWriter w)
+		{
+			IDataArray values = (IDataArray) abp.Values;
+			LabelList serLabels = abp.SeriesLabels;
+			LabelList pointLabels = adb.labels;
+			w.Write("");
+			for (int s = 0; s < abp.SeriesCount; s++)
+				w.Write("\t" + (serLabels != null && s < serLabels.Count ? serLabels[s] : ""));
+			w.WriteLine();
+			for (int p = 0; p < abp.PointCount; p++)
+			{
+				w.Write(pointLabels != null && p < pointLabels.Count ? pointLabels[p] : "");
+				for (int s = 0; s < abp.SeriesCount; s++)
+					w.Write("\t" + values[s, p].ToString(acr));
+				w.WriteLine();
+			}
+		}
+
+		internal void Import(FileFormat format, System.IO.IsolatedStorage.IsolatedStorageFileStream stream)
+		{
+			Import(format, (Stream) stream);
+		}
+
+		internal void Import(FileFormat format, Stream stream)
+		{
+			switch (format)
+			{
+				case FileFormat.Binary:
+				case FileFormat.BinaryTemplate:
+				{
+					BinaryPersistReader br = new BinaryPersistReader(stream);
+					if (!br.Start(this, FileSignature, PersFlags.File, new EventHandler(OnCreateSerializedObject)))
+						throw new FormatException("Not a chart file");
+					PersistChart(false, br, format == FileFormat.Binary);
+					br.End();
+					break;
+				}
+				case FileFormat.XML:
+				{
+					XmlPersistReader xr = new XmlPersistReader(stream, this, CultureInfo.InvariantCulture);
+					xr.Start(this, FileSignature, PersFlags.File | PersFlags.XmlFormat, new EventHandler(OnCreateSerializedObject));
+					PersistChart(false, xr, true);
+					xr.End();
+					break;
+				}
+				case FileFormat.Text:
+					DataSource = new TextProvider(new StreamReader(stream));
+					break;
+				default:
+					throw new NotSupportedException(format.ToString());
+			}
+		}
+
+		#endregion
+
+		#region event raisers
+
+		protected internal virtual void OnPrePaint(WHEventArgs e) { }
+		protected internal virtual void OnPostPaint(WHEventArgs e) { }
+		protected internal virtual void OnGetAxisLabel(AxisLabelEventArgs e) { }
+		protected internal virtual void OnGetPointLabel(PointLabelEventArgs e) { }
+		protected internal virtual void OnPrePaintMarker(PaintMarkerEventArgs e) { }
+		protected internal virtual void OnPaintMarker(PaintMarkerEventArgs e) { }
+		protected internal virtual void OnProcessUrl(IUIObject uiObject) { }
+		protected internal virtual void OnDoubleClick(MouseEventArgsX args) { }
+		protected internal virtual void OnMouseDown(MouseEventArgsX args) { }
+		protected internal virtual void OnMouseUp(MouseEventArgsX args) { }
+		protected internal virtual void OnMouseMove(MouseEventArgsX args) { }
+		protected internal virtual void OnUserScroll(AxisEventArgs e) { }
+		protected internal virtual void OnInternalCommand(CommandUIEventArgs e) { }
+		protected internal virtual void OnUserCommand(CommandUIEventArgs e) { }
+		protected internal virtual void OnChangedByUser(ChangedByUserEventArgs e) { }
+		protected internal virtual void OnDataChangedByUser(PointLabelEventArgs e) { }
+		protected internal virtual void OnGetTip(GetTipEventArgs e) { }
+		protected internal virtual void OnConditionalAttributes(ConditionalAttributesEventArgs e) { }
+		protected internal virtual void OnAttributesChanged(EventArgs e) { }
+
+		#endregion
 	}
 }

@@ -1085,14 +1085,15 @@ namespace SysaVo.ChartFX
                         // sign is flipped because screen Y grows downward. The same rectangle
                         // serves as scroll area and clip, so pixels never move outside the plot
                         // band.
-                        ScrollWindowEx(base.Handle, 0, -scroll, ref bf, ref bf, IntPtr.Zero, out zero, 6);
+                        // No user32 under Mono: the band is repainted instead of shifted.
+                        base.Invalidate(new Rectangle(bf.Left, bf.Top, bf.Right - bf.Left, bf.Bottom - bf.Top));
                     }
                     else
                     {
                         bf.Bottom += textWidth;
                         bf.Left += (hrg + 1);
                         bf.Right = bf.Left + height - 1;
-                        ScrollWindowEx(base.Handle, scroll, 0, ref bf, ref bf, IntPtr.Zero, out zero, 6);
+                        base.Invalidate(new Rectangle(bf.Left, bf.Top, bf.Right - bf.Left, bf.Bottom - bf.Top));
                         r = new Rectangle(bf.Left, bf.Top, bf.Right - bf.Left, bf.Bottom - bf.Top);
                         int ms;
                         if ((ChartData.m_dwTypeProp & GalleryProp.MARKERS) == 0)

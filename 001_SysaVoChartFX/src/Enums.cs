@@ -298,17 +298,19 @@ namespace SysaVo.ChartFX
 	{
 		AddPoints = 0x1,
 		ByRows = 0x2,
-		Values = 0x4,
-		XValues = 0x8,
-		IniValues = 0x10,
-		AnyPt = 0x20,
+		// the channels: SeriesData stores Y, X and initial values under AnyPtY/AnyPtX/AnyPtIni
+		Values = AnyPtY,
+		XValues = AnyPtX,
+		IniValues = AnyPtIni,
+		AnyPt = AnyPtX | AnyPtIni | AnyPtY,
 		AnyPtX = 0x40,
 		AnyPtIni = 0x80,
 		AnyPtY = 0x100,
 		SubImage = 0x200,
 		AppendPoint = 0x400,
-		Unknown = 0x800,
-		Unchanged = 0x1000,
+		// count sentinels passed instead of a series or point count (SeriesData.OpenData)
+		Unknown = -1,
+		Unchanged = -2,
 		AppendHead = 0x2000,
 		AppendTail = 0x4000,
 		ValuesOnly = 0x8000,
@@ -392,7 +394,6 @@ namespace SysaVo.ChartFX
 	public enum Gallery
 	{
 		Bar = 1,
-		Gantt = 2,
 		Line = 3,
 		Step = 4,
 		Area = 5,
@@ -410,15 +411,18 @@ namespace SysaVo.ChartFX
 		Surface = 17,
 		Contour = 18,
 		Pyramid = 19,
-		PointFigure = 20,
-		OpenHL = 21,
-		Candle = 22,
+		// the last built-in gallery: values above it are extension galleries (GlobalAttributes)
+		Gantt = 20,
+		PointFigure = 21,
+		OpenHL = 22,
 		Error = 23,
 		PyramidRect = 24,
-		Lines = 25,
-		HiLow = 26,
-		HiLowOpen = 27,
-		StepLine = 28,
+		// the names the gallery objects and the program use for the built-in ones above
+		Lines = Line,
+		HiLow = HighLow,
+		HiLowOpen = OpenHighLowClose,
+		Candle = Candlestick,
+		StepLine = Step,
 		Cylinder = 29,
 	}
 

@@ -8,10 +8,43 @@ using SysaVo.ChartFX.Base;
 
 namespace SysaVo.ChartFX
 {
+	/// <summary>
+	/// The page renderer of printing: it lays the frame out for a page, draws the chart into it
+	/// and restores the screen layout afterwards (the three steps of FrameBase.LayoutAndPaint).
+	/// </summary>
 	internal partial class GraphStd
 	{
-		internal void ComputeCharts(object p0, LayoutFlag p1) { throw new NotImplementedException(); }
-		internal void ComputePage(IGraphicsEx p0, ref Rectangle p1, PaintBar p2, out LayoutFlag p3, out LayoutFlag p4) { throw new NotImplementedException(); }
-		internal void DrawPageFromRatio(IGraphicsEx p0, ref Rectangle p1, PaintBar p2, LayoutFlag p3) { throw new NotImplementedException(); }
+		ChartCore m_chart;
+
+		internal GraphStd(ChartCore chart)
+		{
+			m_chart = chart;
+		}
+
+		/// <summary>
+		/// Back to the screen: the lightweight layout of the last page run, then the scales are
+		/// recomputed for the control.
+		/// </summary>
+		internal void ComputeCharts(object gx, LayoutFlag flags)
+		{
+			m_chart.acx.SetAutoMarginFlag(false);
+			m_chart.aea.RecalcLayoutPass(gx as IGraphicsEx, flags);
+			m_chart.acx.m_dwFlags |= ScaleFlags.Recalc | ScaleFlags.CalcScale | ScaleFlags.Decimate;
+			m_chart.acx.PendingSetProp |= SetPropFlag.SetMarginsMask;
+		}
+
+		internal void ComputePage(IGraphicsEx gx, ref Rectangle r, PaintBar paintBar, out LayoutFlag flags, out LayoutFlag flagsLightWeight)
+		{
+			m_chart.acx.m_dwFlags |= ScaleFlags.Recalc | ScaleFlags.CalcScale | ScaleFlags.Decimate;
+			m_chart.acx.PendingSetProp |= SetPropFlag.SetMarginsMask;
+			m_chart.aea.ComputeLayoutFlags(gx, ref r, paintBar, out flags, out flagsLightWeight);
+			Rectangle rc = m_chart.aea.mainRect;
+			m_chart.acx.RenderPendingLayers(gx, false, ref rc, 0);
+		}
+
+		internal void DrawPageFromRatio(IGraphicsEx gx, ref Rectangle r, PaintBar paintBar, LayoutFlag flags)
+		{
+			m_chart.aea.PaintClientArea(gx, ref r, paintBar, flags);
+		}
 	}
 }
