@@ -143,8 +143,28 @@ namespace SysaVo.ChartFX
 		internal DataEditor adn { get { return adz; } }
 		internal LabelList SerLeg { get { return abp.SeriesLabels; } }
 		internal LabelList SerKey { get { return abp.ValueLabels; } }
-		internal LabelList Legend { get { return adb.labels; } }
-		internal LabelList KeyLeg { get { return adb.keyLabels; } }
+		internal LabelList Legend
+		{
+			get
+			{
+				// the X axis gets its point labels when data first brings some
+				if (adb.labels == null)
+				{
+					adb.labels = new LabelList(acx);
+					abp.PointLabels = adb.labels;
+				}
+				return adb.labels;
+			}
+		}
+		internal LabelList KeyLeg
+		{
+			get
+			{
+				if (adb.keyLabels == null)
+					adb.keyLabels = new LabelList(acx);
+				return adb.keyLabels;
+			}
+		}
 		internal LabelList SeriesLabels { get { return abp.SeriesLabels; } }
 		internal LabelList SeriesKeyLabels { get { return abp.ValueLabels; } }
 		internal LabelList adu { get { return abp.SeriesLabels; } }
@@ -555,11 +575,13 @@ namespace SysaVo.ChartFX
 			acx.m_dwFlags |= ScaleFlags.Decimate;
 		}
 
-		/// <summary>The command table is about to be rebuilt: gallery commands are dropped.</summary>
+		/// <summary>The command table is about to be rebuilt: the bars that show it repaint.</summary>
 		internal void EI()
 		{
-			if (adr != null && aeb != null)
-				ChartBarHelper.RemoveCommandRange(this);
+			if (aec != null)
+				aec.Invalidate();
+			if (aed != null)
+				aed.Invalidate();
 		}
 
 		internal void RefreshLegendContents()

@@ -18,8 +18,9 @@ namespace SysaVo.ChartFX
 		Label = 3,
 		Grid = 4,
 		Custom = 5,
-		MouseX = 6,
-		Data = 7,
+		// extension channels: ExtensionManager indexes its lists by these values
+		MouseX = 2,
+		Data = 4,
 	}
 
 	[Flags]

@@ -6,10 +6,23 @@ namespace SysaVo.ChartFX
 {
 	internal sealed partial class SeriesData
 	{
-		internal IDataArrayEx DataArray { get { throw new NotImplementedException(); } }
-		internal IDataArrayEx DataArrayEx { get { throw new NotImplementedException(); } }
-		internal IDataArrayEx DataYEx { get { throw new NotImplementedException(); } }
-		internal string aqb { get { throw new NotImplementedException(); } }
-		internal int aqc { get { throw new NotImplementedException(); } }
+		// The arrays the data binding fills after opening the matching channel.
+		internal IDataArrayEx DataArray { get { return Values2; } }
+		internal IDataArrayEx DataArrayEx { get { return XValues2; } }
+		internal IDataArrayEx DataYEx { get { return IniValues2; } }
+
+		/// <summary>The caption of the point axis, as a values legend heads its items.</summary>
+		internal string aqb
+		{
+			get
+			{
+				Title title = Chart.adb.title;
+				if (title != null && title.Text != null && title.Text.Length != 0)
+					return title.Text;
+				return Chart.GetResourceString("XAxis");
+			}
+		}
+
+		internal int aqc { get { return SeriesCount; } }
 	}
 }

@@ -83,6 +83,7 @@ namespace SysaVo.ChartFX.Tests
 		}
 	}
 
+	[Collection("Chart licence")]
 	public class LicenceTests
 	{
 		[Fact]

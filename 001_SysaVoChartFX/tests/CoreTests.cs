@@ -1,0 +1,171 @@
+using System;
+using System.ComponentModel;
+using System.Data;
+using System.Drawing;
+using System.IO;
+using System.Reflection;
+using System.Windows.Forms;
+using SysaVo.ChartFX;
+using SysaVo.ChartFX.Base;
+using Xunit;
+
+namespace SysaVo.ChartFX.Tests
+{
+	[Collection("Chart licence")]
+	public class CoreTests
+	{
+		static readonly FieldInfo CachedLicense = typeof(RegistryLicenseProvider).GetField("CachedLicense", BindingFlags.Static | BindingFlags.NonPublic);
+
+		internal static Chart NewChart()
+		{
+			CachedLicense.SetValue(null, new ChartLicense(typeof(Chart)));
+			try
+			{
+				Chart chart = new Chart();
+				chart.Size = new Size(400, 300);
+				return chart;
+			}
+			finally
+			{
+				CachedLicense.SetValue(null, null);
+			}
+		}
+
+		static void PutData(Chart chart, double[][] values)
+		{
+			chart.OpenData(DataAccessMode.Values, values.Length, values[0].Length);
+			IDataArray data = chart.ChartArea.DataArray;
+			for (int s = 0; s < values.Length; s++)
+				for (int p = 0; p < values[s].Length; p++)
+					data[s, p] = values[s][p];
+			chart.CloseData(DataAccessMode.Values);
+		}
+
+		[Fact]
+		public void WithoutAKeyTheChartRefusesToBeBuilt()
+		{
+			Assert.Throws<LicenseException>(() => new Chart());
+		}
+
+		[Fact]
+		public void DataPutInThroughTheApiComesBack()
+		{
+			using (Chart chart = NewChart())
+			{
+				PutData(chart, new[] { new[] { 1.0, 2.0, 3.0 }, new[] { 4.0, 5.0, 6.0 } });
+				Assert.Equal(2, chart.NSeries);
+				Assert.Equal(3, chart.NValues);
+				Assert.Equal(5.0, ((IDataArray) chart.abp.Values)[1, 1]);
+				Assert.True(chart.Series.Count >= 2);
+			}
+		}
+
+		[Fact]
+		public void DataSourceTableFillsLabelsXValuesAndTwoSeries()
+		{
+			DataTable t = new DataTable();
+			t.Columns.Add("Name", typeof(string));
+			t.Columns.Add("When", typeof(DateTime));
+			t.Columns.Add("A", typeof(double));
+			t.Columns.Add("B", typeof(double));
+			DateTime d0 = new DateTime(2024, 5, 1);
+			for (int i = 0; i < 4; i++)
+				t.Rows.Add("P" + i, d0.AddDays(i), i * 10.0, i + 0.5);
+			using (Chart chart = NewChart())
+			{
+				chart.DataType[0] = DataType.Label;
+				chart.DataType[1] = DataType.XValue;
+				chart.DataType[2] = DataType.Value;
+				chart.DataType[3] = DataType.Value;
+				chart.DataSource = t;
+				Assert.Equal(2, chart.NSeries);
+				Assert.Equal(4, chart.NValues);
+				IDataArray y = chart.abp.Values;
+				IDataArray x = chart.abp.XValues;
+				Assert.Equal(30.0, y[0, 3]);
+				Assert.Equal(2.5, y[1, 2]);
+				Assert.Equal(d0.AddDays(2).ToOADate(), x[0, 2]);
+				Assert.Equal("P1", chart.AxisX.labels[1]);
+			}
+		}
+
+		static Chart Roundtrip(Chart chart, FileFormat format)
+		{
+			MemoryStream ms = new MemoryStream();
+			chart.Export(format, ms);
+			Chart copy = NewChart();
+			copy.Import(format, new MemoryStream(ms.ToArray()));
+			return copy;
+		}
+
+		[Theory]
+		[InlineData(FileFormat.XML)]
+		[InlineData(FileFormat.Binary)]
+		public void ExportImportKeepsGalleryTitlesSeriesAndValues(FileFormat format)
+		{
+			using (Chart chart = NewChart())
+			{
+				PutData(chart, new[] { new[] { 1.5, 2.5 }, new[] { 3.5, -4.5 } });
+				chart.Gallery = Gallery.Line;
+				TitleDockable title = new TitleDockable();
+				title.Text = "Yield";
+				chart.Titles.Add(title);
+				chart.Series[1].Legend = "West";
+				using (Chart copy = Roundtrip(chart, format))
+				{
+					Assert.Equal(Gallery.Line, copy.Gallery);
+					Assert.Equal("Yield", copy.Titles[0].Text);
+					Assert.Equal("West", copy.Series[1].Legend);
+					Assert.Equal(2, copy.NSeries);
+					Assert.Equal(-4.5, ((IDataArray) copy.abp.Values)[1, 1]);
+				}
+			}
+		}
+
+		[Fact]
+		public void BitmapExportHasTheExportSize()
+		{
+			using (Chart chart = NewChart())
+			{
+				PutData(chart, new[] { new[] { 1.0, 3.0, 2.0 } });
+				chart.ExportSize = new Size(250, 170);
+				Image img = chart.Export(FileFormat.Bitmap, new MemoryStream());
+				Assert.Equal(new Size(250, 170), img.Size);
+			}
+		}
+
+		[Fact]
+		public void AGalleryChangeReachesTheAttributesAndTheLayout()
+		{
+			using (Chart chart = NewChart())
+			{
+				PutData(chart, new[] { new[] { 1.0, 2.0 } });
+				chart.acx.m_dwFlags &= ~ScaleFlags.Decimate;
+				chart.Gallery = Gallery.Area;
+				Assert.Equal(Gallery.Area, chart.ade.m_nGallery);
+				Assert.IsType<SysaVo.ChartFX.GalleryObj.Area>(chart.ade.m_pGalleryType);
+				Assert.NotEqual((ScaleFlags) 0, chart.acx.m_dwFlags & ScaleFlags.Decimate);
+			}
+		}
+
+		[Fact]
+		public void ABarChartPaintsSeriesColourWhereTheValuesLie()
+		{
+			using (Chart chart = NewChart())
+			{
+				PutData(chart, new[] { new[] { 10.0, 10.0, 10.0, 10.0 } });
+				chart.Gallery = Gallery.Bar;
+				chart.ExportSize = new Size(400, 300);
+				Bitmap bmp = (Bitmap) chart.GetExportedImage(null);
+				Color series = chart.acd.SeriesColor(0);
+				Rectangle plot = (Rectangle) chart.acx.m_rcChart;
+				int xMid = chart.AxisX.ValueToPixel(chart.AxisX.scaledMin + 0.5 + 1);
+				int yMid = chart.AxisY.ValueToPixel(5.0);
+				Color c = bmp.GetPixel(xMid, yMid);
+				Assert.Equal(series.ToArgb() & 0xFFFFFF, c.ToArgb() & 0xFFFFFF);
+				Color above = bmp.GetPixel(xMid, plot.Top + 2);
+				Assert.NotEqual(series.ToArgb() & 0xFFFFFF, above.ToArgb() & 0xFFFFFF);
+			}
+		}
+	}
+}
