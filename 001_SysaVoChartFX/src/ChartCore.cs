@@ -203,6 +203,7 @@ namespace SysaVo.ChartFX
 			abz = new Chart3DRenderer();
 			m_highlightSettings = new HighlightSettings(this);
 			ade = new GlobalAttributes(this);
+			ade.auv = this;
 			abp = new SeriesData(this);
 			m_realTime = new RealTimeSettings(abp);
 			abp.RealTime = m_realTime;
@@ -934,6 +935,9 @@ namespace SysaVo.ChartFX
 		/// One routine writes and reads, so the field order of both directions is the same. The
 		/// version comes first and decides the layout of what follows; bAll adds the data.
 		/// </summary>
+		// a collection: its items are written (XML without index, binary after its type) and read back
+		const ObjFlags ListFlags = ObjFlags.NonEnumerated | ObjFlags.List | ObjFlags.Collection;
+
 		internal void PersistChart(bool save, IPersistBase po, bool bAll)
 		{
 			if (acx == null || ade == null)
@@ -948,12 +952,12 @@ namespace SysaVo.ChartFX
 			po.FileMask = nMask;
 			po.Flags |= PersFlags.Properties;
 
-			po.Serialize("Global", ade, null, ObjFlags.None);
-			po.Serialize("AxisX", adb, null, ObjFlags.None);
-			po.Serialize("AxisY", ada, null, ObjFlags.None);
-			po.Serialize("AxisY2", m_axisY2, null, ObjFlags.None);
-			po.Serialize("Titles", ias, null, ObjFlags.NonIndexed);
-			po.Serialize("Series", adg, null, ObjFlags.NonIndexed);
+			ade = (GlobalAttributes) Keep(po.Serialize("Global", ade, null, ObjFlags.None), ade);
+			adb = (Axis) Keep(po.Serialize("AxisX", adb, null, ObjFlags.None), adb);
+			ada = (Axis) Keep(po.Serialize("AxisY", ada, null, ObjFlags.None), ada);
+			m_axisY2 = (Axis) Keep(po.Serialize("AxisY2", m_axisY2, null, ObjFlags.None), m_axisY2);
+			ias = (TitleCollection) Keep(po.Serialize("Titles", ias, null, ListFlags), ias);
+			adg = (SeriesAttributesCollection) Keep(po.Serialize("Series", adg, null, ListFlags), adg);
 
 			Color clr = m_backColor;
 			po.Serialize("BackColor", ref clr, Color.White);
@@ -974,18 +978,32 @@ namespace SysaVo.ChartFX
 			po.Serialize("HasData", ref bData, false);
 			if (bData)
 			{
-				po.Serialize("Data", abp, null, ObjFlags.None);
-				po.Serialize("SeriesLabels", abp.SeriesLabels, null, ObjFlags.NonIndexed);
-				po.Serialize("PointLabels", adb.labels, null, ObjFlags.NonIndexed);
+				abp = (SeriesData) Keep(po.Serialize("Data", abp, null, ObjFlags.None), abp);
+				abp.SeriesLabels = (LabelList) Keep(po.Serialize("SeriesLabels", abp.SeriesLabels, null, ListFlags), abp.SeriesLabels);
+				adb.labels = (LabelList) po.Serialize("PointLabels", adb.labels, null, ListFlags);
+				abp.PointLabels = adb.labels;
 			}
 			SerializeOptions(po, !save);
 			if (!save)
 			{
+				abp.Chart = this;
+				abp.Plot = acx;
+				ade.Chart = this;
+				ade.auv = this;
+				adc[0] = adb;
+				adc[1] = ada;
+				adc[2] = m_axisY2;
+				foreach (object part in new object[] { adb, ada, m_axisY2, adg, ias, abp.SeriesLabels, adb.labels })
+					DrawingUtils.SetDisplayInfoRecursive(part, acx);
 				adg.EnsureSeriesCount(Math.Max(0, abp.SeriesCount - 1));
-				DrawingUtils.SetDisplayInfoRecursive(adg, acx);
-				DrawingUtils.SetDisplayInfoRecursive(ias, acx);
 				OnSetProp(SetPropFlag.General);
 			}
+		}
+
+		/// <summary>A reader may hand back a new part; without one the chart keeps its own.</summary>
+		static object Keep(object read, object own)
+		{
+			return read != null ? read : own;
 		}
 
 		internal virtual void SerializeOptions(IPersistBase po, bool load)

@@ -597,12 +597,14 @@ namespace SysaVo.ChartFX.Base
 		Item = 0x800,
 		List = 0x1000,
 		Expanded = 0x2000,
-		PathList = 0x4000,
+		// the binary writer stores an array as a path list (BinaryPersister), read back as ObjFlags.Array
+		PathList = Array,
 		Collection = 0x8000,
 		Signature = 0x10000,
 		Temporary = 0x20000,
 		IncludeAssembly = 0x40000,
-		NonIndexed = 0x80000,
+		// an array is written item by item with its index (XmlPersistWriter), read back as ObjFlags.Array
+		NonIndexed = Array,
 		NonEnumerated = 0x100000,
 		TypeKnown = 0x200000,
 		ReuseItems = 0x400000,
