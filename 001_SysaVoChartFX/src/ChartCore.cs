@@ -189,7 +189,7 @@ namespace SysaVo.ChartFX
 		{
 			if (acx == null)
 				acx = new ChartDisplayInfo((Chart) this);
-			acd = new ColorPalette();
+			acd = new ColorPalette(m_paletteName);
 			m_palette = acd;
 			adb = NewAxis(false);
 			ada = NewAxis(true);
@@ -222,7 +222,6 @@ namespace SysaVo.ChartFX
 			abp.ValueLabels = new LabelList(acx);
 			abp.PointLabels = adb.labels;
 			acx.Panes = adk;
-			acx.ayg = adk;
 			acx.m_Container = this;
 			foreach (object part in new object[] { adb, ada, m_axisY2, m_axisZ, adg, adh, ias, adi, m_stripes, adk, m_conditional, abp.SeriesLabels, abp.ValueLabels })
 				DrawingUtils.SetDisplayInfoRecursive(part, acx);

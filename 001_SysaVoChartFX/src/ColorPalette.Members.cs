@@ -6,6 +6,6 @@ namespace SysaVo.ChartFX
 {
 	internal sealed partial class ColorPalette
 	{
-		internal Color PB(ElementColor element, Color color) { throw new NotImplementedException(); }
+		internal Color PB(ElementColor element, Color color) { return ResolveColor(element, color); }
 	}
 }

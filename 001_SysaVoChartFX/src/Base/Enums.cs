@@ -414,10 +414,13 @@ namespace SysaVo.ChartFX.Base
 		bAttr = 1L << 58,
 		bYAxis = 1L << 59,
 		bLog = 1L << 60,
-		Basic = 0,
+		// what every axis gallery has (Bar and its variants return it)
+		Basic = HasAxes | HASGAP,
 		ExtDisplayH = 1L << 61,
 		PointFormat = 0,
-		HasAxes = 1L << 7,
+		// the bit every axis gallery's literal properties carry (Line 5734, Scatter 5728, HiLow 39072,
+		// Pareto 136466506) and Radar 78 and Pyramid 146934017 lack
+		HasAxes = 1L << 12,
 		Point3D = 1L << 62,
 		NoZero = 1L << 63,
 		IsXY = XData,
