@@ -75,7 +75,7 @@ namespace SysaVo.ChartFX
 		internal Color m_backColor = Color.White;
 		internal Color aca = Color.White;
 		internal Color acb = Color.White;
-		internal Size ExportSize;
+		internal Size m_exportSize;
 		internal bool ShowTips = true;
 		internal bool AllowDrag;
 		internal bool Scrollable;
@@ -141,7 +141,7 @@ namespace SysaVo.ChartFX
 		internal TitleCollection adj { get { return ias; } }
 		internal ColorPalette palette { get { return acd; } }
 		internal DataEditor adn { get { return adz; } }
-		internal LabelList SerLeg { get { return abp.SeriesLabels; } }
+		public LabelList SerLeg { get { return abp.SeriesLabels; } }
 		internal LabelList SerKey { get { return abp.ValueLabels; } }
 		internal LabelList Legend
 		{
@@ -318,7 +318,7 @@ namespace SysaVo.ChartFX
 
 		#region data
 
-		internal int NSeries
+		public int NSeries
 		{
 			get { return abp.SeriesCount; }
 			set
@@ -330,7 +330,7 @@ namespace SysaVo.ChartFX
 			}
 		}
 
-		internal int NValues
+		public int NValues
 		{
 			get { return abp.PointCount; }
 			set
@@ -369,7 +369,7 @@ namespace SysaVo.ChartFX
 				acx.m_dwFlags |= ScaleFlags.CalcScale | ScaleFlags.Recalc | ScaleFlags.Decimate;
 		}
 
-		internal object DataSource
+		public object DataSource
 		{
 			get { return m_dataSourceSettings.DataSource; }
 			set { m_dataSourceSettings.DataSource = value; }
@@ -659,7 +659,6 @@ namespace SysaVo.ChartFX
 		public DataSourceSettings DataSourceSettings { get { return m_dataSourceSettings; } }
 		public ExtensionManager Extensions { get { return adr; } }
 		public Printer Printer { get { CreateLazyParts(); return m_printer; } }
-		public LabelList SerLegList { get { return abp.SeriesLabels; } }
 
 		public DataTypeCollection DataType { get { return m_dataSourceSettings.DataType; } }
 
@@ -1030,6 +1029,14 @@ namespace SysaVo.ChartFX
 				e.Object = new SeriesAttributes(ade, adg.Count);
 		}
 
+		/// <summary>The size of an exported picture; empty means the size of the control.</summary>
+		[Browsable(false)]
+		public Size ExportSize
+		{
+			get { return m_exportSize; }
+			set { m_exportSize = value; }
+		}
+
 		internal Image Export(FileFormat format, System.IO.IsolatedStorage.IsolatedStorageFileStream stream)
 		{
 			return Export(format, (Stream) stream);
@@ -1038,7 +1045,7 @@ namespace SysaVo.ChartFX
 		/// <summary>
 		/// Writes the chart in the format asked for; a picture format also gives the image back.
 		/// </summary>
-		internal Image Export(FileFormat format, Stream stream)
+		public Image Export(FileFormat format, Stream stream)
 		{
 			switch (format)
 			{
@@ -1080,7 +1087,7 @@ namespace SysaVo.ChartFX
 			}
 		}
 
-		internal Image Export(string fileName)
+		public Image Export(string fileName)
 		{
 			Image img = GetExportedImage(null);
 			if (fileName != null)
@@ -1139,7 +1146,7 @@ namespace SysaVo.ChartFX
 			Import(format, (Stream) stream);
 		}
 
-		internal void Import(FileFormat format, Stream stream)
+		public void Import(FileFormat format, Stream stream)
 		{
 			switch (format)
 			{

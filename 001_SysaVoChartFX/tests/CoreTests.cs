@@ -153,19 +153,49 @@ namespace SysaVo.ChartFX.Tests
 		{
 			using (Chart chart = NewChart())
 			{
-				PutData(chart, new[] { new[] { 10.0, 10.0, 10.0, 10.0 } });
+				PutData(chart, new[] { new[] { 4.0, 8.0, 6.0, 2.0 } });
 				chart.Gallery = Gallery.Bar;
 				chart.ExportSize = new Size(400, 300);
 				Bitmap bmp = (Bitmap) chart.GetExportedImage(null);
-				Color series = chart.acd.SeriesColor(0);
+				int series = chart.acd.SeriesColor(0).ToArgb() & 0xFFFFFF;
+				// four categories share the plot's width; inside the bar of 8 at half its height,
+				// beside it the bar of 2 ends below that height
 				Rectangle plot = (Rectangle) chart.acx.m_rcChart;
-				int xMid = chart.AxisX.ValueToPixel(chart.AxisX.scaledMin + 0.5 + 1);
-				int yMid = chart.AxisY.ValueToPixel(5.0);
-				Color c = bmp.GetPixel(xMid, yMid);
-				Assert.Equal(series.ToArgb() & 0xFFFFFF, c.ToArgb() & 0xFFFFFF);
-				Color above = bmp.GetPixel(xMid, plot.Top + 2);
-				Assert.NotEqual(series.ToArgb() & 0xFFFFFF, above.ToArgb() & 0xFFFFFF);
+				int y = chart.AxisY.ValueToPixel(4.0);
+				Assert.Equal(series, bmp.GetPixel(plot.Left + plot.Width * 3 / 8, y).ToArgb() & 0xFFFFFF);
+				Assert.NotEqual(series, bmp.GetPixel(plot.Left + plot.Width * 7 / 8, y).ToArgb() & 0xFFFFFF);
+				Assert.Equal(series, bmp.GetPixel(plot.Left + plot.Width * 7 / 8, chart.AxisY.ValueToPixel(1.0)).ToArgb() & 0xFFFFFF);
 			}
+		}
+
+		[Fact]
+		public void ExampleWritesAPictureOfItsData()
+		{
+			string png = Path.Combine(Path.GetTempPath(), "sysavo-example-" + Guid.NewGuid().ToString("N") + ".png");
+			CachedLicense.SetValue(null, new ChartLicense(typeof(Chart)));
+			int rc;
+			try
+			{
+				rc = SysaVo.ChartFX.Example.Program.Run(new[] { png, "--gallery", "Bar", "--title", "Yield", "North=2,8,4" });
+			}
+			finally
+			{
+				CachedLicense.SetValue(null, null);
+			}
+			Assert.Equal(0, rc);
+			using (Bitmap bmp = new Bitmap(png))
+			{
+				Assert.Equal(new Size(640, 400), bmp.Size);
+				int series = 0;
+				ColorPalette palette = new ColorPalette("Default");
+				int rgb = palette.SeriesColor(0).ToArgb() & 0xFFFFFF;
+				for (int y = 0; y < bmp.Height; y += 2)
+					for (int x = 0; x < bmp.Width; x += 2)
+						if ((bmp.GetPixel(x, y).ToArgb() & 0xFFFFFF) == rgb)
+							series++;
+				Assert.True(series > 100, "series pixels: " + series);
+			}
+			File.Delete(png);
 		}
 	}
 }
