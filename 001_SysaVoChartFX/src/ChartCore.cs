@@ -17,7 +17,7 @@ namespace SysaVo.ChartFX
 	/// The chart's engine: it creates and owns the parts (data, attributes, axes, titles, bars,
 	/// settings), routes property changes to them and persists them.
 	/// </summary>
-	public partial class ChartCore : UserControl, IContainerX, IFrameClient, IAdornmentHost
+	public partial class ChartCore : UserControl, IContainerX, IFrameClient, IAdornmentHost, IChartData
 	{
 		// for internal use only, see api_chartcore (prefix according to file of usage)
 		internal const int FileVersionCurrent = 30;
@@ -351,6 +351,18 @@ namespace SysaVo.ChartFX
 		{
 			abp.CloseData(mode);
 			adg.EnsureSeriesCount(Math.Max(0, abp.SeriesCount - 1));
+		}
+
+		internal bool m_dualData;
+
+		/// <summary>
+		/// Two values per point (initial values beside the values, or set so): a point then
+		/// cannot be dragged to a new value.
+		/// </summary>
+		bool IChartData.DualData
+		{
+			get { return m_dualData || abp.IniValues2.HasData; }
+			set { m_dualData = value; }
 		}
 
 		internal void ClearData(ClearDataFlag flags)

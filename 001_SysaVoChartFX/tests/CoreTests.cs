@@ -197,5 +197,114 @@ namespace SysaVo.ChartFX.Tests
 			}
 			File.Delete(png);
 		}
+	
+		/// <summary>A chart of four bars (4, 8, 6, 2) on a shown form, laid out and painted once.</summary>
+		static Chart ChartOnForm(Form form)
+		{
+			Chart chart = NewChart();
+			PutData(chart, new[] { new[] { 4.0, 8.0, 6.0, 2.0 } });
+			chart.Gallery = Gallery.Bar;
+			chart.Dock = DockStyle.Fill;
+			form.ClientSize = new Size(400, 300);
+			form.Controls.Add(chart);
+			form.Show();
+			Application.DoEvents();
+			PaintPanel(chart);
+			return chart;
+		}
+
+		/// <summary>The paint surface drawn into a bitmap through its own OnPaint.</summary>
+		static Bitmap PaintPanel(Chart chart)
+		{
+			ChartPanel panel = chart.aek;
+			Bitmap bmp = new Bitmap(panel.Width, panel.Height);
+			using (Graphics g = Graphics.FromImage(bmp))
+				typeof(Control).GetMethod("OnPaint", BindingFlags.Instance | BindingFlags.NonPublic)
+					.Invoke(panel, new object[] { new PaintEventArgs(g, panel.ClientRectangle) });
+			return bmp;
+		}
+
+		static Point BarCenter(Chart chart, int index, double value)
+		{
+			Rectangle plot = (Rectangle) chart.acx.m_rcChart;
+			return new Point(plot.Left + plot.Width * (2 * index + 1) / 8, chart.AxisY.ValueToPixel(value));
+		}
+
+		[Fact]
+		public void AChartOnAFormPaintsItsBars()
+		{
+			using (Form form = new Form())
+			{
+				Chart chart = ChartOnForm(form);
+				Bitmap bmp = PaintPanel(chart);
+				int series = chart.acd.SeriesColor(0).ToArgb() & 0xFFFFFF;
+				Point p = BarCenter(chart, 1, 4.0);
+				Assert.Equal(series, bmp.GetPixel(p.X, p.Y).ToArgb() & 0xFFFFFF);
+			}
+		}
+
+		[Fact]
+		public void AClickOnABarRaisesMouseDownWithThePoint()
+		{
+			using (Form form = new Form())
+			{
+				Chart chart = ChartOnForm(form);
+				MouseEventArgsX got = null;
+				chart.MouseDown += (s, e) => got = e;
+				Point p = BarCenter(chart, 2, 3.0);
+				typeof(ChartPanel).GetMethod("OnMouseDown", BindingFlags.Instance | BindingFlags.NonPublic, null, new[] { typeof(MouseEventArgs) }, null)
+					.Invoke(chart.aek, new object[] { new MouseEventArgs(MouseButtons.Left, 1, p.X, p.Y, 0) });
+				Assert.NotNull(got);
+				Assert.Equal(HitType.DataPoint, got.HitType);
+				Assert.Equal(0, got.Series);
+				Assert.Equal(2, got.Point);
+			}
+		}
+
+		[Fact]
+		public void AMouseOverABarAsksGetTipForThatPoint()
+		{
+			using (Form form = new Form())
+			{
+				Chart chart = ChartOnForm(form);
+				GetTipEventArgs got = null;
+				chart.GetTip += (s, e) => { got = e; e.Text = "bar " + e.Point; };
+				Point p = BarCenter(chart, 1, 2.0);
+				string tip = null;
+				bool hit = ((IHitTester) chart.aek).HitTest2(p, ref tip);
+				Assert.True(hit);
+				Assert.NotNull(got);
+				Assert.Equal(1, got.Point);
+				Assert.Equal("bar 1", tip);
+			}
+		}
+
+		[Fact]
+		public void GetAxisLabelChangesTheLabelsDrawn()
+		{
+			using (Form form = new Form())
+			{
+				Chart chart = ChartOnForm(form);
+				Rectangle plot = (Rectangle) chart.acx.m_rcChart;
+				Rectangle below = new Rectangle(plot.Left, plot.Bottom + 2, plot.Width, 16);
+				int before = DarkPixels(PaintPanel(chart), below);
+				int asked = 0;
+				chart.GetAxisLabel += (s, e) => { if (e.Axis == chart.AxisX) { asked++; e.Label = ""; } };
+				int after = DarkPixels(PaintPanel(chart), below);
+				Assert.Equal(4, asked);
+				Assert.True(before > 20, "labels before: " + before);
+				Assert.Equal(0, after);
+			}
+		}
+
+		static int DarkPixels(Bitmap bmp, Rectangle r)
+		{
+			int n = 0;
+			for (int y = r.Top; y < r.Bottom && y < bmp.Height; y++)
+				for (int x = r.Left; x < r.Right && x < bmp.Width; x++)
+					if (bmp.GetPixel(x, y).GetBrightness() < 0.5f)
+						n++;
+			return n;
+		}
 	}
 }
