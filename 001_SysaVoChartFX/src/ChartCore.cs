@@ -88,7 +88,7 @@ namespace SysaVo.ChartFX
 		internal string acm;
 		internal Font aby;
 		internal object PointLabels;
-		internal bool IsDesignMode;
+		internal bool IsDesignMode { get { return DesignMode; } }
 		internal string m_designTimeData;
 		internal bool m_chart3D;
 		internal AxesStyle AxesStyle;
@@ -728,9 +728,9 @@ namespace SysaVo.ChartFX
 			set
 			{
 				if (value)
-					ade.m_dwTypeMask |= ChartType.Z | ChartType.Gallery3D;
+					ade.m_dwTypeMask |= ChartType.Z;
 				else
-					ade.m_dwTypeMask &= ~(ChartType.Z | ChartType.Gallery3D);
+					ade.m_dwTypeMask &= ~ChartType.Z;
 				OnSetProp(SetPropFlag.AxisProp | SetPropFlag.Layout);
 			}
 		}
@@ -968,6 +968,7 @@ namespace SysaVo.ChartFX
 			m_axisY2 = (Axis) Keep(po.Serialize("AxisY2", m_axisY2, null, ObjFlags.None), m_axisY2);
 			ias = (TitleCollection) Keep(po.Serialize("Titles", ias, null, ListFlags), ias);
 			adg = (SeriesAttributesCollection) Keep(po.Serialize("Series", adg, null, ListFlags), adg);
+			abz = (I3DX) Keep(po.Serialize("View", abz, null, ObjFlags.None), abz);
 
 			Color clr = m_backColor;
 			po.Serialize("BackColor", ref clr, Color.White);
@@ -1037,6 +1038,8 @@ namespace SysaVo.ChartFX
 				e.Object = ias;
 			else if (e.Type == typeof(SeriesAttributesCollection))
 				e.Object = adg;
+			else if (e.Type == typeof(Chart3DRenderer))
+				e.Object = abz;
 			else if (e.Type == typeof(SeriesAttributes))
 				e.Object = new SeriesAttributes(ade, adg.Count);
 		}

@@ -158,7 +158,9 @@ namespace SysaVo.ChartFX
 		XY = 1L << 30,
 		Categorized = 1L << 31,
 		Connector = 1L << 32,
-		Z = 1L << 33,
+		// the 3D flag has one bit: the legacy "Chart3D" entry stores Gallery3D (GlobalAttributes)
+		// and the type mask is written as an Int32, so no 3D bit may lie above bit 31
+		Z = Gallery3D,
 		SideBySide = 1L << 34,
 		PaintOverride = 1L << 35,
 		Label = 1L << 36,
@@ -172,7 +174,7 @@ namespace SysaVo.ChartFX
 		NoPy3D = 1L << 44,
 		NoLg3D = 1L << 45,
 		Picture = 1L << 46,
-		Chart3D = 1L << 47,
+		Chart3D = Gallery3D,
 		OneSerie = 1L << 48,
 		Horizontal = 1L << 49,
 		Polar = 1L << 50,

@@ -111,8 +111,12 @@ namespace SysaVo.ChartFX.Tests
 				title.Text = "Yield";
 				chart.Titles.Add(title);
 				chart.Series[1].Legend = "West";
+				chart.Chart3D = true;
+				chart.AngleX = 25;
 				using (Chart copy = Roundtrip(chart, format))
 				{
+					Assert.True(copy.Chart3D);
+					Assert.Equal(25, copy.AngleX);
 					Assert.Equal(Gallery.Line, copy.Gallery);
 					Assert.Equal("Yield", copy.Titles[0].Text);
 					Assert.Equal("West", copy.Series[1].Legend);
