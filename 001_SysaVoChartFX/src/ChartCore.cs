@@ -921,8 +921,24 @@ namespace SysaVo.ChartFX
 			}
 		}
 
+		/// <summary>
+		/// While the licence is marked invalid the chart carries the upgrade notice as its
+		/// background; once it is valid again the notice gives the previous background back.
+		/// </summary>
 		internal void ApplyLicense()
 		{
+			bool restricted = act != null && act.R0();
+			if (restricted && m_devStudio == null && Area != null)
+			{
+				m_devStudio = new DevStudioAdornment(this);
+				m_devStudio.Attach();
+			}
+			else if (!restricted && m_devStudio != null)
+			{
+				DevStudioAdornment notice = m_devStudio;
+				m_devStudio = null;
+				notice.Detach();
+			}
 			acx.m_dwFlags |= ScaleFlags.Decimate;
 			Repaint();
 		}
