@@ -35,7 +35,6 @@ namespace SysaVo.ChartFX
 		internal Axis m_axisY2;
 		internal Axis m_axisZ;
 		internal Line acf;
-		internal ColorPalette m_palette;
 		internal ExtensionManager adr;
 		internal ChartTypeEx abt;
 		internal LegendBox adw;			// values legend (ChartType.mLegendBox)
@@ -90,7 +89,6 @@ namespace SysaVo.ChartFX
 		internal object PointLabels;
 		internal bool IsDesignMode { get { return DesignMode; } }
 		internal string m_designTimeData;
-		internal bool m_chart3D;
 		internal AxesStyle AxesStyle;
 		internal SmoothFlags SmoothFlags;
 		internal string m_paletteName = "Default";
@@ -190,7 +188,6 @@ namespace SysaVo.ChartFX
 			if (acx == null)
 				acx = new ChartDisplayInfo((Chart) this);
 			acd = new ColorPalette(m_paletteName);
-			m_palette = acd;
 			adb = NewAxis(false);
 			ada = NewAxis(true);
 			m_axisY2 = NewAxis(true);
@@ -221,6 +218,7 @@ namespace SysaVo.ChartFX
 			abp.SeriesLabels = new LabelList(acx);
 			abp.ValueLabels = new LabelList(acx);
 			abp.PointLabels = adb.labels;
+			m_dataLabels = new DataLabelList(adb, abp);
 			acx.Panes = adk;
 			acx.m_Container = this;
 			foreach (object part in new object[] { adb, ada, m_axisY2, m_axisZ, adg, adh, ias, adi, m_stripes, adk, m_conditional, abp.SeriesLabels, abp.ValueLabels })
@@ -248,9 +246,10 @@ namespace SysaVo.ChartFX
 		{
 			if (m_printer == null)
 				m_printer = new Printer(this);
-			if (m_highlightGrid == null)
-				m_highlightGrid = new HighlightGridSettings(adx);
 		}
+
+		/// <summary>The X values as labels of the point axis (an axis showing X data reads them).</summary>
+		internal ILabelList XValueLabels { get { return m_dataLabels; } }
 
 		#endregion
 
@@ -626,7 +625,7 @@ namespace SysaVo.ChartFX
 			Repaint();
 		}
 
-		internal virtual void EK(int nIncr, bool bXData, bool bAxis)
+		internal virtual void EK(int nIncr, bool bScroll, bool bAxis)
 		{
 			Repaint();
 		}
@@ -671,6 +670,17 @@ namespace SysaVo.ChartFX
 		public DataSourceSettings DataSourceSettings { get { return m_dataSourceSettings; } }
 		public ExtensionManager Extensions { get { return adr; } }
 		public Printer Printer { get { CreateLazyParts(); return m_printer; } }
+
+		/// <summary>How the data editor grid highlights; made with the data editor it serves.</summary>
+		public HighlightGridSettings DataEditorHighlight
+		{
+			get
+			{
+				if (m_highlightGrid == null)
+					m_highlightGrid = new HighlightGridSettings(adz as IHighlightListener);
+				return m_highlightGrid;
+			}
+		}
 
 		public DataTypeCollection DataType { get { return m_dataSourceSettings.DataType; } }
 
