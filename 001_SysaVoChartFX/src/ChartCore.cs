@@ -245,7 +245,10 @@ namespace SysaVo.ChartFX
 		internal void CreateLazyParts()
 		{
 			if (m_printer == null)
+			{
 				m_printer = new Printer(this);
+				DrawingUtils.SetDisplayInfoRecursive(m_printer, acx);
+			}
 		}
 
 		/// <summary>The X values as labels of the point axis (an axis showing X data reads them).</summary>

@@ -202,6 +202,30 @@ namespace SysaVo.ChartFX.Tests
 			File.Delete(png);
 		}
 	
+		[Fact]
+		public void ThePageRendererDrawsTheChartIntoAPage()
+		{
+			using (Chart chart = NewChart())
+			{
+				PutData(chart, new[] { new[] { 4.0, 8.0, 6.0, 2.0 } });
+				chart.Gallery = Gallery.Bar;
+				Bitmap page = new Bitmap(600, 450);
+				using (Graphics g = Graphics.FromImage(page))
+				{
+					IGraphicsEx gx = new GraphicsEx(g);
+					Rectangle r = new Rectangle(0, 0, 600, 450);
+					LayoutFlag from, fixedFlags;
+					chart.pGraphStd.ComputePage(gx, ref r, PaintBar.BackColor | PaintBar.Forecolor | PaintBar.Background, out from, out fixedFlags);
+					chart.pGraphStd.DrawPageFromRatio(gx, ref r, PaintBar.BackColor | PaintBar.Forecolor | PaintBar.Background, from);
+					chart.pGraphStd.ComputeCharts(null, fixedFlags);
+				}
+				Rectangle plot = (Rectangle) chart.acx.m_rcChart;
+				Assert.True(plot.Width > 400, "plot laid out for the page: " + plot);
+				int series = chart.acd.SeriesColor(0).ToArgb() & 0xFFFFFF;
+				Assert.Equal(series, page.GetPixel(plot.Left + plot.Width * 3 / 8, chart.AxisY.ValueToPixel(4.0)).ToArgb() & 0xFFFFFF);
+			}
+		}
+
 		/// <summary>A chart of four bars (4, 8, 6, 2) on a shown form, laid out and painted once.</summary>
 		static Chart ChartOnForm(Form form)
 		{
