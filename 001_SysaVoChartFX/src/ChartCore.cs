@@ -251,6 +251,24 @@ namespace SysaVo.ChartFX
 			}
 		}
 
+		/// <summary>The parts that hold fonts, brushes or handlers are released with the chart.</summary>
+		protected override void Dispose(bool disposing)
+		{
+			if (disposing)
+			{
+				if (aea != null)
+					aea.ReleaseAdornments();
+				if (ade != null)
+					((IDisposable) ade).Dispose();
+				if (m_highlightSettings != null)
+					m_highlightSettings.Dispose();
+				IDisposable view = abz as IDisposable;
+				if (view != null)
+					view.Dispose();
+			}
+			base.Dispose(disposing);
+		}
+
 		/// <summary>The X values as labels of the point axis (an axis showing X data reads them).</summary>
 		internal ILabelList XValueLabels { get { return m_dataLabels; } }
 
@@ -777,7 +795,8 @@ namespace SysaVo.ChartFX
 			}
 		}
 
-		public string[] PaletteNames { get; set; }
+		/// <summary>The palettes the options offer: those the library ships.</summary>
+		public string[] PaletteNames { get; set; } = new string[] { "Default" };
 
 		public bool SerLegBox
 		{
