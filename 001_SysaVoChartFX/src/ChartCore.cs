@@ -285,7 +285,27 @@ namespace SysaVo.ChartFX
 			Stream s = asm.GetManifestResourceStream("SysaVo.ChartFX.Resources.resources");
 			if (s == null)
 				return null;
-			return new ResourceSet(s);
+			return new ImageResourceSet(s);
+		}
+
+		/// <summary>
+		/// Pictures are kept as PNG bytes (a plain .resx builds them for net48 without a
+		/// serializer); asked for by their name "*.png" they come back as images.
+		/// </summary>
+		sealed class ImageResourceSet : ResourceSet
+		{
+			internal ImageResourceSet(Stream s) : base(s)
+			{
+			}
+
+			public override object GetObject(string name, bool ignoreCase)
+			{
+				object o = base.GetObject(name, ignoreCase);
+				byte[] bytes = o as byte[];
+				if (bytes != null && name.EndsWith(".png", StringComparison.OrdinalIgnoreCase))
+					return new Bitmap(new MemoryStream(bytes));
+				return o;
+			}
 		}
 
 		internal string F9(string key)
