@@ -192,7 +192,7 @@ namespace SysaVo.ChartFX
 			ada = NewAxis(true);
 			m_axisY2 = NewAxis(true);
 			m_axisY2.position = AxisPosition.Far;
-			m_axisZ = NewAxis(false);
+			m_axisZ = NewAxis(true);
 			adc = new AxisCollection();
 			adc[0] = adb;
 			adc[1] = ada;
