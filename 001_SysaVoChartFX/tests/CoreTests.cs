@@ -203,6 +203,33 @@ namespace SysaVo.ChartFX.Tests
 		}
 	
 		[Fact]
+		public void ALineChartDrawsItsLineInTheSeriesColour()
+		{
+			using (Chart chart = NewChart())
+			{
+				PutData(chart, new[] { new[] { 2.0, 6.0, 3.0, 7.0 } });
+				chart.Gallery = Gallery.Line;
+				chart.ExportSize = new Size(400, 300);
+				Bitmap bmp = (Bitmap) chart.GetExportedImage(null);
+				// the line is drawn in the series colour, or its border shade (MarkerPaint.CreateBorderLinePen)
+				Color c = chart.acd.SeriesColor(0);
+				int series = c.ToArgb() & 0xFFFFFF;
+				int shade = DrawingUtils.GetBorderEffectColor(chart.BorderEffect, c).ToArgb() & 0xFFFFFF;
+				Rectangle plot = (Rectangle) chart.acx.m_rcChart;
+				int n = 0;
+				for (int y = plot.Top; y < plot.Bottom; y++)
+					for (int x = plot.Left; x < plot.Right; x++)
+					{
+						int rgb = bmp.GetPixel(x, y).ToArgb() & 0xFFFFFF;
+						if (rgb == series || rgb == shade)
+							n++;
+					}
+				// three segments across the plot, at least a pixel wide
+				Assert.True(n > plot.Width / 2, "line pixels: " + n);
+			}
+		}
+
+		[Fact]
 		public void ThePageRendererDrawsTheChartIntoAPage()
 		{
 			using (Chart chart = NewChart())

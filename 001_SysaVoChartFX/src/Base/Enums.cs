@@ -634,9 +634,10 @@ namespace SysaVo.ChartFX.Base
 		Min = 0x2,
 		XMax = 0x4,
 		XMin = 0x8,
-		Inside = 0x10,
-		NotClipped = 0x20,
-		InRange = 0x40,
+		// not outside: the names the galleries test for an unclipped point (Bubble tests None)
+		Inside = None,
+		NotClipped = None,
+		InRange = None,
 	}
 
 	[Flags]
