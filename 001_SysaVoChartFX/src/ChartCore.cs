@@ -613,11 +613,17 @@ namespace SysaVo.ChartFX
 				acx.UpdateHorizontalFlag();
 			if ((flags & (SetPropFlag.Legend | SetPropFlag.Series | SetPropFlag.Labels | SetPropFlag.DataProp | SetPropFlag.Gallery)) != 0)
 				RefreshLegendContents();
+			NotifyUI(flags);
 			if ((acj & ChartPaintFlags.DoingDataBinding) != 0)
 				return;
 			if (aea != null && (flags & (SetPropFlag.Layout | SetPropFlag.NewLayout | SetPropFlag.LegendBox)) != 0 && IsHandleCreated)
 				aea.RecalcLayout(null, LayoutFlag.None);
 			Repaint();
+		}
+
+		/// <summary>The user interface that shows the chart's state follows a change.</summary>
+		internal virtual void NotifyUI(SetPropFlag flags)
+		{
 		}
 
 		/// <summary>Pending property flags that the next layout must apply.</summary>
