@@ -659,7 +659,7 @@ namespace SysaVo.ChartFX
 
 		internal virtual void Repaint()
 		{
-			if (IsHandleCreated)
+			if (m_inPaint == 0 && IsHandleCreated)
 				base.Invalidate(true);
 		}
 
@@ -941,8 +941,13 @@ namespace SysaVo.ChartFX
 
 		public new void Invalidate()
 		{
-			base.Invalidate(true);
+			if (m_inPaint == 0)
+				base.Invalidate(true);
 		}
+
+		// while the chart paints, changes the paint itself makes (an axis that measures its
+		// labels) ask for no new paint, or the chart would paint without end
+		internal int m_inPaint;
 
 		public IBar CreateKnownBar(int id)
 		{
@@ -954,7 +959,15 @@ namespace SysaVo.ChartFX
 		{
 			acx.m_dwFlags |= ScaleFlags.Decimate;
 			acx.PendingSetProp |= SetPropFlag.SetMarginsMask;
-			acx.RenderPendingLayers(gx, false, ref r, 0);
+			m_inPaint++;
+			try
+			{
+				acx.RenderPendingLayers(gx, false, ref r, 0);
+			}
+			finally
+			{
+				m_inPaint--;
+			}
 			EM(bars, gx, ref r);
 		}
 
