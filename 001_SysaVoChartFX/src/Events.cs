@@ -18,6 +18,7 @@ namespace SysaVo.ChartFX
 		Label = 3,
 		Grid = 4,
 		Custom = 5,
+		// extension channels: ExtensionManager indexes its lists by these values
 		MouseX = 2,
 		Data = 4,
 	}

@@ -6,6 +6,7 @@ namespace SysaVo.ChartFX
 {
 	internal sealed partial class SeriesData
 	{
+		// The arrays the data binding fills after opening the matching channel.
 		internal IDataArrayEx DataArray { get { return Values2; } }
 		internal IDataArrayEx DataArrayEx { get { return XValues2; } }
 		internal IDataArrayEx DataYEx { get { return IniValues2; } }

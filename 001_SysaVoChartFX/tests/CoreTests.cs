@@ -1,0 +1,365 @@
+using System;
+using System.ComponentModel;
+using System.Data;
+using System.Drawing;
+using System.IO;
+using System.Reflection;
+using System.Windows.Forms;
+using SysaVo.ChartFX;
+using SysaVo.ChartFX.Base;
+using Xunit;
+
+namespace SysaVo.ChartFX.Tests
+{
+	[Collection("Chart licence")]
+	public class CoreTests
+	{
+		static readonly FieldInfo CachedLicense = typeof(RegistryLicenseProvider).GetField("CachedLicense", BindingFlags.Static | BindingFlags.NonPublic);
+
+		internal static Chart NewChart()
+		{
+			CachedLicense.SetValue(null, new ChartLicense(typeof(Chart)));
+			try
+			{
+				Chart chart = new Chart();
+				chart.Size = new Size(400, 300);
+				return chart;
+			}
+			finally
+			{
+				CachedLicense.SetValue(null, null);
+			}
+		}
+
+		static void PutData(Chart chart, double[][] values)
+		{
+			chart.OpenData(DataAccessMode.Values, values.Length, values[0].Length);
+			IDataArray data = chart.ChartArea.DataArray;
+			for (int s = 0; s < values.Length; s++)
+				for (int p = 0; p < values[s].Length; p++)
+					data[s, p] = values[s][p];
+			chart.CloseData(DataAccessMode.Values);
+		}
+
+		[Fact]
+		public void WithoutAKeyTheChartRefusesToBeBuilt()
+		{
+			Assert.Throws<LicenseException>(() => new Chart());
+		}
+
+		[Fact]
+		public void DataPutInThroughTheApiComesBack()
+		{
+			using (Chart chart = NewChart())
+			{
+				PutData(chart, new[] { new[] { 1.0, 2.0, 3.0 }, new[] { 4.0, 5.0, 6.0 } });
+				Assert.Equal(2, chart.NSeries);
+				Assert.Equal(3, chart.NValues);
+				Assert.Equal(5.0, ((IDataArray) chart.abp.Values)[1, 1]);
+				Assert.True(chart.Series.Count >= 2);
+			}
+		}
+
+		[Fact]
+		public void DataSourceTableFillsLabelsXValuesAndTwoSeries()
+		{
+			DataTable t = new DataTable();
+			t.Columns.Add("Name", typeof(string));
+			t.Columns.Add("When", typeof(DateTime));
+			t.Columns.Add("A", typeof(double));
+			t.Columns.Add("B", typeof(double));
+			DateTime d0 = new DateTime(2024, 5, 1);
+			for (int i = 0; i < 4; i++)
+				t.Rows.Add("P" + i, d0.AddDays(i), i * 10.0, i + 0.5);
+			using (Chart chart = NewChart())
+			{
+				chart.DataType[0] = DataType.Label;
+				chart.DataType[1] = DataType.XValue;
+				chart.DataType[2] = DataType.Value;
+				chart.DataType[3] = DataType.Value;
+				chart.DataSource = t;
+				Assert.Equal(2, chart.NSeries);
+				Assert.Equal(4, chart.NValues);
+				IDataArray y = chart.abp.Values;
+				IDataArray x = chart.abp.XValues;
+				Assert.Equal(30.0, y[0, 3]);
+				Assert.Equal(2.5, y[1, 2]);
+				Assert.Equal(d0.AddDays(2).ToOADate(), x[0, 2]);
+				Assert.Equal("P1", chart.AxisX.labels[1]);
+			}
+		}
+
+		static Chart Roundtrip(Chart chart, FileFormat format)
+		{
+			MemoryStream ms = new MemoryStream();
+			chart.Export(format, ms);
+			Chart copy = NewChart();
+			copy.Import(format, new MemoryStream(ms.ToArray()));
+			return copy;
+		}
+
+		[Theory]
+		[InlineData(FileFormat.XML)]
+		[InlineData(FileFormat.Binary)]
+		public void ExportImportKeepsGalleryTitlesSeriesAndValues(FileFormat format)
+		{
+			using (Chart chart = NewChart())
+			{
+				PutData(chart, new[] { new[] { 1.5, 2.5 }, new[] { 3.5, -4.5 } });
+				chart.Gallery = Gallery.Line;
+				TitleDockable title = new TitleDockable();
+				title.Text = "Yield";
+				chart.Titles.Add(title);
+				chart.Series[1].Legend = "West";
+				chart.Chart3D = true;
+				chart.AngleX = 25;
+				using (Chart copy = Roundtrip(chart, format))
+				{
+					Assert.True(copy.Chart3D);
+					Assert.Equal(25, copy.AngleX);
+					Assert.Equal(Gallery.Line, copy.Gallery);
+					Assert.Equal("Yield", copy.Titles[0].Text);
+					Assert.Equal("West", copy.Series[1].Legend);
+					Assert.Equal(2, copy.NSeries);
+					Assert.Equal(-4.5, ((IDataArray) copy.abp.Values)[1, 1]);
+				}
+			}
+		}
+
+		[Fact]
+		public void BitmapExportHasTheExportSize()
+		{
+			using (Chart chart = NewChart())
+			{
+				PutData(chart, new[] { new[] { 1.0, 3.0, 2.0 } });
+				chart.ExportSize = new Size(250, 170);
+				Image img = chart.Export(FileFormat.Bitmap, new MemoryStream());
+				Assert.Equal(new Size(250, 170), img.Size);
+			}
+		}
+
+		[Fact]
+		public void AGalleryChangeReachesTheAttributesAndTheLayout()
+		{
+			using (Chart chart = NewChart())
+			{
+				PutData(chart, new[] { new[] { 1.0, 2.0 } });
+				chart.acx.m_dwFlags &= ~ScaleFlags.Decimate;
+				chart.Gallery = Gallery.Area;
+				Assert.Equal(Gallery.Area, chart.ade.m_nGallery);
+				Assert.IsType<SysaVo.ChartFX.GalleryObj.Area>(chart.ade.m_pGalleryType);
+				Assert.NotEqual((ScaleFlags) 0, chart.acx.m_dwFlags & ScaleFlags.Decimate);
+			}
+		}
+
+		[Fact]
+		public void ABarChartPaintsSeriesColourWhereTheValuesLie()
+		{
+			using (Chart chart = NewChart())
+			{
+				PutData(chart, new[] { new[] { 4.0, 8.0, 6.0, 2.0 } });
+				chart.Gallery = Gallery.Bar;
+				chart.ExportSize = new Size(400, 300);
+				Bitmap bmp = (Bitmap) chart.GetExportedImage(null);
+				int series = chart.acd.SeriesColor(0).ToArgb() & 0xFFFFFF;
+				// four categories share the plot's width; inside the bar of 8 at half its height,
+				// beside it the bar of 2 ends below that height
+				Rectangle plot = (Rectangle) chart.acx.m_rcChart;
+				int y = chart.AxisY.ValueToPixel(4.0);
+				Assert.Equal(series, bmp.GetPixel(plot.Left + plot.Width * 3 / 8, y).ToArgb() & 0xFFFFFF);
+				Assert.NotEqual(series, bmp.GetPixel(plot.Left + plot.Width * 7 / 8, y).ToArgb() & 0xFFFFFF);
+				Assert.Equal(series, bmp.GetPixel(plot.Left + plot.Width * 7 / 8, chart.AxisY.ValueToPixel(1.0)).ToArgb() & 0xFFFFFF);
+			}
+		}
+
+		[Fact]
+		public void ExampleWritesAPictureOfItsData()
+		{
+			string png = Path.Combine(Path.GetTempPath(), "sysavo-example-" + Guid.NewGuid().ToString("N") + ".png");
+			CachedLicense.SetValue(null, new ChartLicense(typeof(Chart)));
+			int rc;
+			try
+			{
+				rc = SysaVo.ChartFX.Example.Program.Run(new[] { png, "--gallery", "Bar", "--title", "Yield", "North=2,8,4" });
+			}
+			finally
+			{
+				CachedLicense.SetValue(null, null);
+			}
+			Assert.Equal(0, rc);
+			using (Bitmap bmp = new Bitmap(png))
+			{
+				Assert.Equal(new Size(640, 400), bmp.Size);
+				int series = 0;
+				ColorPalette palette = new ColorPalette("Default");
+				int rgb = palette.SeriesColor(0).ToArgb() & 0xFFFFFF;
+				for (int y = 0; y < bmp.Height; y += 2)
+					for (int x = 0; x < bmp.Width; x += 2)
+						if ((bmp.GetPixel(x, y).ToArgb() & 0xFFFFFF) == rgb)
+							series++;
+				Assert.True(series > 100, "series pixels: " + series);
+			}
+			File.Delete(png);
+		}
+	
+		[Fact]
+		public void ALineChartDrawsItsLineInTheSeriesColour()
+		{
+			using (Chart chart = NewChart())
+			{
+				PutData(chart, new[] { new[] { 2.0, 6.0, 3.0, 7.0 } });
+				chart.Gallery = Gallery.Line;
+				chart.ExportSize = new Size(400, 300);
+				Bitmap bmp = (Bitmap) chart.GetExportedImage(null);
+				// the line is drawn in the series colour, or its border shade (MarkerPaint.CreateBorderLinePen)
+				Color c = chart.acd.SeriesColor(0);
+				int series = c.ToArgb() & 0xFFFFFF;
+				int shade = DrawingUtils.GetBorderEffectColor(chart.BorderEffect, c).ToArgb() & 0xFFFFFF;
+				Rectangle plot = (Rectangle) chart.acx.m_rcChart;
+				int n = 0;
+				for (int y = plot.Top; y < plot.Bottom; y++)
+					for (int x = plot.Left; x < plot.Right; x++)
+					{
+						int rgb = bmp.GetPixel(x, y).ToArgb() & 0xFFFFFF;
+						if (rgb == series || rgb == shade)
+							n++;
+					}
+				// three segments across the plot, at least a pixel wide
+				Assert.True(n > plot.Width / 2, "line pixels: " + n);
+			}
+		}
+
+		[Fact]
+		public void ThePageRendererDrawsTheChartIntoAPage()
+		{
+			using (Chart chart = NewChart())
+			{
+				PutData(chart, new[] { new[] { 4.0, 8.0, 6.0, 2.0 } });
+				chart.Gallery = Gallery.Bar;
+				Bitmap page = new Bitmap(600, 450);
+				using (Graphics g = Graphics.FromImage(page))
+				{
+					IGraphicsEx gx = new GraphicsEx(g);
+					Rectangle r = new Rectangle(0, 0, 600, 450);
+					LayoutFlag from, fixedFlags;
+					chart.pGraphStd.ComputePage(gx, ref r, PaintBar.BackColor | PaintBar.Forecolor | PaintBar.Background, out from, out fixedFlags);
+					chart.pGraphStd.DrawPageFromRatio(gx, ref r, PaintBar.BackColor | PaintBar.Forecolor | PaintBar.Background, from);
+					chart.pGraphStd.ComputeCharts(null, fixedFlags);
+				}
+				Rectangle plot = (Rectangle) chart.acx.m_rcChart;
+				Assert.True(plot.Width > 400, "plot laid out for the page: " + plot);
+				int series = chart.acd.SeriesColor(0).ToArgb() & 0xFFFFFF;
+				Assert.Equal(series, page.GetPixel(plot.Left + plot.Width * 3 / 8, chart.AxisY.ValueToPixel(4.0)).ToArgb() & 0xFFFFFF);
+			}
+		}
+
+		/// <summary>A chart of four bars (4, 8, 6, 2) on a shown form, laid out and painted once.</summary>
+		static Chart ChartOnForm(Form form)
+		{
+			Chart chart = NewChart();
+			PutData(chart, new[] { new[] { 4.0, 8.0, 6.0, 2.0 } });
+			chart.Gallery = Gallery.Bar;
+			chart.Dock = DockStyle.Fill;
+			form.ClientSize = new Size(400, 300);
+			form.Controls.Add(chart);
+			form.Show();
+			Application.DoEvents();
+			PaintPanel(chart);
+			return chart;
+		}
+
+		/// <summary>The paint surface drawn into a bitmap through its own OnPaint.</summary>
+		static Bitmap PaintPanel(Chart chart)
+		{
+			ChartPanel panel = chart.aek;
+			Bitmap bmp = new Bitmap(panel.Width, panel.Height);
+			using (Graphics g = Graphics.FromImage(bmp))
+				typeof(Control).GetMethod("OnPaint", BindingFlags.Instance | BindingFlags.NonPublic)
+					.Invoke(panel, new object[] { new PaintEventArgs(g, panel.ClientRectangle) });
+			return bmp;
+		}
+
+		static Point BarCenter(Chart chart, int index, double value)
+		{
+			Rectangle plot = (Rectangle) chart.acx.m_rcChart;
+			return new Point(plot.Left + plot.Width * (2 * index + 1) / 8, chart.AxisY.ValueToPixel(value));
+		}
+
+		[Fact]
+		public void AChartOnAFormPaintsItsBars()
+		{
+			using (Form form = new Form())
+			{
+				Chart chart = ChartOnForm(form);
+				Bitmap bmp = PaintPanel(chart);
+				int series = chart.acd.SeriesColor(0).ToArgb() & 0xFFFFFF;
+				Point p = BarCenter(chart, 1, 4.0);
+				Assert.Equal(series, bmp.GetPixel(p.X, p.Y).ToArgb() & 0xFFFFFF);
+			}
+		}
+
+		[Fact]
+		public void AClickOnABarRaisesMouseDownWithThePoint()
+		{
+			using (Form form = new Form())
+			{
+				Chart chart = ChartOnForm(form);
+				MouseEventArgsX got = null;
+				chart.MouseDown += (s, e) => got = e;
+				Point p = BarCenter(chart, 2, 3.0);
+				typeof(ChartPanel).GetMethod("OnMouseDown", BindingFlags.Instance | BindingFlags.NonPublic, null, new[] { typeof(MouseEventArgs) }, null)
+					.Invoke(chart.aek, new object[] { new MouseEventArgs(MouseButtons.Left, 1, p.X, p.Y, 0) });
+				Assert.NotNull(got);
+				Assert.Equal(HitType.DataPoint, got.HitType);
+				Assert.Equal(0, got.Series);
+				Assert.Equal(2, got.Point);
+			}
+		}
+
+		[Fact]
+		public void AMouseOverABarAsksGetTipForThatPoint()
+		{
+			using (Form form = new Form())
+			{
+				Chart chart = ChartOnForm(form);
+				GetTipEventArgs got = null;
+				chart.GetTip += (s, e) => { got = e; e.Text = "bar " + e.Point; };
+				Point p = BarCenter(chart, 1, 2.0);
+				string tip = null;
+				bool hit = ((IHitTester) chart.aek).HitTest2(p, ref tip);
+				Assert.True(hit);
+				Assert.NotNull(got);
+				Assert.Equal(1, got.Point);
+				Assert.Equal("bar 1", tip);
+			}
+		}
+
+		[Fact]
+		public void GetAxisLabelChangesTheLabelsDrawn()
+		{
+			using (Form form = new Form())
+			{
+				Chart chart = ChartOnForm(form);
+				Rectangle plot = (Rectangle) chart.acx.m_rcChart;
+				Rectangle below = new Rectangle(plot.Left, plot.Bottom + 2, plot.Width, 16);
+				int before = DarkPixels(PaintPanel(chart), below);
+				int asked = 0;
+				chart.GetAxisLabel += (s, e) => { if (e.Axis == chart.AxisX) { asked++; e.Label = ""; } };
+				int after = DarkPixels(PaintPanel(chart), below);
+				Assert.Equal(4, asked);
+				Assert.True(before > 20, "labels before: " + before);
+				Assert.Equal(0, after);
+			}
+		}
+
+		static int DarkPixels(Bitmap bmp, Rectangle r)
+		{
+			int n = 0;
+			for (int y = r.Top; y < r.Bottom && y < bmp.Height; y++)
+				for (int x = r.Left; x < r.Right && x < bmp.Width; x++)
+					if (bmp.GetPixel(x, y).GetBrightness() < 0.5f)
+						n++;
+			return n;
+		}
+	}
+}
