@@ -122,7 +122,7 @@ namespace SysaVo.ChartFX
 		internal AxisCollection XAxes { get { return adc; } }
 		internal AxisCollection axes { get { return adc; } }
 		internal AxisCollection m_rgAxis { get { return adc; } }
-		internal ICollection awcAll { get { return new Axis[] { adb, ada, m_axisY2 }; } }
+		internal ICollection awcAll { get { return new Axis[] { ada, m_axisY2, adb }; } }
 		internal Axis pcAxisX { get { return adb; } }
 		internal AxisBase AxisXInternal { get { return adb; } }
 		internal AxisBase AxisYInternal { get { return ada; } }
@@ -188,15 +188,12 @@ namespace SysaVo.ChartFX
 			if (acx == null)
 				acx = new ChartDisplayInfo((Chart) this);
 			acd = new ColorPalette(m_paletteName);
-			adb = NewAxis(false);
-			ada = NewAxis(true);
-			m_axisY2 = NewAxis(true);
-			m_axisY2.position = AxisPosition.Far;
-			m_axisZ = NewAxis(true);
-			adc = new AxisCollection();
-			adc[0] = adb;
-			adc[1] = ada;
-			adc[2] = m_axisY2;
+			// the axes' own order: primary Y, secondary Y, X (a series' YAxis is its index)
+			adc = AxisCollection.CreateStandard();
+			ada = adc[0];
+			m_axisY2 = adc[1];
+			adb = adc[2];
+			m_axisZ = new Axis();
 			abz = new Chart3DRenderer();
 			m_highlightSettings = new HighlightSettings(this);
 			ade = new GlobalAttributes(this);
@@ -223,22 +220,6 @@ namespace SysaVo.ChartFX
 			foreach (object part in new object[] { adb, ada, m_axisY2, m_axisZ, adg, adh, ias, adi, m_stripes, adk, m_conditional, abp.SeriesLabels, abp.ValueLabels })
 				DrawingUtils.SetDisplayInfoRecursive(part, acx);
 			acx.UpdateHorizontalFlag();
-		}
-
-		/// <summary>
-		/// An axis as AxisBase(bool) builds it; Axis declares only the default (Y) constructor,
-		/// so the category settings of the X axis are applied here.
-		/// </summary>
-		internal static Axis NewAxis(bool bYData)
-		{
-			Axis axis = new Axis();
-			if (!bYData)
-			{
-				axis.isYAxis = false;
-				axis.pixPerUnit = 40.0;
-				axis.labelsFormat.Decimals = 0;
-			}
-			return axis;
 		}
 
 		internal void CreateLazyParts()
@@ -1086,9 +1067,9 @@ namespace SysaVo.ChartFX
 				abp.Chart = this;
 				abp.Plot = acx;
 				ade.Chart = this;
-				adc[0] = adb;
-				adc[1] = ada;
-				adc[2] = m_axisY2;
+				adc[0] = ada;
+				adc[1] = m_axisY2;
+				adc[2] = adb;
 				foreach (object part in new object[] { adb, ada, m_axisY2, adg, ias, abp.SeriesLabels, adb.labels })
 					DrawingUtils.SetDisplayInfoRecursive(part, acx);
 				adg.EnsureSeriesCount(Math.Max(0, abp.SeriesCount - 1));
