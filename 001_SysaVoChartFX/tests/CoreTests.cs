@@ -341,9 +341,12 @@ namespace SysaVo.ChartFX.Tests
 			{
 				Chart chart = ChartOnForm(form);
 				Rectangle plot = (Rectangle) chart.acx.m_rcChart;
-				Rectangle below = new Rectangle(plot.Left, plot.Bottom + 2, plot.Width, 16);
+				// below the axis's outside tick marks
+				Rectangle below = new Rectangle(plot.Left, plot.Bottom + AxisBase.TickLength + 2, plot.Width, 16);
 				int before = DarkPixels(PaintPanel(chart), below);
 				int asked = 0;
+				// the event sees an axis's labels only when the axis asks for it (Axis.Notify)
+				chart.AxisX.Notify = true;
 				chart.GetAxisLabel += (s, e) => { if (e.Axis == chart.AxisX) { asked++; e.Label = ""; } };
 				int after = DarkPixels(PaintPanel(chart), below);
 				Assert.Equal(4, asked);

@@ -76,13 +76,17 @@ namespace SysaVo.ChartFX.Base
 
 		/// <summary>
 		/// The first paint pass: the control rectangle becomes known, so scale and margins, which
-		/// could not be computed before it, are marked for calculation.
+		/// could not be computed before it, are calculated now and the plot rectangle laid out
+		/// (ChartDisplayInfo.LayoutPlot); the axes' scale pass follows in the paint.
 		/// </summary>
 		internal void PW(IGraphicsEx gx, ref Rectangle rc, bool bShowValScale)
 		{
 			m_rcControl = new RECT(rc.Left, rc.Top, rc.Right, rc.Bottom);
 			m_dwFlags |= ScaleFlags.Validate | ScaleFlags.CalcScale | ScaleFlags.Recalc;
 			m_dwFlags &= ~ScaleFlags.Decimate;
+			ChartDisplayInfo chart = this as ChartDisplayInfo;
+			if (chart != null)
+				chart.LayoutPlot();
 		}
 
 		/// <summary>

@@ -1,0 +1,105 @@
+using System;
+using System.Drawing;
+using SysaVo.ChartFX.Base;
+
+namespace SysaVo.ChartFX
+{
+	internal sealed partial class ChartDisplayInfo
+	{
+		/// <summary>
+		/// The chart's layout pass, run by PW once the control rectangle is known: the data's
+		/// scale, the plot rectangle inside the margins, and the counts of series, points and
+		/// clusters the painters walk. The axes' own pass (ScalePass) follows in the paint.
+		/// </summary>
+		internal void LayoutPlot()
+		{
+			ChartCore chart = OwnerChart;
+			if (chart == null || chart.ade == null || chart.abp == null)
+				return;
+			m_dwTypeProp = chart.ade.m_dwTypeProp;
+			UpdateHorizontalFlag();
+			m_bUseXData = HasPointData;
+			m_bMultiStacked = chart.F0(null, MultiFlag.Stacked);
+			// a change the scan makes is this pass's own: the axes are told nothing (no new paint)
+			chart.m_inPaint++;
+			try
+			{
+				if ((m_dwFlags & ScaleFlags.CalcScale) != 0)
+				{
+					chart.adc.SuspendUpdate();
+					chart.abp.UpdateAutoScale();
+					chart.adc.ResumeUpdate();
+					chart.adc.K7();
+					m_dwFlags &= ~ScaleFlags.CalcScale;
+				}
+				PendingSetProp |= SetPropFlag.SetMarginsMask;
+				Size szNear = Size.Empty, szFar = Size.Empty;
+				((IDisplayInfo) this).GetMargins(ref szNear, ref szFar);
+				m_rcChart = new RECT(m_rcControl.left + szNear.Width, m_rcControl.top + szNear.Height, m_rcControl.right - szFar.Width, m_rcControl.bottom - szFar.Height);
+			}
+			finally
+			{
+				chart.m_inPaint--;
+			}
+
+			int nSeries = chart.abp.SeriesCount;
+			m_nNumMark = chart.abp.PointCount;
+			m_nVisibleSeries = 0;
+			for (int i = 0; i < nSeries; i++)
+				if (chart.F2(i, MultiFlag.NoHidden).Visible)
+					m_nVisibleSeries++;
+
+			// Unstacked bars stand side by side in their slot, or one behind another in 3D when
+			// the chart clusters them (MarkerPaint.AdvanceCluster walks both counts).
+			int nPerMarker = Math.Max(1, chart.ade.DefaultSeries.GetSeriesCount());
+			int nClusters = Math.Max(1, m_nVisibleSeries / nPerMarker);
+			bool bStacked = chart.ade.m_nStacked != Stacked.None && (m_dwTypeProp & GalleryProp.SupportStacked) != 0;
+			bool bSides = (m_dwTypeProp & GalleryProp.Bar) != 0 && (m_dwTypeProp & GalleryProp.NoSideBySide) == 0 && !bStacked && !m_bMultiStacked;
+			bool bCluster = chart.Cluster && chart.Chart3D;
+			m_nDepth = bSides && bCluster ? nClusters : 1;
+			m_nSideBySide = bSides && !bCluster ? nClusters : 1;
+
+			// 3D: the depth the series take; seen at 45 degrees it shifts the back of the plot
+			// right and up, so the front face gives up that room.
+			m_zDesp = 0;
+			m_zMax = 0;
+			m_zSig = m_x3DSig = 1;
+			m_zWall = 0;
+			if (chart.Chart3D && (m_dwTypeProp & GalleryProp.HasAxes) != 0 && (m_dwTypeProp & GalleryProp.No3D) == 0)
+			{
+				int nSlot = Math.Max(1, m_rcChart.Width / Math.Max(1, m_nNumMark));
+				m_zMax = DrawingUtils.MultiplyDivide(Math.Min(nSlot * m_nDepth, m_rcChart.Width / 4), chart.abs, 100);
+				if (!chart.View3D)
+				{
+					m_zDesp = (int) (m_zMax * 0.7071);
+					m_rcChart.right -= m_zDesp;
+					m_rcChart.top += m_zDesp;
+				}
+			}
+			m_xWall = m_rcChart.left;
+		}
+
+		/// <summary>
+		/// The axes' scale pass over the plot rectangle, then what the painters read from it: the
+		/// width of a point's slot and the order in which series and points are drawn.
+		/// </summary>
+		internal void ScalePass(MarkerPaint pm)
+		{
+			ChartCore chart = OwnerChart;
+			chart.m_inPaint++;
+			try
+			{
+				chart.adc.UpdateScale(pm);
+			}
+			finally
+			{
+				chart.m_inPaint--;
+			}
+			Axis x = chart.adb;
+			double dist = m_bUseXData ? (double) (m_bHorizontal ? m_rcChart.Height : m_rcChart.Width) / Math.Max(1, m_nNumMark) : Math.Abs(x.pixelFactor);
+			m_xyDist = Math.Max(1, (int) dist);
+			m_nRemainder = dist - Math.Floor(dist) > 1e-9 ? 1 : 0;
+			SetDrawOrder(pm, 0, Math.Max(0, chart.abp.SeriesCount - 1));
+		}
+	}
+}
