@@ -332,7 +332,7 @@ namespace SysaVo.ChartFX.Tests
 			}
 		}
 
-		[Fact(Skip = "Needs ChartCore.OnDataChangedByUser (the engine helper's part); un-skip after the merge.")]
+		[Fact]
 		public void AnEditedValueReachesTheChartValuesUnlessVetoed()
 		{
 			using (ChartCore chart = new ChartCore())
