@@ -843,7 +843,7 @@ namespace SysaVo.ChartFX
 		}
 
 		/// <summary>The toolbar, created hidden on first use.</summary>
-		public object ToolBarObj
+		public ToolBar ToolBarObj
 		{
 			get
 			{

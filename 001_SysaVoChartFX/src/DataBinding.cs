@@ -560,13 +560,13 @@ namespace SysaVo.ChartFX
 			// Data overrides
 			if (m_dataOverrides != null && (dataProviderFlags & DataProviderFlags.NativeResolution) == 0)
 			{
-				// Overrides apply only to columns that exist. Entries left as NotUsed keep the
-				// inferred type.
+				// Overrides apply only to columns that exist. Entries left Unresolved keep the
+				// inferred type; NotUsed leaves the column out.
 				int overrides = Math.Min(dataColumns, ((ICollection)m_dataOverrides).Count);
 				int i;
 				for (i = 0; i < overrides; i++)
 				{
-					if (m_dataOverrides[i] != SysaVo.ChartFX.DataType.NotUsed)
+					if (m_dataOverrides[i] != SysaVo.ChartFX.DataType.Unresolved)
 						dataTypes[i] = m_dataOverrides[i];
 				}
 			}
@@ -862,9 +862,9 @@ namespace SysaVo.ChartFX
 		}
 
 		/// <summary>
-		/// Reading past the end gives Unresolved. Writing past the end pads the gap with NotUsed,
-		/// so setting index 3 on an empty collection yields NotUsed, NotUsed, NotUsed, then the
-		/// value. Negative writes are ignored.
+		/// Reading past the end gives Unresolved. Writing past the end pads the gap with
+		/// Unresolved (the inferred type), so setting index 3 on an empty collection yields
+		/// Unresolved, Unresolved, Unresolved, then the value. Negative writes are ignored.
 		/// </summary>
 		public DataType this[int n]
 		{
@@ -882,7 +882,7 @@ namespace SysaVo.ChartFX
 				int c = m_items.Count;
 				if (n >= c)
 					for (int i = c; i <= n; i++)
-						m_items.Add(DataType.NotUsed);
+						m_items.Add(DataType.Unresolved);
 				m_items[n] = value;
 			}
 		}

@@ -368,19 +368,28 @@ namespace SysaVo.ChartFX
 		Rows = 0x10,
 		Stacking = 0x20,
 		ClearLabels = 0x40,
+		// the names the program gives: ByPoint keeps the series legends it set itself (it casts
+		// 64 for it), the wide table of a series per value column is the standard binding
+		ByPoint = ClearLabels,
+		WideStandard = None,
+		Shadows = None,
 	}
 
+	// the program writes the column types as numbers too: -2 unused, 1 label, 2 value, 3 X value
 	public enum DataType
 	{
-		Value = 0,
+		Unresolved = 0,
 		Label = 1,
-		XValue = 2,
-		Unresolved = 3,
+		Value = 2,
+		XValue = 3,
 		IniValue = 4,
-		NotUsed = 5,
+		NotUsed = -2,
 		KeyLabel = 6,
 		SeriesIndex = 7,
 		PointIndex = 8,
+		Category = NotUsed,
+		X = XValue,
+		Y = Value,
 	}
 
 	public enum DockArea
