@@ -12,9 +12,15 @@ namespace SysaVo.ChartFX
 	/// Base of the chart's item collections. Every item that joins the list gets the chart's
 	/// display info and its position.
 	/// </summary>
-	public partial class DisplayBaseCollection : System.Collections.CollectionBase
+	public partial class DisplayBaseCollection : System.Collections.CollectionBase, IRequiresDisplayInfo
 	{
 		internal IDisplayInfo displayInfo;
+
+		// the collection keeps the chart's display info, so that items added later get it too
+		void IRequiresDisplayInfo.SetDisplayInfo(IDisplayInfo info)
+		{
+			displayInfo = info;
+		}
 
 		protected virtual object NewItem()
 		{

@@ -839,10 +839,17 @@ namespace SysaVo.ChartFX
 			if (bStackedNSBS) {
 				if (IsType(ChartType.SideBySide))
 				{
+					// bars stand one behind another (m_nDepth clusters) or side by side
+					// (m_nSideBySide), as the layout counted them; the other count is 1
 					m_nCluster += m_zIncre;
-					if (m_nCluster == m_nDepth)
+					if (m_nCluster == m_nDepth || m_nCluster < 0)
 					{
 						m_nCluster = m_zIncre > 0 ? 0 : m_nDepth - 1;
+					}
+					m_nSide += m_zIncre;
+					if (m_nSide == m_nSideBySide || m_nSide < 0)
+					{
+						m_nSide = m_zIncre > 0 ? 0 : m_nSideBySide - 1;
 					}
 				}
 				else if (!IsMulti(MultiFlag.Multiple) || (lastGalleryType & GalleryProp.SideBySideOverride) != 0)
