@@ -327,17 +327,21 @@ namespace SysaVo.ChartFX
                 // Compact bars take the whole gap on one side; others split it, e.g. a gap of 10
                 // moves the client 5 in and shrinks it by 10.
                 nSB= bDCTDisplay ? n : n / 2;
+                // A compact client already has its own size (GetCompactDisplay) and the bar's
+                // layout added the gap to it (gk): the gap only moves it, so that it stays on the
+                // side facing the chart.
+                bool bFarDock = (Dock & BottomDock) != 0;
                 if(bHorz)
                 {
-                    rClient.Height -= n;
-                    // In compact mode only top or left docks shift inward, so the gap stays on the
-                    // side facing the chart.
-                    if(!bDCTDisplay || Dock == Docked.Top)
+                    if(!bDCTDisplay)
+                        rClient.Height -= n;
+                    if(!bDCTDisplay || bFarDock)
                         rClient.Y += nSB;
                 } else if(bVert)
                 {
-                    rClient.Width -= n;
-                    if(!bDCTDisplay || Dock == Docked.Left)
+                    if(!bDCTDisplay)
+                        rClient.Width -= n;
+                    if(!bDCTDisplay || bFarDock)
                         rClient.X += nSB;
                 }
             }

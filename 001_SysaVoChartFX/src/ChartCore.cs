@@ -768,6 +768,8 @@ namespace SysaVo.ChartFX
 					ade.m_dwTypeMask |= ChartType.Z;
 				else
 					ade.m_dwTypeMask &= ~ChartType.Z;
+				// the renderer projects depth only when it is told to
+				abz.Show3D = value;
 				OnSetProp(SetPropFlag.AxisProp | SetPropFlag.Layout);
 			}
 		}

@@ -849,13 +849,14 @@ namespace SysaVo.ChartFX
 					nRows = (ItemCount + nCols-1)/nCols;
 				}
 			}
-			else if ((wDockPos & Docked.Top)!=0)
+			else if ((wDockPos & Docked.Left)!=0)
 			{
 					//	A D 
 					//	B E
 					//	C
 				nCols = (ItemCount + cyAvailRows-1)/cyAvailRows;
-				// Top docking fills column by column, as the sketch shows. If the needed columns
+				// A bar docked at a side (Left, Right: the vertical bit) fills column by column,
+				// as the sketch shows. If the needed columns
 				// fit, rows are rebalanced. With 5 items and 3 available rows this gives 2 columns
 				// and 3 rows.
 				if (nCols <= cxAvailCols)
@@ -870,7 +871,7 @@ namespace SysaVo.ChartFX
 				// A B C
 				// D E F
 				nRows = (ItemCount + cxAvailCols-1)/cxAvailCols;
-				// Other docking fills row by row. With 5 items and 3 fitting columns this gives 2
+				// Top and bottom docking fill row by row. With 5 items and 3 fitting columns this gives 2
 				// rows, then ceil(5/2) = 3 columns.
 				if (nRows <= cyAvailRows)
 					nCols = (ItemCount+nRows-1)/nRows;

@@ -89,10 +89,12 @@ namespace SysaVo.ChartFX.Base
 				if ((m_flags & DT.EndEllipsis) != 0)
 				{
 					// libgdiplus trims no line under NoWrap: a single line is laid out in a box
-					// one line high instead (see DrawString).
+					// one line high instead (see DrawString). LineLimit only for wrapped text:
+					// libgdiplus finds no whole line in a box one line high and draws nothing.
 					m_bOneLine = !bWrap;
 					m_format.Trimming = StringTrimming.EllipsisCharacter;
-					ff |= StringFormatFlags.LineLimit;
+					if (bWrap)
+						ff |= StringFormatFlags.LineLimit;
 				}
 				else
 				{
