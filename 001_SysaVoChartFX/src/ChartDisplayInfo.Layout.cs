@@ -67,8 +67,9 @@ namespace SysaVo.ChartFX
 			m_zWall = 0;
 			if (chart.Chart3D && (m_dwTypeProp & GalleryProp.HasAxes) != 0 && (m_dwTypeProp & GalleryProp.No3D) == 0)
 			{
+				// half a point's slot for each row of depth, at most a quarter of the plot
 				int nSlot = Math.Max(1, m_rcChart.Width / Math.Max(1, m_nNumMark));
-				m_zMax = DrawingUtils.MultiplyDivide(Math.Min(nSlot * m_nDepth, m_rcChart.Width / 4), chart.abs, 100);
+				m_zMax = DrawingUtils.MultiplyDivide(Math.Min(nSlot * m_nDepth / 2, m_rcChart.Width / 4), chart.abs, 100);
 				if (!chart.View3D)
 				{
 					m_zDesp = (int) (m_zMax * 0.7071);

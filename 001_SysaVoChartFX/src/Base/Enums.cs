@@ -291,29 +291,33 @@ namespace SysaVo.ChartFX.Base
 		GridPrimary = 18,
 	}
 
+	// The faces sit above the low 16 bits, which carry the border effect (Chart3DRenderer.Cube
+	// reads it from there; Pyramid ORs its faces, 0xCF0000, with it). Back and Front are Up and
+	// Down two bits higher (Bar swaps them for horizontal bars); Side is the four faces around a
+	// bar, All3D all six.
 	[Flags]
-	public enum Face
+	public enum Face : long
 	{
-		Left = 0x1,
-		Back = 0x2,
-		Far = 0x4,
-		Right = 0x8,
-		Top = 0x10,
-		Bottom = 0x20,
-		Near = 0x40,
-		RightEdge = 0x80,
-		LeftEdge = 0x100,
-		AlwaysPaintBottom3D = 0x200,
-		Up = 0x400,
-		Down = 0x800,
-		F3 = 0x1000,
-		F34 = 0x2000,
+		Left = 1L << 16,
+		Far = 1L << 17,
+		Right = 1L << 18,
+		Near = 1L << 19,
+		Up = 1L << 20,
+		Down = 1L << 21,
+		Back = 1L << 22,
+		Front = 1L << 23,
+		Top = 1L << 24,
+		Bottom = 1L << 25,
+		RightEdge = 1L << 26,
+		LeftEdge = 1L << 27,
+		AlwaysPaintBottom3D = 1L << 28,
+		F3 = 1L << 29,
+		F34 = 1L << 30,
 		None = 0,
-		ClusterSep = 0x4000,
-		Front = 0x8000,
-		Cap = 0x10000,
-		All3D = 0x20000,
-		Side = 0x40000,
+		ClusterSep = 1L << 32,
+		Cap = 1L << 33,
+		Side = Left | Far | Right | Near,
+		All3D = Side | Top | Bottom,
 	}
 
 	[Flags]

@@ -12,7 +12,8 @@ namespace SysaVo.ChartFX.GalleryObj
 	public sealed class Area :IGalleryType
 	{
 		/// <summary>
-		/// The fields below are never read by this class.
+		/// The previous point of the series being painted: m_xyLast its x, m_yLast its value and
+		/// m_yFirst its base pixel. The others are never read by this class.
 		/// </summary>
 		private int m_xyFirst;
 		private int m_yFirst;
@@ -208,11 +209,18 @@ namespace SysaVo.ChartFX.GalleryObj
 				if (!paintBase.m_bDetecting)
 					fDir |= (Face)paintBase.m_attributesThis.m_nBorderEffect;
 
-				PaintArea(paintBase, 
-					paintBase.m_xyValue, paintBase.m_xyZero,
-                    paintBase.m_xyValue + paintBase.m_xyIncre, paintBase.m_xyLastValue,
-                    paintBase.m_p3DMarker.z, paintBase.m_zWidth,  fDir);
-			}						
+				// a segment from the series' previous point (its x, value and base pixels) to
+				// this one: PaintArea takes the value and base of each end as Cube's sloped box
+				// reads them (left edge yOld..lCur, right edge yCur..lOld)
+				if (paintBase.m_nCurVal != paintBase.m_nFirstVal)
+					PaintArea(paintBase, 
+						m_xyLast, m_yLast,
+						paintBase.m_xyIndex, paintBase.m_xyValue,
+						m_yFirst, paintBase.m_xyZero, fDir);
+			}
+			m_xyLast = paintBase.m_xyIndex;
+			m_yLast = paintBase.m_xyValue;
+			m_yFirst = paintBase.m_xyZero;
 			paintBase.m_xyValue += paintBase.m_xyIncre;
 			paintBase.GetPointPos();
 			
