@@ -105,9 +105,10 @@ Partial Public Class SLMRead
     ''' </summary>
     Declare Auto Function HidUart_GetString Lib "SLABHIDtoUART.dll" (ByRef deviceNum As Integer, ByVal vid As Integer, ByVal pid As String, ByVal deviceString As String, ByVal options As Integer) As Integer
     ''' <summary>
-    ''' The first argument receives the number of attached devices.
+    ''' The first argument receives the number of attached devices. vid and pid are 16-bit
+    ''' values taken by value, 0 meaning any; Mono cannot pass Nothing for a String here.
     ''' </summary>
-    Declare Auto Function HidUart_GetNumDevices Lib "SLABHIDtoUART.dll" Alias "HidUart_GetNumDevices" (ByRef deviceNum As Integer, ByVal vid As String, ByVal pid As String) As Integer
+    Declare Auto Function HidUart_GetNumDevices Lib "SLABHIDtoUART.dll" Alias "HidUart_GetNumDevices" (ByRef deviceNum As Integer, ByVal vid As UInt16, ByVal pid As UInt16) As Integer
     Declare Auto Function HidUart_GetAttributes Lib "SLABHIDtoUART.dll" Alias "HidUart_GetAttributes" (ByVal deviceNum As Integer, ByVal vid As Short, ByVal pid As UInt16, ByRef dvid As Integer, ByRef dpid As Integer, ByRef drn As Integer) As Integer
 
     '    'Variablen für HidUart
