@@ -10,6 +10,9 @@ Start (as root, so that the link in /dev can be made):
   /dev/ttyS*, /dev/ttyUSB* and /dev/ttyACM*, and so the program's port lists show the link),
   prints "<link> -> /dev/pts/N" and, with --ready, writes that line to FILE once it listens.
 Stop: kill -TERM <pid> (or Ctrl-C); it removes its link.
+The program that opens the port runs with LD_PRELOAD=<repo>/stubs/serialdevice/libptymodem.so
+(make -C stubs/serialdevice): Mono's SerialPort.Open sets DTR/RTS, which a pseudo-terminal
+refuses with "Inappropriate ioctl for device"; ptymodem.c answers those requests.
 
 Protocol (the same as the USB stand-in stubs/SLABHIDtoUART, line by line, paced at the speed
 the program set on the port; lines "#<type><fields>\\r\\n"):
