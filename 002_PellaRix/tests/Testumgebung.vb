@@ -1,0 +1,60 @@
+Imports System.IO
+Imports System.Reflection
+Imports SysaVo.ChartFX
+Imports SysaVo.ChartFX.Base
+
+''' <summary>
+''' Was jeder Test des Programms braucht: er beginnt hinter der Lizenzprüfung des Diagramms
+''' (der Test legt selbst eine ChartLicense in RegistryLicenseProvider.CachedLicense), und das
+''' Programm findet seine Dateien (info.txt, speicherort.txt, ressourcen\, kennlinienDB.xml) im
+''' Ordner von Application.ExecutablePath. Unter dotnet test ist das der Ordner des Testhosts;
+''' dorthin werden die fehlenden Dateien aus dem Ausgabeordner der Tests gelegt und nach dem
+''' Lauf wieder entfernt.
+''' </summary>
+Friend Module Testumgebung
+    Private ReadOnly angelegt As New List(Of String)
+    Private bereit As Boolean = False
+
+    Friend Sub Starten()
+        Dim feld As FieldInfo = GetType(RegistryLicenseProvider).GetField("CachedLicense", BindingFlags.Static Or BindingFlags.NonPublic)
+        feld.SetValue(Nothing, New ChartLicense(GetType(Chart)))
+        ProgrammordnerBereitstellen()
+    End Sub
+
+    Private Sub ProgrammordnerBereitstellen()
+        If bereit Then Return
+        bereit = True
+        Dim quelle As String = AppDomain.CurrentDomain.BaseDirectory.TrimEnd(Path.DirectorySeparatorChar)
+        Dim ziel As String = Path.GetDirectoryName(Application.ExecutablePath)
+        If String.Equals(quelle, ziel, StringComparison.Ordinal) Then Return
+        For Each datei As String In {"info.txt", "speicherort.txt", "kennlinienDB.xml"}
+            Kopieren(Path.Combine(quelle, datei), Path.Combine(ziel, datei))
+        Next
+        Dim ordner As String = Path.Combine(ziel, "ressourcen")
+        If Not Directory.Exists(ordner) Then
+            Directory.CreateDirectory(ordner)
+            angelegt.Add(ordner)
+        End If
+        For Each datei As String In Directory.GetFiles(Path.Combine(quelle, "ressourcen"))
+            Kopieren(datei, Path.Combine(ordner, Path.GetFileName(datei)))
+        Next
+        AddHandler AppDomain.CurrentDomain.ProcessExit, AddressOf Aufraeumen
+        AddHandler AppDomain.CurrentDomain.DomainUnload, AddressOf Aufraeumen
+    End Sub
+
+    Private Sub Kopieren(ByVal von As String, ByVal nach As String)
+        If File.Exists(nach) Then Return
+        File.Copy(von, nach)
+        angelegt.Add(nach)
+    End Sub
+
+    Private Sub Aufraeumen(ByVal sender As Object, ByVal e As EventArgs)
+        For i As Integer = angelegt.Count - 1 To 0 Step -1
+            Try
+                If File.Exists(angelegt(i)) Then File.Delete(angelegt(i)) Else If Directory.Exists(angelegt(i)) Then Directory.Delete(angelegt(i), True)
+            Catch
+            End Try
+        Next
+        angelegt.Clear()
+    End Sub
+End Module
