@@ -302,16 +302,15 @@ namespace SysaVo.ChartFX
             // Apply margins to client area
             if(bDCTDisplay)
             {
-                // Compact margins cut across the bar: height for horizontal docks, width for
-                // vertical ones.
+                // Compact margins lie across the bar: height for horizontal docks, width for
+                // vertical ones. The compact client already has its own size (GetCompactDisplay)
+                // and the bar's layout added the margins to it (gk), so they only move it.
                 if(bHorz)
 				{
 					rClient.Y += sizeMargins.Height;
-					rClient.Height -= sizeMargins.Height + sbMargins.Height;
 				} else if(bVert)
 				{
 					rClient.X += sizeMargins.Width;
-					rClient.Width -= sizeMargins.Width + sbMargins.Width;
 				}
 
 				Padding.InflateRectangle(ref rClient);
