@@ -311,8 +311,9 @@ namespace SysaVo.ChartFX.Base
 		RightEdge = 1L << 26,
 		LeftEdge = 1L << 27,
 		AlwaysPaintBottom3D = 1L << 28,
-		F3 = 1L << 29,
-		F34 = 1L << 30,
+		// the faces of a ribbon (a line or area edge in depth): its top, and top and bottom
+		F3 = Top,
+		F34 = Top | Bottom,
 		None = 0,
 		ClusterSep = 1L << 32,
 		Cap = 1L << 33,
