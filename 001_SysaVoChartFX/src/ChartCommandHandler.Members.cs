@@ -246,10 +246,11 @@ namespace SysaVo.ChartFX
 			ChartBarHelper.UpdateBarType(chart, true, !ChartBarHelper.IsBarVisible(client), client, type);
 		}
 
+		/// <summary>The chart's own printer, with its page settings.</summary>
 		private Printer GetPrinter()
 		{
 			if (m_printer == null)
-				m_printer = new Printer(chart);
+				m_printer = chart.Printer;
 			return m_printer;
 		}
 

@@ -510,8 +510,16 @@ namespace SysaVo.ChartFX
 		LightBack = 4,
 	}
 
+	// the point label alignment is kept as DT (AttributesBase.m_wLabelAlign) and cast to this
+	[Flags]
 	public enum LabelAlign
 	{
+		Right = 0x1,
+		Left = 0x2,
+		VCenter = 0x40,
+		Center = 0x80,
+		Top = 0x100,
+		Bottom = 0x200,
 	}
 
 	[Flags]

@@ -339,6 +339,13 @@ namespace SysaVo.ChartFX
 
 		public override void EndPaint() 
 		{
+			// the brushes and pens the provider made for the last series
+			if (m_provider != null)
+			{
+				m_provider.PopBrush(false);
+				m_provider.PopPen(false);
+			}
+
 			if (m_brushClipped != null)
 			{
 				m_brushClipped.Dispose();
