@@ -85,9 +85,17 @@ namespace SysaVo.ChartFX
 			}
 
 			// A docked bar keeps its place too (PaintBar with the Height flag paints there); its
-			// size stays the wanted one, so that a hand-set extent survives a small window.
+			// extent across stays the wanted one, so that a hand-set extent survives a small
+			// window.
 			if (!bFloat)
+			{
 				DockedSize.Location = rBar.Location;
+				// along its side a docked bar takes what the side has (a bitmap paints it there)
+				if (bVert)
+					DockedSize.Height = rBar.Height;
+				else
+					DockedSize.Width = rBar.Width;
+			}
 			e.m_rect = r;
 			e.m_rectLastBar = rBar;
 			e.m_rectLastBarClient = rBar;

@@ -557,6 +557,10 @@ namespace SysaVo.ChartFX
 				this.ToggleTitle(false);
 
 			pi.paintBar = paintBar | PaintBar.IsInNCPaintTempFlag | PaintBar.IsBitmapPaint;
+			// into a bitmap the bars are drawn here, border and client, at their docked places
+			// (on screen they are child controls that paint themselves)
+			if ((paintBar & PaintBar.IsBitmapPaint) != 0)
+				pi.paintBar |= PaintBar.BorderAndClient | PaintBar.Height;
 			if (bFillDraw)
 				pi.paintBar |= PaintBar.IsFrameBack;
 			pi.r = r;
