@@ -326,22 +326,32 @@ namespace SysaVo.ChartFX
                 // Compact bars take the whole gap on one side; others split it, e.g. a gap of 10
                 // moves the client 5 in and shrinks it by 10.
                 nSB= bDCTDisplay ? n : n / 2;
-                // A compact client already has its own size (GetCompactDisplay) and the bar's
-                // layout added the gap to it (gk): the gap only moves it, so that it stays on the
-                // side facing the chart.
+                // A compact client already has its own size and place across the bar
+                // (GetCompactDisplay) and the bar's layout added the gap to it (gk): it is only
+                // kept out of the gap, which stays on the side facing the chart.
                 bool bFarDock = (Dock & BottomDock) != 0;
                 if(bHorz)
                 {
                     if(!bDCTDisplay)
+                    {
                         rClient.Height -= n;
-                    if(!bDCTDisplay || bFarDock)
                         rClient.Y += nSB;
+                    }
+                    else if(bFarDock)
+                        rClient.Y = Math.Max(rClient.Y, pi.r.Y + n + sizeMargins.Height);
+                    else
+                        rClient.Y = Math.Min(rClient.Y, pi.r.Bottom - n - sbMargins.Height - rClient.Height);
                 } else if(bVert)
                 {
                     if(!bDCTDisplay)
+                    {
                         rClient.Width -= n;
-                    if(!bDCTDisplay || bFarDock)
                         rClient.X += nSB;
+                    }
+                    else if(bFarDock)
+                        rClient.X = Math.Max(rClient.X, pi.r.X + n + sizeMargins.Width);
+                    else
+                        rClient.X = Math.Min(rClient.X, pi.r.Right - n - sbMargins.Width - rClient.Width);
                 }
             }
 

@@ -297,7 +297,8 @@ namespace SysaVo.ChartFX.Base
 			if (data == null || !data.Values.HasData || nSeries >= data.Series || nPoint >= data.Points)
 				return string.Empty;
 			double d = ((IDataArray) data.Values)[nSeries, nPoint];
-			return SeriesData.IsEmptyValue(d) ? string.Empty : d.ToString(Culture);
+			// six significant digits fit a cell; measured values carry many more
+			return SeriesData.IsEmptyValue(d) ? string.Empty : d.ToString("G6", Culture);
 		}
 
 		internal bool GetCell(int x, int y, out int nSeries, out int nPoint)

@@ -12,8 +12,8 @@ namespace SysaVo.ChartFX.GalleryObj
 	public sealed class Area :IGalleryType
 	{
 		/// <summary>
-		/// The previous point of the series being painted: m_xyLast its x, m_yLast its value and
-		/// m_yFirst its base pixel. The others are never read by this class.
+		/// m_points holds the previous point of each series (its x and value pixel), m_lastBase
+		/// its base pixel. The others are never read by this class.
 		/// </summary>
 		private int m_xyFirst;
 		private int m_yFirst;
@@ -21,6 +21,7 @@ namespace SysaVo.ChartFX.GalleryObj
 		private int m_yLast;
 		private IntPoint[] m_points;
 		private double m_dLastValue;
+		private int[] m_lastBase;
 
 		#region IGalleryType Interface
 
@@ -212,15 +213,23 @@ namespace SysaVo.ChartFX.GalleryObj
 				// a segment from the series' previous point (its x, value and base pixels) to
 				// this one: PaintArea takes the value and base of each end as Cube's sloped box
 				// reads them (left edge yOld..lCur, right edge yCur..lOld)
-				if (paintBase.m_nCurVal != paintBase.m_nFirstVal)
+				// (the series may be walked point by point, so each keeps its own)
+				if (paintBase.m_nCurVal != paintBase.m_nFirstVal && m_points != null && paintBase.m_nCurSer < m_points.Length)
+				{
+					IntPoint last = m_points[paintBase.m_nCurSer];
 					PaintArea(paintBase, 
-						m_xyLast, m_yLast,
+						last.X, last.Y,
 						paintBase.m_xyIndex, paintBase.m_xyValue,
-						m_yFirst, paintBase.m_xyZero, fDir);
+						m_lastBase[paintBase.m_nCurSer], paintBase.m_xyZero, fDir);
+				}
 			}
-			m_xyLast = paintBase.m_xyIndex;
-			m_yLast = paintBase.m_xyValue;
-			m_yFirst = paintBase.m_xyZero;
+			if (m_points == null || paintBase.m_nCurSer >= m_points.Length)
+			{
+				m_points = new IntPoint[paintBase.m_nCurSer + 1 + paintBase.m_nLastSer];
+				m_lastBase = new int[m_points.Length];
+			}
+			m_points[paintBase.m_nCurSer] = new IntPoint(paintBase.m_xyIndex, paintBase.m_xyValue);
+			m_lastBase[paintBase.m_nCurSer] = paintBase.m_xyZero;
 			paintBase.m_xyValue += paintBase.m_xyIncre;
 			paintBase.GetPointPos();
 			
