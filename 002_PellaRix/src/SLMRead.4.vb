@@ -340,6 +340,51 @@ Partial Public Class SLMRead
         dtauswerten()
     End Sub
 
+    ''' <summary>
+    ''' Nach dem USB-Download: die .tel-Datei (die Bytes des Geräts ab dem ersten 40er-Block, NUL
+    ''' für nicht gelesene Bytes) an LF in Zeilen teilen, CR und NUL herausnehmen und die Zeilen
+    ''' wie beim RS232-Lesen (lese) in dteinlesen legen; dann auswerten.
+    ''' </summary>
+    Sub dtauswerten()
+        Dim inhalt As String
+        Dim telezeile As String
+        Dim tabellenzeile As DataRow
+        Try
+            Try
+                Me.Invoke(Updateverarbeite) 'Anzeige
+            Catch ex As Exception
+
+            End Try
+            dterstellen() 'Tabellen neu anlegen
+            inhalt = System.IO.File.ReadAllText(telegrammdatei + ".tel")
+            For Each telezeile In inhalt.Split(ControlChars.Lf)
+                telezeile = telezeile.Replace(ControlChars.Cr, "").Replace(ControlChars.NullChar, "")
+                If telezeile.Length > 0 Then
+                    tabellenzeile = dteinlesen.NewRow
+                    tabellenzeile.Item("strEingelesen") = telezeile
+                    dteinlesen.Rows.Add(tabellenzeile)
+                End If
+            Next
+            auswerten(dteinlesen, baudrate)
+        Catch ex As Exception
+            MessageBox.Show("Error(1) : " & res.Read_ResX(language, 347) & ex.Message)
+        End Try
+    End Sub
+
+    ''' <summary>
+    ''' Verbindung zu: nach einer Übertragung die HID-Verbindung schließen und die Anzeige des
+    ''' Lesens zurücksetzen.
+    ''' </summary>
+    Sub verbindungzu()
+        status = HidUart_Close(intdeviceID) ' usb schließen close
+        usbliest = False
+        pblesen.Value = 0
+        ReadStart.Text = res.Read_ResX(language, 535)
+        lblconect.Text = res.Read_ResX(language, 461)
+        lblconect.ForeColor = Color.Black
+        lblconect.Location = New Point(CInt(Panel1.Bounds.Width / 2 - lblconect.Width / 2), CInt(Panel1.Bounds.Height / 2 - lblconect.Height / 2))
+    End Sub
+
 
     ''' <summary>
     ''' Runs the same leseThread reader through the BackgroundWorker.

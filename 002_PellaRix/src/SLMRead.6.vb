@@ -280,8 +280,14 @@ Partial Public Class SLMRead
             End If
 
 
-            ' datum, stunde, minute and sekunde are assigned only inside the USB branch above.
+            ' datum, stunde, minute and sekunde were assigned only inside the USB branch above, so
+            ' this branch always failed at datum.Remove; they are filled here as well.
             If boolrs232 = True Then
+                zeit = (System.DateTime.Now)
+                datum = zeit.ToString("dd.MM.yyyy HH:mm:ss")
+                stunde = zeit.ToString("HH")
+                minute = zeit.ToString("mm")
+                sekunde = zeit.ToString("ss")
                 Try 'clock
                     If SerialPort1.IsOpen = False Then 'clock
                         ' cboBR.Text is converted implicitly to Integer. Non-numeric text throws,
@@ -643,6 +649,74 @@ Partial Public Class SLMRead
             System.Windows.Forms.MessageBox.Show(PellaRix.res.Read_ResX(PellaRix.language, 345))
         End Try
 
+    End Sub
+
+    ''' <summary>
+    ''' Uhr des MelteVo lesen: "R" senden, die Antwort "#R" + ddMMyyHHmmss lesen und die Uhrzeit
+    ''' wie btnset anzeigen; über USB wie über die serielle Schnittstelle.
+    ''' </summary>
+    Private Sub btnreadclock_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles btnreadclock.Click
+        Dim sendCMD As Byte = &H52 ' R
+        Dim response As String = ""
+        Dim antwort As String
+        Dim dummy As Integer = -1
+        Dim z As Integer = 0
+        Dim zeit2 As DateTime
+
+        Try
+            If boolusb = True Then
+                VerbindungErstellen()
+                baudrate = cboBR.Text
+                UsbBaudEinstellen(baudrate)
+                status = HidUart_SetTimeouts(intdeviceID, 500, 500)
+                status = HidUart_FlushBuffers(intdeviceID, True, True)
+                status = HidUart_Write(intdeviceID, sendCMD, 1, bytes) 'send CMD
+
+                ' Byte für Byte lesen, bis "R" und die 12 Ziffern danach da sind.
+                Do
+                    readBuffer = &H0
+                    status = HidUart_Read(intdeviceID, readBuffer, 1, bytes)
+                    If bytes = 1 Then
+                        response = response & Convert.ToChar(readBuffer)
+                    End If
+                    dummy = response.IndexOf("R")
+                    z = z + 1
+                Loop Until (dummy > -1 And response.Length > dummy + 12) Or status = 18 Or z >= 40
+
+                If dummy > -1 And response.Length > dummy + 12 Then
+                    zeit2 = CDate(response.Substring(dummy + 1, 2) & "." & response.Substring(dummy + 3, 2) & "." & response.Substring(dummy + 5, 2) & " " & response.Substring(dummy + 7, 2) & ":" & response.Substring(dummy + 9, 2) & ":" & response.Substring(dummy + 11, 2))
+                    ReadResult.AppendText(Chr(13) & Chr(10) & PellaRix.res.Read_ResX(PellaRix.language, 399) & " " & zeit2 & Chr(13) & Chr(10))
+                Else
+                    ReadResult.AppendText(Chr(13) & Chr(10) & PellaRix.res.Read_ResX(PellaRix.language, 345))
+                End If
+
+                Me.Invoke(CType(verbzu, MethodInvoker))
+            End If
+
+            If boolrs232 = True Then
+                If SerialPort1.IsOpen = False Then
+                    baudrate = cboBR.Text
+                    port = cboPorts.Text
+                    SerialPort1.BaudRate = baudrate
+                    SerialPort1.PortName = port
+                    SerialPort1.Open()
+                End If
+                SerialPort1.Write("R")
+                Do
+                    ' Ohne Antwort wirft ReadLine nach 1000 ms; das Catch unten meldet 345.
+                    SerialPort1.ReadTimeout = 1000
+                    antwort = SerialPort1.ReadLine()
+                Loop Until antwort.IndexOf("R") = 1 And antwort.Length > 13
+
+                zeit2 = CDate(antwort.Substring(2, 2) & "." & antwort.Substring(4, 2) & "." & antwort.Substring(6, 2) & " " & antwort.Substring(8, 2) & ":" & antwort.Substring(10, 2) & ":" & antwort.Substring(12, 2))
+                ReadResult.AppendText(Chr(13) & Chr(10) & PellaRix.res.Read_ResX(PellaRix.language, 399) & " " & zeit2 & Chr(13) & Chr(10))
+                SerialPort1.Close()
+            End If
+
+        Catch ex As Exception
+            SerialPort1.Close()
+            System.Windows.Forms.MessageBox.Show(PellaRix.res.Read_ResX(PellaRix.language, 345), "Clock")
+        End Try
     End Sub
 
     ''' <summary>

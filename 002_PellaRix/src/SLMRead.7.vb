@@ -41,6 +41,40 @@ Partial Public Class SLMRead
     End Sub
 
     ''' <summary>
+    ''' Gerät suchen: über die HID-Brücke verbinden und melden, welcher MelteVo gefunden wurde
+    ''' (Produkt, Seriennummer, VID/PID). Die Verbindung bleibt offen; "Auslesen starten" ohne
+    ''' manuelle Einstellung liest über sie.
+    ''' </summary>
+    Function Verbinden() As String
+        Dim offen As Boolean = False
+        Dim geraet As Integer
+        Dim produkt As String = Space(260)
+        Dim seriennr As String = Space(260)
+        Dim dvid, dpid, drn As Integer
+        Dim meldung As String
+
+        If VerbindungErstellen() = False Then 'kein Gerät gefunden
+            lblconect.Text = res.Read_ResX(language, 463)
+            lblconect.ForeColor = Color.Red
+            Return res.Read_ResX(language, 463)
+        End If
+        geraet = i 'Index des geöffneten Geräts aus VerbindungErstellen
+        status = HidUart_IsOpened(intdeviceID, offen)
+
+        ' Die Texte werden in die übergebenen Strings geschrieben und mit NUL beendet.
+        status = HidUart_GetString(geraet, 0, "", produkt, 6)
+        If produkt.IndexOf(Chr(0)) > -1 Then produkt = produkt.Substring(0, produkt.IndexOf(Chr(0)))
+        status = HidUart_GetString(geraet, 0, "", seriennr, 4)
+        If seriennr.IndexOf(Chr(0)) > -1 Then seriennr = seriennr.Substring(0, seriennr.IndexOf(Chr(0)))
+        status = HidUart_GetAttributes(geraet, 0, 0, dvid, dpid, drn)
+
+        meldung = res.Read_ResX(language, 341) & ": " & offen & vbCrLf & produkt.Trim & vbCrLf & "Serial: " & seriennr.Trim & vbCrLf & "VID " & Hex(dvid) & "  PID " & Hex(dpid) & "  Release " & Hex(drn)
+        lblconect.Text = produkt.Trim
+        lblconect.ForeColor = Color.Green
+        Return meldung
+    End Function
+
+    ''' <summary>
     ''' Manual mode unlocks the connection settings and blocks ReadStart; btnmanulese stays enabled
     ''' in both states. cbmanu uses the same logic.
     ''' </summary>
@@ -112,6 +146,33 @@ Partial Public Class SLMRead
         Me.Refresh()
 
 
+    End Sub
+
+    ''' <summary>
+    ''' Meldungen während des Lesens im ReadResult (für Me.Invoke aus den Lesethreads).
+    ''' </summary>
+    Sub updateReadres()
+        Me.ReadResult.AppendText(vbCrLf & strlese)
+    End Sub
+
+    Sub updateReadres2()
+        Me.ReadResult.AppendText(".")
+    End Sub
+
+    Sub updateReadres3()
+        Me.ReadResult.AppendText(vbCrLf & res.Read_ResX(language, 343))
+    End Sub
+
+    Sub updateReadreslesestart()
+        Me.ReadResult.AppendText(vbCrLf & strlesevorgang)
+    End Sub
+
+    Sub updateReadresschreibe()
+        Me.ReadResult.AppendText(vbCrLf & strschreibe)
+    End Sub
+
+    Sub updateReadresverarbeite()
+        Me.ReadResult.AppendText(vbCrLf & strverarbeite)
     End Sub
 
     Private Sub cbmanu_CheckedChanged(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles cbmanu.CheckedChanged

@@ -167,26 +167,32 @@ Public Class frmAnlagenueber
             For Each s In portarray
 
                 ' Each candidate port gets 3 seconds to send a line. The first one sending more
-                ' than 3 characters is taken and left open.
+                ' than 3 characters is taken and left open. A port that cannot be opened or stays
+                ' silent ended the whole search in the outer Catch (and one that sent a short line
+                ' stayed open and blocked the rest); it is now closed and the next one tried.
                 If SerialPort1.IsOpen = False Then
+                    Try
 
-                    SerialPort1.ReadTimeout = 3000
-                    'SerialPort auswählen
-                    SerialPort1.PortName = portarray(i)
-                    'BaudRate einstellen
-                    SerialPort1.BaudRate = 115200
-                    'Port öffnen
-                    SerialPort1.Open()
+                        SerialPort1.ReadTimeout = 3000
+                        'SerialPort auswählen
+                        SerialPort1.PortName = portarray(i)
+                        'BaudRate einstellen
+                        SerialPort1.BaudRate = 115200
+                        'Port öffnen
+                        SerialPort1.Open()
 
-                    Dim result = SerialPort1.ReadLine()
+                        Dim result = SerialPort1.ReadLine()
 
-                    If result.Length > 3 Then
-                        cbports.Text = portarray(i)
-                        ' i is raised before Exit For so that portarray(i - 1) below names the
-                        ' matched port. If nothing matches, it names the last port.
-                        i = i + 1
-                        Exit For
-                    End If
+                        If result.Length > 3 Then
+                            cbports.Text = portarray(i)
+                            ' i is raised before Exit For so that portarray(i - 1) below names the
+                            ' matched port. If nothing matches, it names the last port.
+                            i = i + 1
+                            Exit For
+                        End If
+                    Catch ex As Exception
+                    End Try
+                    SerialPort1.Close() 'stumm: nächsten Port versuchen
 
                 End If
 
@@ -231,9 +237,13 @@ Public Class frmAnlagenueber
                 Dim oExcelApp, objWorkBook As Object
                 oExcelApp = CreateObject("Excel.Application")
                 objWorkBook = oExcelApp.Workbooks.Add
+                ' The reading goes over the clipboard as in the table export (frmPellaRix.10.vb);
+                ' the file name belonged to SaveAs, not to Paste: with it there, nothing was pasted
+                ' and the workbook was saved under Excel's default name.
+                System.Windows.Forms.Clipboard.SetDataObject(Date.Now & vbTab & Ptot & vbTab & Tmes)
                 objWorkBook.Worksheets(1).Range("A1").Select()
-                objWorkBook.Worksheets(1).Paste(exceldateiname)
-                objWorkBook.SaveAs()
+                objWorkBook.Worksheets(1).Paste()
+                objWorkBook.SaveAs(exceldateiname)
                 objWorkBook = Nothing
                 oExcelApp.Quit()
                 oExcelApp = Nothing

@@ -148,7 +148,7 @@ Partial Public Class frmPellaRix
         Me.Update()
     End Sub
 
-    Private Sub btnMeltevo_auslesen_Click(ByVal sender As System.Object, ByVal e As System.EventArgs)
+    Private Sub btnMeltevo_auslesen_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles btnMeltevo_auslesen.Click
         ' Results are marked as not computed and the buttons stay off while readings are fetched.
         berechnetOK = False
         buttonKickOff()
