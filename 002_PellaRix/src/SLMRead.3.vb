@@ -284,6 +284,10 @@ Partial Public Class SLMRead
 
             Dim zaehlerT As Integer = 0
             Dim r As Integer = 0
+            ' rbzaehler and boolrb are module globals: a second read-out in the same session went on
+            ' counting from the first one and rewound its start too far, so both start afresh here.
+            rbzaehler = 0
+            boolrb = False
             Dim intTemperatur As Integer
             Dim stellen As Integer
             Dim tabZeile As DataRow

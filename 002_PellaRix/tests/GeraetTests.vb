@@ -1,0 +1,243 @@
+Imports System.IO
+Imports System.Reflection
+
+' Mono's WinForms (ResXResourceReader, form construction) is not thread-safe: test classes that
+' build the program's forms at the same time failed now and then ("Item has already been added").
+<Assembly: CollectionBehavior(DisableTestParallelization:=True)>
+
+''' <summary>
+''' Das Messgerät: Auslesen über USB (Stand-in der HID-Brücke, libSLABHIDtoUART.so neben den
+''' Tests), Auswerten der Zeilen, Einstellen; die serielle Schnittstelle über den Stand-in
+''' stubs/serialdevice (braucht root und LD_PRELOAD=…/stubs/serialdevice/libptymodem.so).
+''' Meldungsfenster des Programms werden von <see cref="Meldungen"/> geschlossen und gesammelt.
+''' </summary>
+Public Class GeraetTests
+
+    ' Aufgezeichnet vom Stand-in (ring.txt: 6 Werte, 6 min, Ringspeicher, 2 Werte vor dem #T), so
+    ' wie ReadLine der seriellen Schnittstelle sie liefert (mit CR am Ende).
+    Private Shared ReadOnly Ringzeilen() As String = {
+        "#S04010D54002A", "#I00601", "#P8000101010100000000000000001", "#D000FFF", "#D00CFF6",
+        "#T150126082400", "#D0FA800", "#D3E87FF", "#D0070FA", "#DFFFF33", "#E0006"}
+
+    Private Shared Function Lesefenster() As SLMRead
+        Testumgebung.Starten()
+        language = "de"
+        propfad = Path.GetDirectoryName(Application.ExecutablePath)
+        ' wie nach dem Start des Programms auf Deutsch (read_Language)
+        Threading.Thread.CurrentThread.CurrentCulture = New Globalization.CultureInfo("de-DE")
+        Dim f As New SLMRead()
+        Dim h As IntPtr = f.Handle 'Invoke läuft damit auf diesem Thread
+        f.dterstellen()
+        ' dateiladen gibt die Datei an das Hauptfenster dieses Threads weiter
+        Dim haupt As frmPellaRix = PellaRix.My.MyProject.Forms.frmPellaRix
+        If haupt.table Is Nothing Then haupt.table = New DataTable()
+        Return f
+    End Function
+
+    Private Shared Sub Aufraeumen()
+        PellaRix.My.MyProject.Forms.frmPellaRix.tmrStartLaden.Enabled = False
+    End Sub
+
+    Private Shared Function Ordner() As String
+        Dim pfad As String = Path.Combine(Path.GetTempPath(), "pellarix-geraet-" & Guid.NewGuid().ToString("N"))
+        Directory.CreateDirectory(pfad)
+        Return pfad
+    End Function
+
+    Private Shared Function Messdaten(ByVal sld As String) As List(Of String)
+        Dim zeilen() As String = File.ReadAllLines(sld)
+        Return zeilen.Skip(24).ToList()
+    End Function
+
+    Private Shared Sub Klicken(ByVal f As SLMRead, ByVal handler As String)
+        GetType(SLMRead).GetMethod(handler, BindingFlags.NonPublic Or BindingFlags.Instance).Invoke(f, {f, EventArgs.Empty})
+    End Sub
+
+    <Fact>
+    Public Sub UsbAuslesenSchreibtDieWerteDesGeraets()
+        Dim dir As String = Ordner()
+        Dim sld As String = Path.Combine(dir, "usb.sld")
+        Environment.SetEnvironmentVariable("PELLARIX_HID_READ_WAIT_MS", "20")
+        Using m As New Meldungen()
+            Dim f As SLMRead = Lesefenster()
+            f.baudrate = 115200
+            Assert.True(f.VerbindungErstellen())
+            f.filename = sld
+            f.leseUSB(sld)
+            Aufraeumen()
+            Assert.Empty(m.Texte)
+        End Using
+
+        ' device-data.txt liegt neben den Tests: die Werte, die der Stand-in sendet
+        Dim werte As New List(Of String)
+        Dim inWerten As Boolean = False
+        For Each zeile As String In File.ReadAllLines(Path.Combine(AppDomain.CurrentDomain.BaseDirectory, "device-data.txt"))
+            If inWerten AndAlso zeile.Trim <> "" AndAlso Not zeile.StartsWith("#") Then
+                Dim teile() As String = zeile.Split({" "c}, StringSplitOptions.RemoveEmptyEntries)
+                werte.Add(vbTab & CInt(teile(0)) & vbTab & CDec(Val(teile(1))))
+            End If
+            If zeile.StartsWith("values:") Then inWerten = True
+        Next
+        Dim kopf() As String = File.ReadAllLines(sld)
+        Assert.Equal("Gerätenummer" & vbTab & "121234", kopf(2))
+        Assert.Equal("Datum" & vbTab & CStr(New Date(2026, 1, 15)), kopf(8))
+        Assert.Equal(240, werte.Count)
+        Assert.Equal(werte, Messdaten(sld))
+    End Sub
+
+    <Fact>
+    Public Sub AuswertenLiestSeriennummerIntervallNegativeTemperaturUndRingspeicher()
+        Dim dir As String = Ordner()
+        Dim tabelle As New DataTable()
+        tabelle.Columns.Add("strEingelesen", GetType(String))
+        For Each zeile As String In Ringzeilen
+            tabelle.Rows.Add(zeile & vbCr)
+        Next
+        Using m As New Meldungen()
+            Dim f As SLMRead = Lesefenster()
+            f.filename = Path.Combine(dir, "ring.sld")
+            f.auswerten(tabelle, 115200)
+            Aufraeumen()
+            Assert.Empty(m.Texte)
+
+            Assert.Equal("0401", f.deviceid)
+            Assert.Equal("34", f.Version)
+            Assert.Equal("0042", f.seriennummer) 'auf vier Stellen aufgefüllt
+            Assert.Equal(6, CInt(f.Intervall))
+            ' #T steht nach zwei Werten: der Ringspeicher setzt den Start vier Intervalle zurück
+            Assert.Equal(New DateTime(2026, 1, 15, 8, 0, 0), f.startdatum)
+            Assert.Equal(New DateTime(2026, 1, 15, 8, 36, 0), f.datumende)
+            Dim temperaturen As List(Of Decimal) = f.dtauswertung.Rows.Cast(Of DataRow).Select(Function(r) CDec(r("dblTemperatur"))).ToList()
+            Assert.Equal(New Decimal() {-0.1D, -1D, -204.8D, 204.7D, 25D, -20.5D}, temperaturen)
+            Dim leistung As List(Of Decimal) = f.dtauswertung.Rows.Cast(Of DataRow).Select(Function(r) CDec(r("dblPtotal"))).ToList()
+            Assert.Equal(New Decimal() {0D, 12D, 250D, 1000D, 7D, 4095D}, leistung)
+        End Using
+    End Sub
+
+    <Fact>
+    Public Sub DtauswertenNimmtDieZeilenAusDerTelDatei()
+        Dim dir As String = Ordner()
+        Dim sld As String = Path.Combine(dir, "ring.sld")
+        ' Aufgezeichnete .tel (USB): die Bytes ab dem ersten 40er-Block, NUL für nicht gelesene
+        File.WriteAllText(sld & ".tel", String.Join(vbCrLf, Ringzeilen) & vbCrLf & New String(ChrW(0), 19))
+        Using m As New Meldungen()
+            Dim f As SLMRead = Lesefenster()
+            f.filename = sld
+            f.telegrammdatei = sld
+            f.baudrate = 115200
+            f.dtauswerten()
+            Aufraeumen()
+            Assert.Empty(m.Texte)
+            Assert.Equal(Ringzeilen, f.dteinlesen.Rows.Cast(Of DataRow).Select(Function(r) CStr(r("strEingelesen"))).ToArray())
+        End Using
+        Assert.Equal({vbTab & "0" & vbTab & -0.1D, vbTab & "12" & vbTab & -1D, vbTab & "250" & vbTab & -204.8D,
+                      vbTab & "1000" & vbTab & 204.7D, vbTab & "7" & vbTab & 25D, vbTab & "4095" & vbTab & -20.5D}, Messdaten(sld))
+    End Sub
+
+    <Fact>
+    Public Sub EinstellenSendetDenGewaehltenRahmen()
+        Dim log As String = Path.Combine(Ordner(), "geraet.log")
+        Environment.SetEnvironmentVariable("PELLARIX_DEVICE_LOG", log)
+        Try
+            Using m As New Meldungen()
+                Dim f As SLMRead = Lesefenster()
+                f.boolusb = True
+                f.rbamorph.Checked = True
+                f.rbC.Checked = True
+                f.rb10sec.Checked = True
+                f.rbAutoOFF.Checked = True
+                f.rbdatenlogger.Checked = True
+                f.cbmessungstarten.Checked = True
+                Klicken(f, "btnkalib_Click")
+                Assert.Equal({res.Read_ResX(language, 467)}, m.Texte)
+            End Using
+        Finally
+            Environment.SetEnvironmentVariable("PELLARIX_DEVICE_LOG", Nothing)
+        End Try
+        Dim zeilen() As String = File.ReadAllLines(log)
+        ' W, neun "0", Sleep "1", Cell "0", amorph "2", "0", °C "0", "0", 10 s "3", "0", Auto-OFF "0"
+        Assert.Contains(zeilen, Function(z) z.StartsWith("settings: W000000000102000300 "))
+        Assert.Contains("measurement started: mode S (logger)", zeilen)
+    End Sub
+
+    <SeriellerStandIn>
+    Public Sub UhrStellenUeberDieSerielleSchnittstelle()
+        Dim dir As String = Ordner()
+        Dim log As String = Path.Combine(dir, "seriell.log")
+        Dim bereit As String = Path.Combine(dir, "bereit")
+        Dim link As String = "/dev/ttyUSB71"
+        Dim skript As String = Path.GetFullPath(Path.Combine(AppDomain.CurrentDomain.BaseDirectory, "..", "..", "..", "..", "..", "stubs", "serialdevice", "serialdevice.py"))
+        Dim geraet As Process = Process.Start(New ProcessStartInfo("python3", """" & skript & """ --link " & link & " --log """ & log & """ --ready """ & bereit & """") With {.UseShellExecute = False})
+        Try
+            Dim bis As DateTime = DateTime.Now.AddSeconds(10)
+            While Not File.Exists(bereit) AndAlso DateTime.Now < bis
+                Threading.Thread.Sleep(100)
+            End While
+            Using m As New Meldungen()
+                Dim f As SLMRead = Lesefenster()
+                f.boolrs232 = True
+                f.cboPorts.Items.Add(link)
+                f.cboPorts.SelectedIndex = 0
+                f.cboBR.Items.Add(115200)
+                f.cboBR.SelectedIndex = 0
+                Dim vorher As DateTime = DateTime.Now
+                Klicken(f, "btnset_Click")
+                Assert.Equal({"new date set"}, m.Texte)
+                Dim gestellt As String = File.ReadAllLines(log).Single(Function(z) z.StartsWith("clock set: "))
+                Dim uhr As DateTime = DateTime.ParseExact(gestellt.Substring(11, 17), "dd.MM.yy HH:mm:ss", Globalization.CultureInfo.InvariantCulture)
+                Assert.InRange(uhr, vorher.AddSeconds(-2), DateTime.Now.AddSeconds(2))
+            End Using
+        Finally
+            ' TERM: der Stand-in nimmt seinen Link wieder weg
+            Process.Start("kill", "-TERM " & geraet.Id).WaitForExit()
+            If Not geraet.WaitForExit(5000) Then geraet.Kill()
+        End Try
+    End Sub
+End Class
+
+''' <summary>
+''' Läuft nur als root (der Stand-in legt einen Link in /dev an) und mit LD_PRELOAD auf
+''' stubs/serialdevice/libptymodem.so (SerialPort.Open setzt DTR/RTS, was ein Pseudo-Terminal
+''' ablehnt); sonst übersprungen mit dieser Meldung.
+''' </summary>
+Public Class SeriellerStandInAttribute
+    Inherits FactAttribute
+    Public Sub New()
+        Dim preload As String = If(Environment.GetEnvironmentVariable("LD_PRELOAD"), "")
+        If Environment.UserName <> "root" Then
+            Skip = "serieller Stand-in: braucht root (Link in /dev)"
+        ElseIf Not preload.Contains("libptymodem.so") Then
+            Skip = "serieller Stand-in: Testlauf mit LD_PRELOAD=<repo>/stubs/serialdevice/libptymodem.so starten (make -C stubs/serialdevice)"
+        End If
+    End Sub
+End Class
+
+''' <summary>
+''' Schließt die Meldungsfenster (MessageBox) des Programms, solange es besteht, und sammelt ihre
+''' Texte; die Zeitgeber-Ticks kommen in der Nachrichtenschleife des Meldungsfensters.
+''' </summary>
+Friend Class Meldungen
+    Implements IDisposable
+    Private WithEvents uhr As New System.Windows.Forms.Timer With {.Interval = 100}
+    Friend ReadOnly Texte As New List(Of String)
+
+    Friend Sub New()
+        uhr.Start()
+    End Sub
+
+    Private Sub uhr_Tick(ByVal sender As Object, ByVal e As EventArgs) Handles uhr.Tick
+        For Each f As Form In Application.OpenForms.Cast(Of Form).ToList()
+            If f.GetType().Name = "MessageBoxForm" AndAlso f.Visible AndAlso f.Tag Is Nothing Then
+                f.Tag = "gesehen"
+                Dim feld As FieldInfo = f.GetType().GetField("msgbox_text", BindingFlags.NonPublic Or BindingFlags.Instance)
+                Texte.Add(CStr(feld.GetValue(f)))
+                f.Close()
+            End If
+        Next
+    End Sub
+
+    Public Sub Dispose() Implements IDisposable.Dispose
+        uhr.Stop()
+        uhr.Dispose()
+    End Sub
+End Class
