@@ -94,11 +94,16 @@ Public Class GeraetTests
             tabelle.Rows.Add(zeile & vbCr)
         Next
         Using m As New Meldungen()
-            Dim f As SLMRead = Lesefenster()
-            f.filename = Path.Combine(dir, "ring.sld")
-            f.auswerten(tabelle, 115200)
-            Aufraeumen()
-            Assert.Empty(m.Texte)
+            ' zweimal, wie zwei Auslesungen in einer Sitzung (jede mit neuem Lesefenster)
+            Dim f As SLMRead = Nothing
+            For auslesung As Integer = 1 To 2
+                f = Lesefenster()
+                f.filename = Path.Combine(dir, "ring.sld")
+                f.auswerten(tabelle, 115200)
+                Aufraeumen()
+                Assert.Empty(m.Texte)
+                Assert.Equal(New DateTime(2026, 1, 15, 8, 0, 0), f.startdatum)
+            Next
 
             Assert.Equal("0401", f.deviceid)
             Assert.Equal("34", f.Version)
