@@ -173,23 +173,23 @@ Public Class frmAnlagenueber
                 If SerialPort1.IsOpen = False Then
                     Try
 
-                        SerialPort1.ReadTimeout = 3000
-                        'SerialPort auswählen
-                        SerialPort1.PortName = portarray(i)
-                        'BaudRate einstellen
-                        SerialPort1.BaudRate = 115200
-                        'Port öffnen
-                        SerialPort1.Open()
+                    SerialPort1.ReadTimeout = 3000
+                    'SerialPort auswählen
+                    SerialPort1.PortName = portarray(i)
+                    'BaudRate einstellen
+                    SerialPort1.BaudRate = 115200
+                    'Port öffnen
+                    SerialPort1.Open()
 
-                        Dim result = SerialPort1.ReadLine()
+                    Dim result = SerialPort1.ReadLine()
 
-                        If result.Length > 3 Then
-                            cbports.Text = portarray(i)
-                            ' i is raised before Exit For so that portarray(i - 1) below names the
-                            ' matched port. If nothing matches, it names the last port.
-                            i = i + 1
-                            Exit For
-                        End If
+                    If result.Length > 3 Then
+                        cbports.Text = portarray(i)
+                        ' i is raised before Exit For so that portarray(i - 1) below names the
+                        ' matched port. If nothing matches, it names the last port.
+                        i = i + 1
+                        Exit For
+                    End If
                     Catch ex As Exception
                     End Try
                     SerialPort1.Close() 'stumm: nächsten Port versuchen
