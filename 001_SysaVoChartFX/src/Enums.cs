@@ -179,7 +179,7 @@ namespace SysaVo.ChartFX
 		Exemption = 1L << 27,
 		XY = 1L << 28,
 		Categorized = 1L << 29,
-		Polar = 1L << 30,
+		Polar = Gallery3D,			// the line and Pareto painting test this bit for the 3D ribbon
 		InternalBorder = 1L << 31,
 		Radar = 1L << 32,
 		Pie3D = 1L << 33,

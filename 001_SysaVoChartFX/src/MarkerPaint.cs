@@ -166,6 +166,9 @@ namespace SysaVo.ChartFX
 				// 100*400/200 = 200.
 				if (chart.ade.m_nGallery == Gallery.Pie)
 				{
+					// The chart's own 3D setting decides whether the pie has a side wall.
+					if ((baseAttributes.m_dwTypeMask & ChartType.Z) != 0)
+						baseAttributes.m_dwTypeMask |= ChartType.Pie3D;
 					m_px3D = m_px3D.Clone();
 					m_px3D.Show3D = true;
 					m_px3D.AngleX = 90;

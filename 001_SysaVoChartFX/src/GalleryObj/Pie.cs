@@ -186,9 +186,10 @@ namespace SysaVo.ChartFX.GalleryObj
 			voidRadius = 0;
 			if (paint.IsType(ChartType.Pie3D))
 			{
-				// The 3D depth follows the X angle folded into the range 0 to 85. Example: 200
-				// becomes 160, then 20.
-				int view = paint.m_px3D.Show3DView ? paint.m_px3D.AngleX : 40;
+				// The 3D depth follows the chart's X angle (the pie itself is seen straight on)
+				// folded into the range 0 to 85. Example: 200 becomes 160, then 20.
+				I3DX chart3D = ((MarkerPaint)paint).chart.abz;
+				int view = chart3D.Show3DView ? chart3D.AngleX : 40;
 				if (view > 180)
 					view = 360 - view;
 				if (view >= 90)
