@@ -70,7 +70,8 @@ namespace SysaVo.ChartFX
 		{
 			// Initialize the bar
 			BarHost.DrawingArea = true;
-			((SysaVo.ChartFX.Base.IBarClient)BarHost).Docked = Docked.Top|Docked.Right|Docked.Limits;
+			// At the right; Top would add the horizontal bit and lay the bar out as a top bar.
+			((SysaVo.ChartFX.Base.IBarClient)BarHost).Docked = Docked.Right|Docked.Limits;
 			((SysaVo.ChartFX.Base.IBarClient)BarHost).AutoSize = true;
 			BarHost.Compact = true;
 			BarHost.ToolBorder = 0;
@@ -950,7 +951,7 @@ namespace SysaVo.ChartFX
 			set {((SysaVo.ChartFX.Base.IBarClient)BarHost).AutoSize = value;}
 		}
 
-		[EldevexDescription("LegendBoxBase.Docked"), DefaultValue(Docked.Top | Docked.Right | Docked.Limits), NotifyParentProperty(true)]
+		[EldevexDescription("LegendBoxBase.Docked"), DefaultValue(Docked.Right | Docked.Limits), NotifyParentProperty(true)]
 		public Docked Docked 
 		{
 			get {return ((SysaVo.ChartFX.Base.IBarClient)BarHost).Docked;}

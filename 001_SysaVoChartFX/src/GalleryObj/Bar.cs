@@ -216,6 +216,12 @@ namespace SysaVo.ChartFX.GalleryObj
 
 			// Paint the bar
 
+			// A 3D stacked bar names its end caps Back/Front (Up/Down once horizontal); the
+			// renderer's caps are Top/Bottom, which a horizontal bar shows as its long sides.
+			if ((fDir & Face.Side) == Face.Side && (fDir & Face.All3D) != Face.All3D)
+				fDir |= paintBase.m_scaleInfo.m_bHorizontal ? Face.Top | Face.Bottom :
+					((fDir & Face.Back) != 0 ? Face.Top : 0) | ((fDir & Face.Front) != 0 ? Face.Bottom : 0);
+
 			if (paintBase.m_attributesThis.m_nCylSides != 0)
             {
 				// While detecting, cylinders are drawn with only 4 sides, which keeps hit-testing
