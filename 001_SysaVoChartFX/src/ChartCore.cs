@@ -65,7 +65,10 @@ namespace SysaVo.ChartFX
 		internal ChartProp Prop;
 		internal I3DX abz;
 		internal ChartLicense act;
-		internal ChartStyle m_ChartStyle;
+		// The bits that let the properties dialog offer 3D, rotation, the gallery, gridlines and the
+		// scale (min, max, step, log); no other code reads them.
+		internal const ChartStyle DialogStyle = (ChartStyle) 0x2000 | ChartStyle.UseDefaultGalleryForSeries | ChartStyle.XY | ChartStyle.NoRange | ChartStyle.Stacked | ChartStyle.TickMarks | (ChartStyle) 0x2000000;
+		internal ChartStyle m_ChartStyle = DialogStyle;
 		internal ChartStyleEx m_ChartStyleEx;
 		internal IAdornment acz;
 		internal Color InsideColor = Color.White;
@@ -86,7 +89,8 @@ namespace SysaVo.ChartFX
 		internal string acg;
 		internal string acm;
 		internal Font aby;
-		internal object PointLabels;
+		// The all-series setting a point falls back on when neither it nor its series sets one.
+		internal bool PointLabels { get { return ade.IsType(ChartType.PointLabels); } }
 		internal bool IsDesignMode { get { return DesignMode; } }
 		internal string m_designTimeData;
 		internal AxesStyle AxesStyle;
@@ -1044,7 +1048,7 @@ namespace SysaVo.ChartFX
 			m_backColor = clr;
 			po.Serialize("InsideColor", ref InsideColor, Color.White);
 			int style = (int) m_ChartStyle;
-			po.Serialize("Style", ref style, 0);
+			po.Serialize("Style", ref style, (int) DialogStyle);
 			m_ChartStyle = (ChartStyle) style;
 			string pal = m_paletteName;
 			po.Serialize("Palette", ref pal, "Default");
