@@ -138,7 +138,9 @@ namespace SysaVo.ChartFX
 	[Flags]
 	public enum ChartType : long
 	{
-		Std = 1L << 0,
+		// The default mask: a line gallery draws its line in the series colour (Data) unless a
+		// series or point clears the bit.
+		Std = 1L << 0 | Data,
 		Custom = 1L << 1,
 		Border = 1L << 2,			// persisted inverted: the "Border" setting is true when this bit is clear
 		NoBorder = Border,

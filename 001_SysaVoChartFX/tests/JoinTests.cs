@@ -1,3 +1,4 @@
+using System;
 using System.Data;
 using System.Drawing;
 using SysaVo.ChartFX;
@@ -108,6 +109,58 @@ namespace SysaVo.ChartFX.Tests
 							n++;
 				Assert.True(n > 10, "legend marker pixels: " + n);
 			}
+		}
+
+		// Pixels near the series colour (anti-aliased lines blend at their edges).
+		static int SeriesPixels(Chart chart, Bitmap bmp, int series, Rectangle r)
+		{
+			Color c = chart.acd.SeriesColor(series);
+			int n = 0;
+			for (int y = r.Top; y < r.Bottom; y++)
+				for (int x = r.Left; x < r.Right; x++)
+				{
+					Color p = bmp.GetPixel(x, y);
+					if (Math.Abs(p.R - c.R) + Math.Abs(p.G - c.G) + Math.Abs(p.B - c.B) < 60)
+						n++;
+				}
+			return n;
+		}
+
+		static Chart OneLine(bool b3D)
+		{
+			Chart chart = CoreTests.NewChart();
+			chart.OpenData(DataAccessMode.Values, 1, 2);
+			chart.ChartArea.DataArray[0, 0] = 5;
+			chart.ChartArea.DataArray[0, 1] = 5;
+			chart.CloseData(DataAccessMode.Values);
+			chart.Gallery = Gallery.Lines;
+			chart.Chart3D = b3D;
+			chart.ExportSize = new Size(400, 300);
+			return chart;
+		}
+
+		[Fact]
+		public void ALineChartLeftAtItsDefaultsDrawsItsLineInTheSeriesColour()
+		{
+			using (Chart chart = OneLine(false))
+			{
+				Bitmap bmp = (Bitmap) chart.GetExportedImage(null);
+				Rectangle plot = (Rectangle) chart.acx.m_rcChart;
+				int y = chart.AxisY.ValueToPixel(5.0);
+				// a strip across the middle of the segment, away from the markers
+				Assert.True(SeriesPixels(chart, bmp, 0, new Rectangle(plot.Left + plot.Width * 2 / 5, y - 3, plot.Width / 5, 7)) >= plot.Width / 5);
+			}
+		}
+
+		[Fact]
+		public void A3DLineChartDrawsItsLineAsARibbon()
+		{
+			int flat, ribbon;
+			using (Chart chart = OneLine(false))
+				flat = SeriesPixels(chart, (Bitmap) chart.GetExportedImage(null), 0, new Rectangle(0, 0, 400, 300));
+			using (Chart chart = OneLine(true))
+				ribbon = SeriesPixels(chart, (Bitmap) chart.GetExportedImage(null), 0, new Rectangle(0, 0, 400, 300));
+			Assert.True(ribbon > 5 * flat, "flat " + flat + ", ribbon " + ribbon);
 		}
 	}
 }
