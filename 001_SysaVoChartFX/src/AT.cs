@@ -221,7 +221,7 @@ namespace SysaVo.ChartFX
 		/// </summary>
 		Metafile,
 		/// <summary>
-		/// Specifies that the format is taken from the file name's extension.
+		/// Specifies the chart's own file format, the one the file dialogs offer first (binary).
 		/// </summary>
 		Auto
 	}

@@ -1136,6 +1136,7 @@ namespace SysaVo.ChartFX
 		{
 			switch (format)
 			{
+				case FileFormat.Auto:
 				case FileFormat.Binary:
 				case FileFormat.BinaryTemplate:
 				{
@@ -1237,6 +1238,7 @@ namespace SysaVo.ChartFX
 		{
 			switch (format)
 			{
+				case FileFormat.Auto:
 				case FileFormat.Binary:
 				case FileFormat.BinaryTemplate:
 				{
