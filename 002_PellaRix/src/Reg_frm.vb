@@ -4,7 +4,8 @@ Imports System.IO
 Public Class Reg_frm
     Private mCSP As SymmetricAlgorithm
 
-    Public strCBOLANG, language As String
+    ' language ist die globale Sprache des Programms (Module1), kein eigenes Feld
+    Public strCBOLANG As String
     Private res As New Quateto.StringRes, currCult As System.Globalization.CultureInfo, myCulture As System.Globalization.CultureInfo = currCult
 
     Public Sub New()

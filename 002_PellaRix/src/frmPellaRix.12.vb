@@ -173,7 +173,7 @@ Partial Public Class frmPellaRix
         erstellesmaltable()
     End Sub
 
-    Private Sub MenuItem1_Click(ByVal sender As System.Object, ByVal e As System.EventArgs)
+    Private Sub MenuItem1_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MenuItem1.Click
 
         frminfo.Show()
     End Sub
@@ -189,7 +189,7 @@ Partial Public Class frmPellaRix
         bild.Dispose()
     End Sub
 
-    Private Sub MenuItem7_Click(ByVal sender As System.Object, ByVal e As System.EventArgs)
+    Private Sub MenuItem7_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MenuItem7.Click
         ' Ränder einstellen
         With PrintDocument2.DefaultPageSettings.Margins
             ' Margins are in hundredths of an inch: 20 is 0.2 inch and 59 is 0.59 inch.
@@ -204,6 +204,8 @@ Partial Public Class frmPellaRix
         System.Windows.Forms.SendKeys.Flush()
 
         bild = Clipboard.GetDataObject.GetData("Bitmap", True)
+        ' Unter X11 legt Alt+Druck kein Bild in die Zwischenablage: dann die eigene Schirmkopie
+        If bild Is Nothing Then bild = MakeScreenShot()
 
         ' DrawImageUnscaled prints at the bitmap's physical size (pixels divided by dpi), so at
         ' 180 dpi a 1200 px wide window comes out about 6.7 inches wide. That fits a landscape
@@ -222,7 +224,7 @@ Partial Public Class frmPellaRix
 
     End Sub
 
-    Private Sub MenuItem6_Click_1(ByVal sender As System.Object, ByVal e As System.EventArgs)
+    Private Sub MenuItem6_Click_1(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MenuItem6.Click
         frmdateinanhängen.Show()
     End Sub
 
@@ -230,8 +232,13 @@ Partial Public Class frmPellaRix
         frmspeicherort.Show()
     End Sub
 
-    Private Sub MenuItem10_Click(ByVal sender As System.Object, ByVal e As System.EventArgs)
+    Private Sub MenuItem10_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MenuItem10.Click
         regMeltevo.Show()
+    End Sub
+
+    ' Registrierung eines Messgeräts
+    Private Sub menOptReg_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles menOptReg.Click
+        frmreg.Show()
     End Sub
 
     Private Sub radalle_Click(ByVal sender As System.Object, ByVal e As System.EventArgs)

@@ -168,7 +168,7 @@ Partial Public Class frmPellaRix
 #Region "Datei"
 
 
-    Private Sub MenuItem11_Click(ByVal sender As System.Object, ByVal e As System.EventArgs)
+    Private Sub MenuItem11_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MenuItem11.Click
 
         ' Display the print dialog.
         Dim result As DialogResult
@@ -180,9 +180,11 @@ Partial Public Class frmPellaRix
             SendKeys.Flush()
 
             ' Alt+PrintScreen copies only the active window to the clipboard. Flush lets that key
-            ' press be processed before the clipboard is read. If no bitmap arrives, bild is
-            ' Nothing and SetResolution throws.
+            ' press be processed before the clipboard is read. If no bitmap arrives, the screen copy
+            ' of MakeScreenShot takes its place.
             bild = Clipboard.GetDataObject().GetData("Bitmap", True)
+            ' Unter X11 legt Alt+Druck kein Bild in die Zwischenablage: dann die eigene Schirmkopie
+            If bild Is Nothing Then bild = MakeScreenShot()
             ' Fewer dots per inch make the same pixels print larger. For example, a
             ' 1200-pixel-wide capture at 60 dpi spans 20 inches, so it is scaled to the page
             ' rather than printed at screen size.
@@ -562,16 +564,33 @@ Partial Public Class frmPellaRix
         datumseinstellung()
     End Sub
 
-    Private Sub MenuItem4_Click(ByVal sender As System.Object, ByVal e As System.EventArgs)
+    Private Sub MenuItem4_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MenuItem4.Click
         frmstartdatum.Show()
     End Sub
 
-    Private Sub MenuItem3_Click(ByVal sender As System.Object, ByVal e As System.EventArgs)
+    Private Sub MenuItem3_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MenuItem3.Click
         frmspeicherort.Show()
     End Sub
 
     Private Sub MenuItem2_Click(ByVal sender As System.Object, ByVal e As System.EventArgs)
         regMeltevo.Show()
+    End Sub
+
+    ' Sprachmenü: dieselbe Umschaltung wie die Flaggen
+    Private Sub menOptSprDe_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles menOptSprDe.Click
+        PictureBox3_Click(PictureBox3, e)
+    End Sub
+    Private Sub menOptSprEn_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles menOptSprEn.Click
+        PictureBox7_Click(PictureBox7, e)
+    End Sub
+    Private Sub menOptSprEs_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles menOptSprEs.Click
+        PictureBox6_Click(PictureBox6, e)
+    End Sub
+    Private Sub menOptSprFr_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles menOptSprFr.Click
+        PictureBox5_Click(PictureBox5, e)
+    End Sub
+    Private Sub menOptSprIt_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles menOptSprIt.Click
+        PictureBox4_Click(PictureBox4, e)
     End Sub
 #End Region
 

@@ -212,7 +212,7 @@ Public Class frmdateinanhängen
         SaveFileDialog1.ShowDialog()
         Dim dr As DataRow
         Dim dateiname As String = SaveFileDialog1.FileName
-        ' ".sld" is always appended to the chosen name.
+        ' ".sld" is always appended to the chosen name (also for loading it below).
         Dim sw As New StreamWriter(dateiname & ".sld")
         dr = dtneu.NewRow
         For Each dr In dtneu.Rows
@@ -224,7 +224,7 @@ Public Class frmdateinanhängen
         Dim lade As DialogResult = MessageBox.Show("Möchten Sie die erstellte Datei in PellaRix laden?", "Laden?", MessageBoxButtons.YesNo, MessageBoxIcon.Question)
         If lade = Windows.Forms.DialogResult.Yes Then
             With frmPellaRix
-                .strDateiname = dateiname
+                .strDateiname = dateiname & ".sld"
                 .tmrStartLaden.Enabled = True
                 .lblStatus_Anzeige.Text = res.Read_ResX(language, 164)
                 .lblStatus_Anzeige.ForeColor = Color.Red

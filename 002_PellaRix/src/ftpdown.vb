@@ -16,7 +16,7 @@ Public Class ftpdown
             Else
                 Dateiname = DateinamePC
             End If
-            Dim request As FtpWebRequest = FtpWebRequest.Create("ftp://files.example/" + DateinameFTP)
+            Dim request As FtpWebRequest = FtpWebRequest.Create("ftp://" + My.Settings.FtpServer + "/" + DateinameFTP)
             request.EnableSsl = True
             request.Credentials = New NetworkCredential("download@files.example", "<FTP_PASSWORD>")
             request.KeepAlive = False

@@ -108,6 +108,22 @@ Partial Friend NotInheritable Class MySettings
             Me("eins") = value
         End Set
     End Property
+
+    ''' <summary>
+    ''' Server der Update-Suche (ftpdown); ein Lauf stellt ihn in PellaRix.exe.config oder zur
+    ''' Laufzeit auf seinen eigenen Rechner.
+    ''' </summary>
+    <Global.System.Diagnostics.DebuggerNonUserCodeAttribute(), _
+     Global.System.Configuration.UserScopedSettingAttribute(), _
+     Global.System.Configuration.DefaultSettingValueAttribute("files.example")> _
+     Public Property FtpServer() As String
+        Get
+            Return CType(Me("FtpServer"), String)
+        End Get
+        Set(ByVal value As String)
+            Me("FtpServer") = value
+        End Set
+    End Property
 End Class
 
 End Namespace
