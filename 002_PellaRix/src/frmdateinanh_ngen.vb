@@ -145,11 +145,14 @@ Public Class frmdateinanhängen
             ' Whole header lines are compared, so the interval text must match character for
             ' character.
             If intervall1.Equals(intervall2) = True Then
-                ' The implicit String-to-Date conversion uses the current culture.
-                Dim startd As Date = startdatum.Substring(9, 7)
+                ' The implicit String-to-Date conversion uses the current culture. Start is the
+                ' date and the time after the tabs of file 1's rows 8 and 9.
+                Dim startd As Date = startdatum.Substring(startdatum.IndexOf(vbTab) + 1) & " " & startzeit.Substring(startzeit.IndexOf(vbTab) + 1)
                 ende = frmstartdatum.EndDatumermitteln(startd, zwerg, count)
-                ' Parts are not zero-padded, so 9 hours 5 minutes becomes "9:5".
-                enddatum = ende.Day & "." & ende.Month & "." & ende.Year
+                ' The date is written dd.MM.yyyy, as the reader of the end date (leseDatei) takes
+                ' day and month from fixed places. The time parts are not zero-padded, so 9 hours
+                ' 5 minutes becomes "9:5".
+                enddatum = Format(ende, "dd.MM.yyyy")
                 endzeit = ende.Hour & ":" & ende.Minute
                 entfernen()
             Else
