@@ -203,9 +203,12 @@ Partial Public Class frmPellaRix
         System.Windows.Forms.SendKeys.Send("%({PRTSC})")
         System.Windows.Forms.SendKeys.Flush()
 
-        bild = Clipboard.GetDataObject.GetData("Bitmap", True)
         ' Unter X11 legt Alt+Druck kein Bild in die Zwischenablage: dann die eigene Schirmkopie
-        If bild Is Nothing Then bild = MakeScreenShot()
+        If Clipboard.GetDataObject Is Nothing OrElse Not Clipboard.GetDataObject.GetDataPresent("Bitmap") Then
+            bild = MakeScreenShot()
+        Else
+            bild = Clipboard.GetDataObject.GetData("Bitmap", True)
+        End If
 
         ' DrawImageUnscaled prints at the bitmap's physical size (pixels divided by dpi), so at
         ' 180 dpi a 1200 px wide window comes out about 6.7 inches wide. That fits a landscape

@@ -182,9 +182,12 @@ Partial Public Class frmPellaRix
             ' Alt+PrintScreen copies only the active window to the clipboard. Flush lets that key
             ' press be processed before the clipboard is read. If no bitmap arrives, the screen copy
             ' of MakeScreenShot takes its place.
-            bild = Clipboard.GetDataObject().GetData("Bitmap", True)
             ' Unter X11 legt Alt+Druck kein Bild in die Zwischenablage: dann die eigene Schirmkopie
-            If bild Is Nothing Then bild = MakeScreenShot()
+            If Clipboard.GetDataObject() Is Nothing OrElse Not Clipboard.GetDataObject().GetDataPresent("Bitmap") Then
+                bild = MakeScreenShot()
+            Else
+                bild = Clipboard.GetDataObject().GetData("Bitmap", True)
+            End If
             ' Fewer dots per inch make the same pixels print larger. For example, a
             ' 1200-pixel-wide capture at 60 dpi spans 20 inches, so it is scaled to the page
             ' rather than printed at screen size.

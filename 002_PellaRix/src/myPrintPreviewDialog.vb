@@ -4,7 +4,10 @@ Public Class myPrintPreviewDialog
     Public Sub New()
         ' toolstrip1 is the inherited toolbar and item 0 is its print button, replaced by one that
         ' asks for a printer first.
-        Dim ts As ToolStrip = Controls.Find("toolstrip1", True)(0)
+        Dim gefunden() As Control = Controls.Find("toolstrip1", True)
+        ' Monos Vorschau hat keine ToolStrip (sondern eine ToolBar): dort bleibt ihr eigener Druckknopf
+        If gefunden.Length = 0 Then Return
+        Dim ts As ToolStrip = gefunden(0)
         btn = ts.Items(0)
         Dim bt As New ToolStripButton("", btn.Image, New EventHandler(
            AddressOf PrintClick))
