@@ -1,5 +1,6 @@
 Imports Microsoft.Win32
 
+<Collection("Hauptfenster")>
 Public Class ZeitregistrierungTests
     Private Const Schluessel As String = "Software\PellaRix2"
 
@@ -11,6 +12,22 @@ Public Class ZeitregistrierungTests
     Private Shared Sub UhrsatzSchreiben(ByVal name As String, ByVal zeit As DateTime)
         Dim oKey As RegistryKey = Registry.CurrentUser.CreateSubKey(Schluessel)
         oKey.SetValue(name, zeit.Ticks.ToString(Globalization.CultureInfo.InvariantCulture))
+        oKey.Close()
+    End Sub
+
+    ''' <summary>
+    ''' Legt einen freigeschalteten Gerätewert an, wie Reg_frm.Codesetzer ihn speichert: unter
+    ''' Values die Gerätenummer als Name, der 12-stellige Code als Inhalt.
+    ''' </summary>
+    Private Shared Sub FreigabeSchreiben(ByVal geraet As String, ByVal code As String)
+        Dim oKey As RegistryKey = Registry.CurrentUser.CreateSubKey(Schluessel & "\Values")
+        oKey.SetValue(geraet, code)
+        oKey.Close()
+    End Sub
+
+    Private Shared Sub FreigabeLoeschen(ByVal geraet As String)
+        Dim oKey As RegistryKey = Registry.CurrentUser.CreateSubKey(Schluessel & "\Values")
+        oKey.DeleteValue(geraet, False)
         oKey.Close()
     End Sub
 
@@ -38,5 +55,18 @@ Public Class ZeitregistrierungTests
         Finally
             UhrsatzLoeschen("Uhr_120042")
         End Try
+    End Sub
+
+    <Fact>
+    Public Sub FreigeschaltetesGeraetBestehtCodefrageAnderesNicht()
+        Dim f As frmPellaRix = Hauptfenster()
+        FreigabeSchreiben("120077", "AbCdEfGhIjKl")
+        Try
+            Assert.True(f.codefrage("120077"))
+            Assert.False(f.codefrage("120078"))
+        Finally
+            FreigabeLoeschen("120077")
+        End Try
+        Assert.False(f.codefrage("120077"))
     End Sub
 End Class

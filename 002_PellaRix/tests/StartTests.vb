@@ -1,0 +1,132 @@
+Imports System.Collections
+Imports System.Globalization
+Imports System.IO
+Imports System.Resources
+Imports System.Threading
+
+''' <summary>
+''' Der Start des Programms hinter der Lizenzprüfung: das Hauptfenster (die Standardinstanz, wie
+''' My.MyApplication sie als MainForm nimmt) wird gezeigt, damit PellaRix_load läuft; danach sind
+''' die Tabellen, die Listen und die Texte der Sprache geladen, die die Kultur vorgibt.
+''' </summary>
+<Collection("Hauptfenster")>
+Public Class StartTests
+
+    Private Shared ReadOnly Messwertspalten As String() = {"Nummer", "Zeit", "Ptot", "Tmes", "Tmod", "Pmpp", "Umpp", "Impp", "Eta", "Pmppv", "Ftmes", "Ftmod", "InvStatus", "InvPower"}
+    Private Shared ReadOnly Ergebnisspalten As String() = {"Bezeichnung", "Gesamt", "Einheit1", "Durchschnitt", "Einheit2", "Maximum", "Einheit3"}
+
+    ''' <summary>
+    ''' Zeigt das Fenster unter der Kultur kultur (Startsprache liest sie); die Kultur des Threads
+    ''' wird danach zurückgesetzt. Das Fenster wird nur verborgen: Schließen beendet den Prozess (End).
+    ''' </summary>
+    Private Shared Sub Starten(ByVal f As frmPellaRix, ByVal kultur As String)
+        Dim vorher As CultureInfo = Thread.CurrentThread.CurrentCulture
+        Thread.CurrentThread.CurrentCulture = New CultureInfo(kultur)
+        Try
+            f.Show()
+            Application.DoEvents()
+        Finally
+            f.Hide()
+            Thread.CurrentThread.CurrentCulture = vorher
+        End Try
+    End Sub
+
+    ''' <summary>Der Text key aus der Sprachdatei ressourcen\language.datei.resx neben dem Programm.</summary>
+    Private Shared Function Sprachtext(ByVal datei As String, ByVal key As Integer) As String
+        Dim pfad As String = Path.Combine(Path.GetDirectoryName(Application.ExecutablePath), "ressourcen", "language." & datei & ".resx")
+        Using reader As New ResXResourceReader(pfad)
+            For Each eintrag As DictionaryEntry In reader
+                If CStr(eintrag.Key) = key.ToString(CultureInfo.InvariantCulture) Then Return CStr(eintrag.Value)
+            Next
+        End Using
+        Return Nothing
+    End Function
+
+    Private Shared Sub SpaltenPruefen(ByVal tabelle As DataTable, ByVal spalten As String())
+        Assert.NotNull(tabelle)
+        For Each spalte As String In spalten
+            Assert.True(tabelle.Columns.Contains(spalte), tabelle.TableName & " ohne Spalte " & spalte)
+        Next
+    End Sub
+
+    Private Shared Function Eintraege(ByVal box As ComboBox) As List(Of String)
+        Dim liste As New List(Of String)
+        For Each eintrag As Object In box.Items
+            liste.Add(CStr(eintrag))
+        Next
+        Return liste
+    End Function
+
+    <Fact>
+    Public Sub HauptfensterStartetDeutschMitTabellenListenUndTexten()
+        Testumgebung.Starten()
+        Dim f As frmPellaRix = PellaRix.My.MyProject.Forms.frmPellaRix
+        Starten(f, "de-DE")
+
+        ' Tabellen mit den Spalten, die ihre Leser verwenden; die Gitter zeigen sie.
+        SpaltenPruefen(f.table, Messwertspalten)
+        SpaltenPruefen(f.smaltable, Messwertspalten)
+        SpaltenPruefen(f.dtausschnitt, Messwertspalten)
+        SpaltenPruefen(f.resultPartTable, Ergebnisspalten)
+        SpaltenPruefen(f.resultAllTable, Ergebnisspalten)
+        SpaltenPruefen(f.dtprojErgeb, {"Bezeichnung", "Value"})
+        SpaltenPruefen(Module1.dtInverterAuswertung, {"Nummer", "Zeit", "Pmpp", "Umpp", "Pmppv", "InvStatus"})
+        Assert.Same(f.smaltable.DefaultView, f.dgSmaltable2.DataSource)
+        Assert.Same(f.resultAllTable.DefaultView, f.dgResultAllTable.DataSource)
+
+        ' Hersteller aus kennlinienDB.xml: jeder mit Modulen bzw. Wechselrichtern, nach Namen.
+        Dim ds As New DataSet
+        ds.ReadXml(Path.Combine(Path.GetDirectoryName(Application.ExecutablePath), "kennlinienDB.xml"))
+        Dim mitModulen As New List(Of String)
+        Dim mitWechselrichtern As New List(Of String)
+        For Each h As DataRow In ds.Tables("Hersteller").Select("", "Name")
+            If ds.Tables("Module").Select("HerstellerNr = " & CStr(h("HerstellerNr"))).Length > 0 Then mitModulen.Add(CStr(h("Name")))
+            If ds.Tables("Inverter").Select("HerstellerNr = " & CStr(h("HerstellerNr"))).Length > 0 Then mitWechselrichtern.Add(CStr(h("Name")))
+        Next
+        Assert.NotEmpty(mitModulen)
+        Assert.NotEmpty(mitWechselrichtern)
+        Assert.Equal(mitModulen, Eintraege(f.cbhersteller))
+        Assert.Equal(mitWechselrichtern, Eintraege(f.cbinverterhersteller))
+
+        ' Auswahllisten: die Zelltypen in der Reihenfolge der Codes 1-19, die Leistungen als Zahlen
+        ' oder die offenen Grenzen, die die Suchroutinen abfragen.
+        Assert.Equal(19, f.Cbartsuche.Items.Count)
+        Assert.Equal({"mono", "poly", "a-Si (single)"}, Eintraege(f.Cbartsuche).GetRange(0, 3))
+        Assert.Equal(Eintraege(f.Cbartsuche), Eintraege(f.cbModulCellType))
+        Assert.Contains("> 1500", Eintraege(f.cbleistungsuche))
+        Assert.Contains("> 1500", Eintraege(f.cbinvLeistung))
+        Assert.Contains("<5", Eintraege(f.cbinvLeistung))
+        For Each box As ComboBox In {f.cbleistungsuche, f.cbinvLeistung, f.cbisc, f.cbvoc, f.cbeingangsspannung}
+            Assert.NotEmpty(box.Items)
+            For Each eintrag As String In Eintraege(box)
+                Dim zahl As Double
+                Assert.True(eintrag = "> 1500" OrElse eintrag = "<5" OrElse Double.TryParse(eintrag, NumberStyles.Float, New CultureInfo("de-DE"), zahl), box.Name & ": " & eintrag)
+            Next
+        Next
+
+        ' Texte aus der deutschen Sprachdatei.
+        Assert.Equal("de", Module1.language)
+        Assert.Equal(Sprachtext("de-DE", 5), f.btnBerechnung.Text)
+        Assert.Equal(Sprachtext("de-DE", 93), f.ChcPtot.Text)
+        Assert.Equal(Sprachtext("de-DE", 326), f.btnproopen.Text)
+        Assert.Equal(Sprachtext("de-DE", 411), f.Label71.Text)
+    End Sub
+
+    <Fact>
+    Public Sub HauptfensterStartetEnglischUnterEnGb()
+        Testumgebung.Starten()
+        Dim f As New frmPellaRix()
+        Dim vorher As String = Module1.language
+        Try
+            Starten(f, "en-GB")
+            Assert.Equal("gb", Module1.language)
+            Assert.Equal(Sprachtext("en-GB", 5), f.btnBerechnung.Text)
+            Assert.Equal(Sprachtext("en-GB", 93), f.ChcPtot.Text)
+            Assert.Equal(Sprachtext("en-GB", 326), f.btnproopen.Text)
+            Assert.Equal(Sprachtext("en-GB", 411), f.Label71.Text)
+            Assert.NotEqual(Sprachtext("de-DE", 5), f.btnBerechnung.Text)
+        Finally
+            Module1.language = vorher
+        End Try
+    End Sub
+End Class
