@@ -31,20 +31,19 @@ Friend Module Testumgebung
             Kopieren(Path.Combine(quelle, datei), Path.Combine(ziel, datei))
         Next
         Dim ordner As String = Path.Combine(ziel, "ressourcen")
-        If Not Directory.Exists(ordner) Then
-            Directory.CreateDirectory(ordner)
-            angelegt.Add(ordner)
-        End If
+        Directory.CreateDirectory(ordner)
+        angelegt.Add(ordner)
         For Each datei As String In Directory.GetFiles(Path.Combine(quelle, "ressourcen"))
             Kopieren(datei, Path.Combine(ordner, Path.GetFileName(datei)))
         Next
+        ' Die Datei, die die Updateprüfung im Programmordner ablegt, geht mit.
+        angelegt.Add(Path.Combine(ziel, "MVDOWN.txt"))
         AddHandler AppDomain.CurrentDomain.ProcessExit, AddressOf Aufraeumen
         AddHandler AppDomain.CurrentDomain.DomainUnload, AddressOf Aufraeumen
     End Sub
 
     Private Sub Kopieren(ByVal von As String, ByVal nach As String)
-        If File.Exists(nach) Then Return
-        File.Copy(von, nach)
+        File.Copy(von, nach, True)
         angelegt.Add(nach)
     End Sub
 
