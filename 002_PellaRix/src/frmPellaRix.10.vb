@@ -18,6 +18,27 @@ Partial Public Class frmPellaRix
 
 
     ''' <summary>
+    ''' Export der Tabelle: 1 = nur Nummer, Zeit, Ptot, Tmes (nicht berechnet), 0 = alle Spalten.
+    ''' zeilenString ist die Kopfzeile der Excel-Mappe, mit Tabs getrennt wie die Zeilen, die
+    ''' Table_datei_speichern darunter setzt (Modus 0: Nummer, Zeit, Ptot, Tmes, Tmod, Umpp, Impp,
+    ''' Pmpp, Pmppv). Der Fortschrittsbalken beginnt bei 0.
+    ''' </summary>
+    Sub Table_datei_erstellen(ByVal modus As Integer)
+        Me.Wertefortschritt.Minimum = 0
+        Me.Wertefortschritt.Maximum = 100
+        Me.Wertefortschritt.Value = 0
+        Me.Wertefortschritt.Visible = True
+
+        If modus = 1 Then
+            zeilenString = "Nr." & vbTab & res.Read_ResX(language, 252) & vbTab & "Ptot [W/m2]" & vbTab & "Tmes [C]" & vbNewLine
+            Table_datei_speichern(True)
+        Else
+            zeilenString = "Nr." & vbTab & res.Read_ResX(language, 252) & vbTab & "Ptot [W/m2]" & vbTab & "Tmes [C]" & vbTab & "Tmod [C]" & vbTab & "Umpp [V]" & vbTab & "Impp [A]" & vbTab & "Pmpp [W]" & vbTab & "Pout [W]" & vbNewLine
+            Table_datei_speichern(False)
+        End If
+    End Sub
+
+    ''' <summary>
     ''' Asks for a target file name and writes each checked format from it; nurEundT True limits the
     ''' output to Nummer, Zeit, Ptot and Tmes. Errors from the CSV and Excel steps land in the
     ''' single Catch below, so a failure there skips every format that follows.
