@@ -268,7 +268,7 @@ Partial Public Class frmPellaRix
 
 
         If Tagesindex > -1 Then
-            Tagesposition = Tagesindex
+            Tagesposition2 = Tagesindex
         End If
 
         If Prjdatei2 = False Then

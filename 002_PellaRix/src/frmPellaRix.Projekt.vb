@@ -94,11 +94,13 @@ Partial Public Class frmPellaRix
 
         Dim parameter As String() = strProjekt.Split(CType(";", Char))
         Try
-            tboVerlust1.Value = CDec(CDbl(parameter(1)))
-            tboVerlust2.Value = CDec(CDbl(parameter(2)))
-            tboVerlust4.Value = CDec(CDbl(parameter(3)))
-            tboVerlust5.Value = CDec(CDbl(parameter(4)))
-            tboVerlust6.Value = CDec(CDbl(parameter(5)))
+            ' Über Text, wie Vergleich2prjladen: die ValueChanged-Handler der Verluste 2 bis 6 lesen
+            ' Text, den ein gesetzter Value erst nach dem Ereignis nachführt.
+            tboVerlust1.Text = CStr(CDec(CDbl(parameter(1))))
+            tboVerlust2.Text = CStr(CDec(CDbl(parameter(2))))
+            tboVerlust4.Text = CStr(CDec(CDbl(parameter(3))))
+            tboVerlust5.Text = CStr(CDec(CDbl(parameter(4))))
+            tboVerlust6.Text = CStr(CDec(CDbl(parameter(5))))
 
             Dim db As New datenbank()
             db.NameSuchen(parameter(6))

@@ -134,6 +134,7 @@ Friend Class DialogBediener14
     End Sub
 End Class
 
+<Collection("PellaRix-Hauptfenster")>
 Public Class ExportTests
 
     <Fact>
@@ -142,7 +143,7 @@ Public Class ExportTests
         Dim ordner As String = DialogBediener14.Arbeitsordner()
         Using b As New DialogBediener14()
             b.Einlesen(f, DialogBediener14.Messdatei("Vergleich1.sld", ordner))
-            Assert.Equal(661, f.table.Rows.Count)
+            Assert.Equal(660, f.table.Rows.Count)
 
             f.cbcsv.Checked = True
             f.cbxml.Checked = True
@@ -156,7 +157,7 @@ Public Class ExportTests
             Dim csv() As String = File.ReadAllLines(Path.Combine(ordner, "lauf.csv"))
             Dim ab As Integer = Array.FindIndex(csv, Function(z) z.StartsWith("Nr.;"))
             Assert.True(ab > 0)
-            Assert.Equal(661, csv.Length - ab - 1)
+            Assert.Equal(660, csv.Length - ab - 1)
             Dim zeile As DataRow = f.table.Rows(100)
             Assert.Equal(zeile("Nummer") & ";" & CStr(zeile("Zeit")) & ";" & zeile("Ptot") & ";" & zeile("Tmes") & ";", csv(ab + 1 + 100))
             Assert.Equal("100;15.06.2025 15:54:00;" & zeile("Ptot") & ";" & zeile("Tmes") & ";", csv(ab + 1 + 100))
@@ -165,7 +166,7 @@ Public Class ExportTests
             Dim xml As New XmlDocument()
             xml.Load(Path.Combine(ordner, "lauf.xml"))
             Dim daten As XmlNodeList = xml.SelectNodes("/Sicherung/Daten")
-            Assert.Equal(661, daten.Count)
+            Assert.Equal(660, daten.Count)
             Assert.Equal("100", daten(100).Attributes("Nummer").Value)
             Assert.Equal(CStr(zeile("Ptot")), daten(100).Attributes("Ptot").Value)
             Assert.Equal(CStr(zeile("Tmes")), daten(100).Attributes("Tmes").Value)
@@ -173,7 +174,7 @@ Public Class ExportTests
             ' XLS (Excel-Stellvertreter): Kopfzeile, dann die Zeilen ohne Nummer 0, mit Tabs
             Dim xls() As String = File.ReadAllLines(ziel)
             Assert.Equal("Nr." & vbTab & "Zeit" & vbTab & "Ptot [W/m2]" & vbTab & "Tmes [C]", xls(0))
-            Assert.Equal(661, xls.Length)
+            Assert.Equal(660, xls.Length)
             Assert.Equal("100" & vbTab & "15.06.2025 15:54:00" & vbTab & zeile("Ptot") & vbTab & zeile("Tmes"), xls(100))
         End Using
     End Sub

@@ -22,7 +22,6 @@ Formelzeichen	Ptot	Tmes
 Einheit	W/m2	°C
 Mittelwert
 Messdaten
-	0	16
 	18	16
 	36	16
 	53	16

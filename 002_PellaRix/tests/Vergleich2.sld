@@ -22,7 +22,6 @@ Formelzeichen	Ptot	Tmes
 Einheit	W/m2	°C
 Mittelwert
 Messdaten
-	0	12
 	10	12
 	21	12
 	31	12

@@ -1,0 +1,158 @@
+Imports System.IO
+
+<Collection("PellaRix-Hauptfenster")>
+Public Class ProjektTests
+
+    ''' <summary>
+    ''' Die Auswertung wie ein Benutzer sie einstellt: Messdatei, Modul, Inverter, Verluste,
+    ''' Kennlinie mit 2 Strings zu 5 Modulen, freie Aufstellung.
+    ''' </summary>
+    Private Shared Sub Einstellen(ByVal f As frmPellaRix)
+        Dim db As New datenbank()
+        db.NameSuchen("SW 235P")
+        Dim inv As New inverterdb()
+        inv.invnamesuchen("IV 3000")
+        f.tboVerlust1.Value = 2.5D
+        f.tboVerlust2.Value = 1D
+        f.tboVerlust4.Value = 0.5D
+        f.tboVerlust5.Value = 3D
+        f.tboVerlust6.Value = 1.25D
+        strdyneta = "B;30;90;10;5;2"
+        intAnzModulString = 5
+        intAnzString = 2
+        intmodulanzahl = 10
+        f.radAUFfrei.Checked = True
+        f.frmwr.wrUsing = False
+    End Sub
+
+    ''' <summary>Alles anders als bei Einstellen, wie nach einem Neustart mit anderer Arbeit.</summary>
+    Private Shared Sub Verstellen(ByVal f As frmPellaRix)
+        Dim db As New datenbank()
+        db.NameSuchen("SW 180M")
+        Dim inv As New inverterdb()
+        inv.invnamesuchen("IV 1700")
+        f.tboVerlust1.Value = 0D
+        f.tboVerlust2.Value = 0D
+        f.tboVerlust4.Value = 0D
+        f.tboVerlust5.Value = 0D
+        f.tboVerlust6.Value = 0D
+        strdyneta = "1;1;1"
+        intAnzModulString = 1
+        intAnzString = 1
+        intmodulanzahl = 1
+        f.radAuf3cmneu.Checked = True
+        f.intAufstellung = 0
+        f.table.Rows.Clear()
+        f.strDateiname = ""
+        f.einlesenOK = False
+    End Sub
+
+    <Fact>
+    Public Sub ProjektWirdAngelegtUndGeoeffnet()
+        Dim f As frmPellaRix = DialogBediener14.Hauptfenster()
+        Dim ordner As String = DialogBediener14.Arbeitsordner()
+        Using b As New DialogBediener14()
+            Dim sld As String = DialogBediener14.Messdatei("Vergleich1.sld", ordner)
+            b.Einlesen(f, sld)
+            Einstellen(f)
+
+            ' "Projekt öffnen" mit einem neuen Namen legt das Projekt an.
+            Dim prj As String = Path.Combine(ordner, "anlage.prj")
+            b.Datei(f.OpenProjekt, prj)
+            DialogBediener14.Klick(f, "btnproopen_Click")
+            Assert.True(File.Exists(prj))
+
+            Verstellen(f)
+
+            ' Und öffnet es wieder.
+            b.Datei(f.OpenProjekt, prj)
+            DialogBediener14.Klick(f, "btnproopen_Click")
+            Assert.True(DialogBediener14.Warten(Function() f.einlesenOK AndAlso Not f.tmrStartLaden.Enabled), String.Join(" | ", b.Meldungen))
+
+            Assert.Equal(sld, f.strDateiname)
+            Assert.Equal(660, f.table.Rows.Count)
+            Assert.Equal("SW 235P", modulname)
+            Assert.Equal(29.6, dblmodulUmpp)
+            Assert.Equal("IV 3000", strInvNAme)
+            Assert.Equal(2.5D, f.tboVerlust1.Value)
+            Assert.Equal(1D, f.tboVerlust2.Value)
+            Assert.Equal(0.5D, f.tboVerlust4.Value)
+            Assert.Equal(3D, f.tboVerlust5.Value)
+            Assert.Equal(1.25D, f.tboVerlust6.Value)
+            Assert.Equal(100 - 2.5 - 1 - 0.5 - 3 - 1.25, f.WRVerl, 6)
+            Assert.Equal("B;30;90;10;5;2", strdyneta)
+            Assert.Equal(10, intmodulanzahl)
+            Assert.True(boolerweitereModule)
+            Assert.True(f.radAUFfrei.Checked)
+            Assert.Equal(-0.08, f.intAufstellung)
+            Assert.Equal(dateiProjektVon(f), prj)
+        End Using
+    End Sub
+
+    Private Shared Function dateiProjektVon(ByVal f As frmPellaRix) As String
+        Return f.dateiProjekt
+    End Function
+
+    ''' <summary>
+    ''' Eine Vorgabekennlinie (Zeile 2 der Tabelle in eta_frm) kommt als Vorgabe zurück, nicht als
+    ''' benutzerdefinierte; ohne Messdatei wird nichts eingelesen.
+    ''' </summary>
+    <Fact>
+    Public Sub VorgabekennlinieKommtAlsVorgabeZurueck()
+        Dim f As frmPellaRix = DialogBediener14.Hauptfenster()
+        Dim ordner As String = DialogBediener14.Arbeitsordner()
+        Using b As New DialogBediener14()
+            Einstellen(f)
+            f.strDateiname = ""
+            strdyneta = "2;4;3"
+            intAnzModulString = 4
+            intAnzString = 3
+            intmodulanzahl = 12
+            f.dateiProjekt = Path.Combine(ordner, "vorgabe.prj")
+            f.ProjektSpeichern()
+            Verstellen(f)
+            f.Projekt_erstellen(Path.Combine(ordner, "vorgabe.prj"))
+            Assert.Equal("2;4;3", strdyneta)
+            Assert.Equal(12, intmodulanzahl)
+            Assert.False(f.tmrStartLaden.Enabled)
+            Assert.Empty(b.Meldungen)
+        End Using
+    End Sub
+
+    ''' <summary>
+    ''' Der Leser des ersten Vergleichs liest das gespeicherte Projekt: Messdatei, Verluste, Modul,
+    ''' Inverter und Kennlinie; Pmpp, I und U werden berechnet.
+    ''' </summary>
+    <Fact>
+    Public Sub ErsterVergleichLiestDasProjekt()
+        Dim f As frmPellaRix = DialogBediener14.Hauptfenster()
+        Dim ordner As String = DialogBediener14.Arbeitsordner()
+        Using b As New DialogBediener14()
+            Dim sld As String = DialogBediener14.Messdatei("Vergleich1.sld", ordner)
+            b.Einlesen(f, sld)
+            Einstellen(f)
+            f.dateiProjekt = Path.Combine(ordner, "anlage.prj")
+            f.ProjektSpeichern()
+            Verstellen(f)
+
+            b.Datei(f.OpenFileDialog1, Path.Combine(ordner, "anlage.prj"))
+            DialogBediener14.Klick(f, "btnvergleichDatei1_Click")
+
+            Assert.Equal(sld, f.strDateiname)
+            Assert.Equal("SW 235P", modulname)
+            Assert.Equal("IV 3000", strInvNAme)
+            Assert.Equal(1.25D, f.tboVerlust6.Value)
+            Assert.Equal("B;30;90;10;5;2", strdyneta)
+            Assert.Equal(3, f.cbvergleich1.Items.Count)
+            Assert.Equal(dtvergleich1.Rows.Count, dtVergleich1Berechnung.Rows.Count)
+            ' 15.06.2025 13:30 (Zeile 75): volle Sonne
+            Dim mittag As DataRow = dtVergleich1Berechnung.Rows(75)
+            Assert.Equal(New DateTime(2025, 6, 15, 13, 30, 0), CDate(mittag("Zeit")))
+            Assert.True(CDbl(mittag("Pmpp")) > 0)
+            Assert.True(CDbl(mittag("U")) > 0)
+            Assert.True(CDbl(mittag("I")) > 0)
+            Assert.Equal(CDbl(mittag("U")) * CDbl(mittag("I")), CDbl(mittag("Pmpp")), 6)
+            Assert.Empty(b.Meldungen)
+        End Using
+    End Sub
+End Class

@@ -1,0 +1,107 @@
+Imports System.IO
+Imports SysaVo.ChartFX
+
+<Collection("PellaRix-Hauptfenster")>
+Public Class VergleichTests
+
+    ''' <summary>Zeilen, die das Diagramm des ersten Vergleichs gerade zeigt.</summary>
+    Private Shared Function Gezeigt(ByVal tabelle As DataTable) As List(Of DateTime)
+        Dim l As New List(Of DateTime)
+        For Each r As DataRowView In tabelle.DefaultView
+            l.Add(CDate(r("Zeit")))
+        Next
+        Return l
+    End Function
+
+    ''' <summary>
+    ''' Zwei Messdateien wie ein Benutzer verglichen: jede Seite zeigt ihren ersten Tag, die
+    ''' Tagesknöpfe und die Tagesauswahl blättern jede Seite für sich.
+    ''' </summary>
+    <Fact>
+    Public Sub ZweiDateienBlaetternTageweise()
+        Dim f As frmPellaRix = DialogBediener14.Hauptfenster()
+        Dim ordner As String = DialogBediener14.Arbeitsordner()
+        Using b As New DialogBediener14()
+            b.Datei(f.OpenFileDialog1, DialogBediener14.Messdatei("Vergleich1.sld", ordner))
+            DialogBediener14.Klick(f, "btnvergleichDatei1_Click")
+            b.Datei(f.OpenFileDialog1, DialogBediener14.Messdatei("Vergleich2.sld", ordner))
+            DialogBediener14.Klick(f, "btnvergleichDatei2_Click")
+            Assert.Empty(b.Meldungen)
+
+            Assert.Equal(New Object() {"15.6.2025", "16.6.2025", "17.6.2025"}, f.cbvergleich1.Items.Cast(Of Object)().ToArray())
+            Assert.Equal(New Object() {"15.6.2025", "16.6.2025", "17.6.2025"}, f.cbvergleich2.Items.Cast(Of Object)().ToArray())
+            Assert.False(boolverglich1IstProjektDatei)
+
+            ' Erster Tag: beide Seiten, Zeilen dieses Tages (die Grenzzeilen schließt der Filter aus).
+            Dim tag1 As List(Of DateTime) = Gezeigt(dtvergleich1)
+            Assert.True(tag1.Count > 100)
+            Assert.True(tag1.TrueForAll(Function(z) z.Date = New Date(2025, 6, 15)))
+            Assert.True(Gezeigt(dtvergleich2).TrueForAll(Function(z) z.Date = New Date(2025, 6, 15)))
+            Assert.Same(dtvergleich1.DefaultView, f.chartVergleich1.DataSource)
+            Assert.Contains("15.06.2025", f.chartVergleich1.Titles(0).Text)
+
+            ' Vor auf der ersten Seite: nur sie zeigt den 16.
+            DialogBediener14.Klick(f, "btnvergleich1vor_Click")
+            Dim tag2 As List(Of DateTime) = Gezeigt(dtvergleich1)
+            Assert.True(tag2.Count > 200)
+            Assert.True(tag2.TrueForAll(Function(z) z.Date = New Date(2025, 6, 16)))
+            Assert.Contains("16.06.2025", f.chartVergleich1.Titles(0).Text)
+            Assert.True(Gezeigt(dtvergleich2).TrueForAll(Function(z) z.Date = New Date(2025, 6, 15)))
+
+            ' Zweite Seite: Auswahl des dritten Tages, dann zurück auf den zweiten.
+            f.cbvergleich2.SelectedIndex = 2
+            Assert.True(Gezeigt(dtvergleich2).TrueForAll(Function(z) z.Date = New Date(2025, 6, 17)))
+            DialogBediener14.Klick(f, "btnvergleichzurück_Click")
+            Assert.True(Gezeigt(dtvergleich2).TrueForAll(Function(z) z.Date = New Date(2025, 6, 16)))
+            Assert.Contains("16.06.2025", f.chartVergleich2.Titles(0).Text)
+
+            ' Zurück auf der ersten Seite: wieder der erste Tag.
+            DialogBediener14.Klick(f, "btnvergleich1zurück_Click")
+            Assert.Equal(tag1, Gezeigt(dtvergleich1))
+            Assert.Empty(b.Meldungen)
+        End Using
+    End Sub
+
+    ''' <summary>
+    ''' Ein Projekt als erster Vergleich: Pmpp, I und U sind berechnet, die Kästchen zeigen und
+    ''' verbergen die Größen im Diagramm.
+    ''' </summary>
+    <Fact>
+    Public Sub ProjektImVergleichKaestchenZeigenUndVerbergen()
+        Dim f As frmPellaRix = DialogBediener14.Hauptfenster()
+        Dim ordner As String = DialogBediener14.Arbeitsordner()
+        Using b As New DialogBediener14()
+            f.strDateiname = DialogBediener14.Messdatei("Vergleich1.sld", ordner)
+            Dim db As New datenbank()
+            db.NameSuchen("SW 235P")
+            Dim inv As New inverterdb()
+            inv.invnamesuchen("IV 3000")
+            ' Wie die Wahl eines Moduls in dgvdb: ein Modul in einem String.
+            intmodulanzahl = 1
+            intAnzModulString = 1
+            intAnzString = 1
+            f.dateiProjekt = Path.Combine(ordner, "anlage.prj")
+            f.ProjektSpeichern()
+
+            b.Datei(f.OpenFileDialog1, f.dateiProjekt)
+            DialogBediener14.Klick(f, "btnvergleichDatei1_Click")
+            Assert.Empty(b.Meldungen)
+            Assert.True(boolverglich1IstProjektDatei)
+            Assert.Same(dtVergleich1Berechnung.DefaultView, f.chartVergleich1.DataSource)
+            Dim mittag As DataRowView = dtVergleich1Berechnung.DefaultView(70)
+            Assert.True(CDbl(mittag("Pmpp")) > 0 AndAlso CDbl(mittag("I")) > 0 AndAlso CDbl(mittag("U")) > 0)
+
+            ' Ohne Wahl zeigt das Diagramm Ptot und Tmes.
+            Assert.Equal(DataType.Value, f.chartVergleich1.DataType(2))
+            Assert.Equal(DataType.Value, f.chartVergleich1.DataType(3))
+            Assert.Equal(DataType.NotUsed, f.chartVergleich1.DataType(4))
+
+            f.cbVergleich1Pmpp.Checked = True
+            Assert.Equal(DataType.Value, f.chartVergleich1.DataType(4))
+            f.cbVergleich1tmes.Checked = False
+            Assert.Equal(DataType.NotUsed, f.chartVergleich1.DataType(3))
+            Assert.Equal(DataType.Value, f.chartVergleich1.DataType(2))
+            Assert.Empty(b.Meldungen)
+        End Using
+    End Sub
+End Class
