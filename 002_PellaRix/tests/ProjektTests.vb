@@ -85,13 +85,9 @@ Public Class ProjektTests
             Assert.True(boolerweitereModule)
             Assert.True(f.radAUFfrei.Checked)
             Assert.Equal(-0.08, f.intAufstellung)
-            Assert.Equal(dateiProjektVon(f), prj)
+            Assert.Equal(prj, f.dateiProjekt)
         End Using
     End Sub
-
-    Private Shared Function dateiProjektVon(ByVal f As frmPellaRix) As String
-        Return f.dateiProjekt
-    End Function
 
     ''' <summary>
     ''' Eine Vorgabekennlinie (Zeile 2 der Tabelle in eta_frm) kommt als Vorgabe zurück, nicht als
