@@ -58,7 +58,9 @@ namespace SysaVo.ChartFX.Base
 		/// </summary>
 		public void RemoveAt(int index, int count)
 		{
-			m_items.RemoveRange(index, count);
+			// The program removes the same buttons on every redraw: what is gone already stays gone.
+			if (index < m_items.Count)
+				m_items.RemoveRange(index, Math.Min(count, m_items.Count - index));
 			m_rects = new Rectangle[0];
 			if (BarHost != null)
 				BarHost.RecalcFrameLayout(true);
