@@ -407,6 +407,8 @@ Public Class eta_frm
         TextBoxColumnEta.Format = "00.00"
         tsconfig.GridColumnStyles.Add(TextBoxColumnEta)
 
+        ' modulkonfig calls this on every change of the module counts.
+        dgconfig.TableStyles.Clear() ' Mono nimmt keinen zweiten TableStyle gleichen MappingNames an
         dgconfig.TableStyles.Add(tsconfig)
 
     End Sub

@@ -403,4 +403,58 @@ Partial Public Class frmPellaRix
         End If
     End Sub
 
+    ''' <summary>
+    ''' The seven quantity boxes have AutoCheck off: a click ticks or unticks the box itself, as
+    ''' chcausschnitt_Click does for ChcPmppv, and the chart is drawn anew.
+    ''' </summary>
+    Private Sub ChcGroesse_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles ChcPtot.Click, ChcTmes.Click, ChcTmod.Click, ChcPmpp.Click, ChcUmpp.Click, ChcImpp.Click, ChcPmppv.Click
+        Dim kasten As CheckBox = CType(sender, CheckBox)
+        buttonKickOff()
+        If kasten.CheckState = CheckState.Checked Then
+            kasten.CheckState = CheckState.Unchecked
+        Else
+            kasten.CheckState = CheckState.Checked
+        End If
+        chcString = kasten.Name
+        checkboxcheck()
+        Diagramm()
+        checkcolor()
+        buttonKickOn()
+    End Sub
+
+    ''' <summary>
+    ''' chc1String is the first, chcStringa the second ticked quantity in the order of the boxes
+    ''' and of the table columns (Ptot, Tmes, Tmod, Pmpp, Umpp, Impp, Pmppv); "" where there is
+    ''' none. Diagramm puts the first on the primary and the second on the secondary axis.
+    ''' </summary>
+    Sub checkboxcheck()
+        chc1String = ""
+        chcStringa = ""
+        For Each kasten As CheckBox In New CheckBox() {ChcPtot, ChcTmes, ChcTmod, ChcPmpp, ChcUmpp, ChcImpp, ChcPmppv}
+            If kasten.Checked Then
+                If chc1String = "" Then
+                    chc1String = kasten.Name
+                ElseIf chcStringa = "" Then
+                    chcStringa = kasten.Name
+                End If
+            End If
+        Next
+    End Sub
+
+    ''' <summary>
+    ''' Colours the two charted quantities as Diagramm colours their series and axes: the first
+    ''' green, the second blue; every other box black.
+    ''' </summary>
+    Sub checkcolor()
+        For Each kasten As CheckBox In New CheckBox() {ChcPtot, ChcTmes, ChcTmod, ChcPmpp, ChcUmpp, ChcImpp, ChcPmppv}
+            If kasten.Checked And kasten.Name = chc1String Then
+                kasten.ForeColor = Color.Green
+            ElseIf kasten.Checked And kasten.Name = chcStringa Then
+                kasten.ForeColor = Color.Blue
+            Else
+                kasten.ForeColor = Color.Black
+            End If
+        Next
+    End Sub
+
 End Class

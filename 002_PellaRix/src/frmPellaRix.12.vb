@@ -131,7 +131,7 @@ Partial Public Class frmPellaRix
         lblNoDiagram.Text = res.Read_ResX(language, 289)
         lblNoDiagram.Text = lblNoDiagram.Text + vbLf + res.Read_ResX(language, 290)
     End Sub
-    Private Sub menOptTempCels_Click(ByVal sender As System.Object, ByVal e As System.EventArgs)
+    Private Sub menOptTempCels_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles menOptTempCels.Click
 
         ' Celsius and Fahrenheit are mutually exclusive, and the chart is rebuilt in the chosen
         ' unit.
@@ -141,7 +141,7 @@ Partial Public Class frmPellaRix
         Me.Update()
     End Sub
 
-    Private Sub menOptTempFahr_Click(ByVal sender As System.Object, ByVal e As System.EventArgs)
+    Private Sub menOptTempFahr_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MenOptTempFahr.Click
         menOptTempCels.Checked = False
         MenOptTempFahr.Checked = True
         erstelleDiagramm()
@@ -234,19 +234,19 @@ Partial Public Class frmPellaRix
         regMeltevo.Show()
     End Sub
 
-    Private Sub radalle_Click(ByVal sender As System.Object, ByVal e As System.EventArgs)
+    Private Sub radalle_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles radalle.Click
         Blaetternall(0)
     End Sub
 
-    Private Sub rad10_Click(ByVal sender As System.Object, ByVal e As System.EventArgs)
+    Private Sub rad10_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles rad10.Click
         Blaetternall(10)
     End Sub
 
-    Private Sub rad5_Click(ByVal sender As System.Object, ByVal e As System.EventArgs)
+    Private Sub rad5_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles rad5.Click
         Blaetternall(5)
     End Sub
 
-    Private Sub rad1_Click(ByVal sender As System.Object, ByVal e As System.EventArgs)
+    Private Sub rad1_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles rad2.Click
         Blaetternall(2)
     End Sub
     Sub ausschnitt(ByVal tag As Date, ByVal start As Date, ByVal ende As Date)
@@ -284,7 +284,7 @@ Partial Public Class frmPellaRix
             End If
         Next
     End Sub
-    Private Sub rad100_Click(ByVal sender As System.Object, ByVal e As System.EventArgs)
+    Private Sub rad100_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles rad100.Click
         Blaetternall(100)
     End Sub
     Public Sub herstellerlesen()
@@ -297,7 +297,7 @@ Partial Public Class frmPellaRix
         myinvdb.invherstellersuchen()
     End Sub
 
-    Private Sub cbhersteller_SelectedValueChanged1(ByVal sender As Object, ByVal e As System.EventArgs)
+    Private Sub cbhersteller_SelectedValueChanged1(ByVal sender As Object, ByVal e As System.EventArgs) Handles cbhersteller.SelectedValueChanged
 
         ' The other search boxes are emptied so only one search criterion shows at a time.
         cbleistungsuche.Text = ""
@@ -312,7 +312,7 @@ Partial Public Class frmPellaRix
 
     End Sub
 
-    Private Sub ComboBox1_SelectedValueChanged(ByVal sender As Object, ByVal e As System.EventArgs)
+    Private Sub ComboBox1_SelectedValueChanged(ByVal sender As Object, ByVal e As System.EventArgs) Handles Cbartsuche.SelectedValueChanged
         cbhersteller.Text = ""
         cbleistungsuche.Text = ""
         cbisc.Text = ""
@@ -386,7 +386,7 @@ Partial Public Class frmPellaRix
         mydatenbank.artsuche(Artint)
     End Sub
 
-    Private Sub cbleistungsuche_SelectedValueChanged(ByVal sender As Object, ByVal e As System.EventArgs)
+    Private Sub cbleistungsuche_SelectedValueChanged(ByVal sender As Object, ByVal e As System.EventArgs) Handles cbleistungsuche.SelectedValueChanged
         cbhersteller.Text = ""
         Cbartsuche.Text = ""
         cbisc.Text = ""
@@ -418,7 +418,7 @@ Partial Public Class frmPellaRix
 
     End Sub
 
-    Private Sub dgvdb_CellDoubleClick(ByVal sender As Object, ByVal e As System.Windows.Forms.DataGridViewCellEventArgs)
+    Private Sub dgvdb_CellDoubleClick(ByVal sender As Object, ByVal e As System.Windows.Forms.DataGridViewCellEventArgs) Handles dgvdb.CellDoubleClick
         Try
 
             ' The previous selection and configuration are cleared before the search, so at most
@@ -488,7 +488,7 @@ Partial Public Class frmPellaRix
 
     End Sub
 
-    Private Sub cbinverterhersteller_SelectedValueChanged(ByVal sender As Object, ByVal e As System.EventArgs)
+    Private Sub cbinverterhersteller_SelectedValueChanged(ByVal sender As Object, ByVal e As System.EventArgs) Handles cbinverterhersteller.SelectedValueChanged
         cbinvLeistung.Text = ""
         cbeingangsspannung.Text = ""
         ' The grid is unbound first, so no old results stay visible while the new search runs.
@@ -500,7 +500,7 @@ Partial Public Class frmPellaRix
         myinverterdb.Invertersuchen(htext)
     End Sub
 
-    Private Sub cbinvLeistung_SelectedValueChanged(ByVal sender As Object, ByVal e As System.EventArgs)
+    Private Sub cbinvLeistung_SelectedValueChanged(ByVal sender As Object, ByVal e As System.EventArgs) Handles cbinvLeistung.SelectedValueChanged
         cbinverterhersteller.Text = ""
         cbeingangsspannung.Text = ""
         Dim lleistung As String
@@ -537,7 +537,7 @@ Partial Public Class frmPellaRix
         dtinverter.Rows.Clear()
     End Sub
 
-    Private Sub dgvinverter_CellDoubleClick(ByVal sender As Object, ByVal e As System.Windows.Forms.DataGridViewCellEventArgs)
+    Private Sub dgvinverter_CellDoubleClick(ByVal sender As Object, ByVal e As System.Windows.Forms.DataGridViewCellEventArgs) Handles dgvinverter.CellDoubleClick
         dtinvauswahl.Clear()
         Dim inv As String = dgvinverter.CurrentCell.Value
         Dim datensatz As DataRow = dtinverter.NewRow

@@ -121,8 +121,10 @@ Partial Public Class frmPellaRix
         End Try
 
 
+        ' dblmodulimpp goes to InsertInDB at the place of Isc (dbl_mppl is the Impp), so it reads
+        ' the Isc field; reading numinsertModulimpp twice stored every new module's Impp as its Isc.
         Try
-            dblmodulimpp = Convert.ToDouble(numinsertModulimpp.Value)
+            dblmodulimpp = Convert.ToDouble(numinsertModulisc.Value)
         Catch ex As Exception
             dblmodulimpp = 0
         End Try
@@ -229,10 +231,12 @@ Partial Public Class frmPellaRix
             celltype = 14
         End If
 
-        If strtype.Equals("mono-LGBC") Then
+        ' 15 and 16 as in the search list (ComboBox1_SelectedValueChanged): a second "mono-LGBC"
+        ' here stored mono-LGBC as 15 (Spheral), Spheral as 16 (DSC) and DSC as 0.
+        If strtype.Equals("Spheral Solar c-Si") Then
             celltype = 15
         End If
-        If strtype.Equals("Spheral Solar c-Si") Then
+        If strtype.Equals("DSC") Then
             celltype = 16
         End If
         If strtype.Equals("CSG") Then
@@ -375,6 +379,18 @@ Partial Public Class frmPellaRix
         frmeta.language = language
         frmeta.Size = New Size(1020, 610)
         frmeta.Show()
+    End Sub
+
+    ''' <summary>
+    ''' Eingabe geändert (Aufstellung): the values calculated so far no longer fit the input, so
+    ''' the table counts as not calculated (an export then writes only the read values) until
+    ''' Berechnung runs again, and the status line asks for it.
+    ''' </summary>
+    Sub eingabeAenderung()
+        If berechnetOK Then
+            berechnetOK = False
+            lblStatus_Anzeige.Text = res.Read_ResX(language, 365)
+        End If
     End Sub
 
     ''' <summary>

@@ -144,7 +144,7 @@ Partial Public Class frmPellaRix
 
     End Sub
 
-    Private Sub btnBerechnung_Click_1(sender As Object, e As EventArgs)
+    Private Sub btnBerechnung_Click_1(sender As Object, e As EventArgs) Handles btnBerechnung.Click
         lblStatus_Anzeige.Font = regular
         lblStatus_Anzeige.ForeColor = System.Drawing.Color.Black
         Call berechnung()
@@ -749,6 +749,35 @@ Partial Public Class frmPellaRix
             Blaetternall(100)
             txtabgelesen.Panels(5).Text = res.Read_ResX(language, 190) 'Übersicht über gesamten Lesezeitraum
 
+        End If
+    End Sub
+
+    ''' <summary>
+    ''' The month, week and day items show their view as the boxes cbanzeigemonat, cbanzegewoche
+    ''' and cbanzeigetag do (leseDatei ticks the box and then clicks the item). Ticking a box that
+    ''' is already ticked raises no CheckedChanged, so then its handler is called directly.
+    ''' </summary>
+    Private Sub menAnzMonat_Click(sender As Object, e As EventArgs) Handles menAnzMonat.Click
+        If cbanzeigemonat.Checked Then
+            cbanzeigemonat_CheckedChanged(sender, e)
+        Else
+            cbanzeigemonat.Checked = True
+        End If
+    End Sub
+
+    Private Sub menAnzWoche_Click(sender As Object, e As EventArgs) Handles menAnzWoche.Click
+        If cbanzegewoche.Checked Then
+            cbanzegewoche_CheckedChanged(sender, e)
+        Else
+            cbanzegewoche.Checked = True
+        End If
+    End Sub
+
+    Private Sub menAnzTag_Click(sender As Object, e As EventArgs) Handles menAnzTag.Click
+        If cbanzeigetag.Checked Then
+            cbanzeigetag_CheckedChanged(sender, e)
+        Else
+            cbanzeigetag.Checked = True
         End If
     End Sub
 

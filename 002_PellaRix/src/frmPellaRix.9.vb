@@ -414,6 +414,88 @@ Partial Public Class frmPellaRix
         buttonKickOn()
         tabWerte.BringToFront()
     End Function
+
+    ''' <summary>
+    ''' Sonnenwerte ermitteln: fasst die Zeilen der Seite, die der Filter danach zeigt (Nummer
+    ''' zwischen StartCount und EndCount, beide ausgeschlossen), in resultPartTable zusammen, mit
+    ''' den Zeilen und Regeln, nach denen berechnenTabelle resultAllTable füllt: Summen mal Dauer
+    ''' eines Intervalls in Stunden, Leistung und Strom gemittelt über die Zeilen mit Einstrahlung,
+    ''' Temperaturen über alle Zeilen. Vor der Berechnung gibt es nur Einstrahlung und Tmes.
+    ''' </summary>
+    Sub smalAnalyse()
+        resultPartTable.Rows.Clear()
+
+        Dim teiler As Double
+        If intervall = 6 Then
+            teiler = 10
+        ElseIf intervall = 60 Then
+            teiler = 1
+        ElseIf intervall = 1 Then
+            teiler = 60
+        ElseIf intervall = 10 Then
+            teiler = 360
+        Else
+            Exit Sub
+        End If
+
+        Dim anzahl, hell As Integer
+        Dim berechnet As Boolean = False
+        Dim ptotS, pmppS, imppS, tmesS, tmodS, pmppvS As Double
+        Dim ptotM, pmppM, imppM, tmodM, pmppvM As Double
+        Dim tmesM As Double = Double.MinValue
+        Dim nummer As Long
+
+        ' table ist nach Nummer geordnet (Zeile 0 ist die Nullzeile), so wie Blaetternall es nutzt.
+        For nummer = Math.Max(StartCount + 1, 1) To Math.Min(EndCount - 1, table.Rows.Count - 1)
+            Dim zeile As DataRow = table.Rows(nummer)
+            anzahl += 1
+            If zeile("Ptot") <> 0 Then hell += 1
+            ptotS += zeile("Ptot")
+            tmesS += zeile("Tmes")
+            If zeile("Ptot") > ptotM Then ptotM = zeile("Ptot")
+            If zeile("Tmes") > tmesM Then tmesM = zeile("Tmes")
+            If Not IsDBNull(zeile("Pmpp")) Then
+                berechnet = True
+                pmppS += zeile("Pmpp")
+                imppS += zeile("Impp")
+                tmodS += zeile("Tmod")
+                pmppvS += zeile("Pmppv")
+                If zeile("Pmpp") > pmppM Then pmppM = zeile("Pmpp")
+                If zeile("Impp") > imppM Then imppM = zeile("Impp")
+                If zeile("Tmod") > tmodM Then tmodM = zeile("Tmod")
+                If zeile("Pmppv") > pmppvM Then pmppvM = zeile("Pmppv")
+            End If
+        Next
+        If anzahl = 0 Then
+            Exit Sub
+        End If
+        ' Eine Seite ganz ohne Einstrahlung (Nacht) hat den Mittelwert 0.
+        Dim hellTeiler As Integer = Math.Max(hell, 1)
+
+        Teilergebnis(res.Read_ResX(language, 264), Format(ptotS / teiler, "n"), " Wh/m²", Format(ptotS / hellTeiler, "n"), " W/m²", Format(ptotM, "n"), " W/m²")
+        If berechnet Then
+            Teilergebnis(res.Read_ResX(language, 278), Format(pmppS / teiler, "n"), " Wh", Format(pmppS / hellTeiler, "n"), " W", Format(pmppM, "n"), " W")
+            Teilergebnis(res.Read_ResX(language, 268), Format(imppS / teiler, "n"), " Ah", Format(imppS / hellTeiler, "n"), " A", Format(imppM, "n"), " A")
+        End If
+        Teilergebnis(res.Read_ResX(language, 266), "-", "-", Format(tmesS / anzahl, "n"), " °C", Format(tmesM, "n"), " °C")
+        If berechnet Then
+            Teilergebnis(res.Read_ResX(language, 269), "-", "-", Format(tmodS / anzahl, "n"), " °C", Format(tmodM, "n"), " °C")
+            Teilergebnis(res.Read_ResX(language, 279), Format(pmppvS / teiler, "n"), " Wh", Format(pmppvS / hellTeiler, "n"), " W", Format(pmppvM, "n"), " W")
+            Teilergebnis(res.Read_ResX(language, 280), Format((pmppS - pmppvS) / teiler, "n"), " Wh", Format((pmppS - pmppvS) / hellTeiler, "n"), " W", Format(pmppM - pmppvM, "n"), " W")
+        End If
+    End Sub
+
+    Private Sub Teilergebnis(ByVal bezeichnung As String, ByVal gesamt As String, ByVal einheit1 As String, ByVal durchschnitt As String, ByVal einheit2 As String, ByVal maximum As String, ByVal einheit3 As String)
+        Dim zeile As DataRow = resultPartTable.NewRow
+        zeile("Bezeichnung") = bezeichnung
+        zeile("Gesamt") = gesamt
+        zeile("Einheit1") = einheit1
+        zeile("Durchschnitt") = durchschnitt
+        zeile("Einheit2") = einheit2
+        zeile("Maximum") = maximum
+        zeile("Einheit3") = einheit3
+        resultPartTable.Rows.Add(zeile)
+    End Sub
 #End Region
 
     ''' <summary>
