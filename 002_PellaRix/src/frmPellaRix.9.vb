@@ -87,7 +87,10 @@ Partial Public Class frmPellaRix
             smaltable.DefaultView.RowFilter = "Nummer > " & StartCount & "And Nummer < " & EndCount         'DataView fIltern
             datumseinstellung()
             DatenQuelle()
-            tabWerte.BringToFront()                     ' ins erste Register kicken
+            ' Under Windows this only moves the hidden page in the z-order; Mono's TabControl takes the
+            ' z-order as the order of its pages, so the values page became page 0 and stayed shown over
+            ' every other tab (seen). Left out, as it has no visible effect under Windows.
+            ' tabWerte.BringToFront()                     ' ins erste Register kicken
             buttonKickOn()                              ' Buttons wieder aktivieren
             Refresh()
         End If
@@ -140,7 +143,8 @@ Partial Public Class frmPellaRix
             datumseinstellung()
             DatenQuelle()
             buttonKickOn()                              ' Buttons wieder aktivieren
-            tabWerte.BringToFront()                     ' ins erste Register kicken
+            ' Left out as in Blaettern (Mono reorders the pages by it).
+            ' tabWerte.BringToFront()                     ' ins erste Register kicken
         End If
     End Function
     ''' <summary>
@@ -251,7 +255,8 @@ Partial Public Class frmPellaRix
             smalAnalyse()
 
             buttonKickOn()
-            tabWerte.BringToFront()
+            ' Left out as in Blaettern (Mono reorders the pages by it).
+            ' tabWerte.BringToFront()
 
         Else
             ' startjahr ends up equal to pageCounter, and the inclusive loop covers 31 days.
@@ -412,7 +417,8 @@ Partial Public Class frmPellaRix
         datumseinstellung()
         DatenQuelle1()
         buttonKickOn()
-        tabWerte.BringToFront()
+        ' Left out as in Blaettern (Mono reorders the pages by it).
+        ' tabWerte.BringToFront()
     End Function
 
     ''' <summary>
