@@ -72,6 +72,9 @@ namespace SysaVo.ChartFX
 			if (m_firstMove)
 			{
 				m_firstMove = false;
+				// Mono's CurrencyManager can stand at -1 over a list that has rows.
+				if (m_count != 0 && m_bindMgr.Position < 0)
+					m_bindMgr.Position = 0;
 				return m_count != 0;
 			}
 			// Stops at m_count - 1; with m_count of 3, positions 0, 1 and 2 are visited.

@@ -87,7 +87,10 @@ Partial Public Class frmPellaRix
             smaltable.DefaultView.RowFilter = "Nummer > " & StartCount & "And Nummer < " & EndCount         'DataView fIltern
             datumseinstellung()
             DatenQuelle()
-            tabWerte.BringToFront()                     ' ins erste Register kicken
+            ' Under Windows this only moves the hidden page in the z-order; Mono's TabControl takes the
+            ' z-order as the order of its pages, so the values page became page 0 and stayed shown over
+            ' every other tab (seen). Left out, as it has no visible effect under Windows.
+            ' tabWerte.BringToFront()                     ' ins erste Register kicken
             buttonKickOn()                              ' Buttons wieder aktivieren
             Refresh()
         End If
@@ -140,7 +143,8 @@ Partial Public Class frmPellaRix
             datumseinstellung()
             DatenQuelle()
             buttonKickOn()                              ' Buttons wieder aktivieren
-            tabWerte.BringToFront()                     ' ins erste Register kicken
+            ' Left out as in Blaettern (Mono reorders the pages by it).
+            ' tabWerte.BringToFront()                     ' ins erste Register kicken
         End If
     End Function
     ''' <summary>
@@ -251,7 +255,8 @@ Partial Public Class frmPellaRix
             smalAnalyse()
 
             buttonKickOn()
-            tabWerte.BringToFront()
+            ' Left out as in Blaettern (Mono reorders the pages by it).
+            ' tabWerte.BringToFront()
 
         Else
             ' startjahr ends up equal to pageCounter, and the inclusive loop covers 31 days.
@@ -412,8 +417,91 @@ Partial Public Class frmPellaRix
         datumseinstellung()
         DatenQuelle1()
         buttonKickOn()
-        tabWerte.BringToFront()
+        ' Left out as in Blaettern (Mono reorders the pages by it).
+        ' tabWerte.BringToFront()
     End Function
+
+    ''' <summary>
+    ''' Sonnenwerte ermitteln: fasst die Zeilen der Seite, die der Filter danach zeigt (Nummer
+    ''' zwischen StartCount und EndCount, beide ausgeschlossen), in resultPartTable zusammen, mit
+    ''' den Zeilen und Regeln, nach denen berechnenTabelle resultAllTable füllt: Summen mal Dauer
+    ''' eines Intervalls in Stunden, Leistung und Strom gemittelt über die Zeilen mit Einstrahlung,
+    ''' Temperaturen über alle Zeilen. Vor der Berechnung gibt es nur Einstrahlung und Tmes.
+    ''' </summary>
+    Sub smalAnalyse()
+        resultPartTable.Rows.Clear()
+
+        Dim teiler As Double
+        If intervall = 6 Then
+            teiler = 10
+        ElseIf intervall = 60 Then
+            teiler = 1
+        ElseIf intervall = 1 Then
+            teiler = 60
+        ElseIf intervall = 10 Then
+            teiler = 360
+        Else
+            Exit Sub
+        End If
+
+        Dim anzahl, hell As Integer
+        Dim berechnet As Boolean = False
+        Dim ptotS, pmppS, imppS, tmesS, tmodS, pmppvS As Double
+        Dim ptotM, pmppM, imppM, tmodM, pmppvM As Double
+        Dim tmesM As Double = Double.MinValue
+        Dim nummer As Long
+
+        ' table ist nach Nummer geordnet (Zeile 0 ist die Nullzeile), so wie Blaetternall es nutzt.
+        For nummer = Math.Max(StartCount + 1, 1) To Math.Min(EndCount - 1, table.Rows.Count - 1)
+            Dim zeile As DataRow = table.Rows(nummer)
+            anzahl += 1
+            If zeile("Ptot") <> 0 Then hell += 1
+            ptotS += zeile("Ptot")
+            tmesS += zeile("Tmes")
+            If zeile("Ptot") > ptotM Then ptotM = zeile("Ptot")
+            If zeile("Tmes") > tmesM Then tmesM = zeile("Tmes")
+            If Not IsDBNull(zeile("Pmpp")) Then
+                berechnet = True
+                pmppS += zeile("Pmpp")
+                imppS += zeile("Impp")
+                tmodS += zeile("Tmod")
+                pmppvS += zeile("Pmppv")
+                If zeile("Pmpp") > pmppM Then pmppM = zeile("Pmpp")
+                If zeile("Impp") > imppM Then imppM = zeile("Impp")
+                If zeile("Tmod") > tmodM Then tmodM = zeile("Tmod")
+                If zeile("Pmppv") > pmppvM Then pmppvM = zeile("Pmppv")
+            End If
+        Next
+        If anzahl = 0 Then
+            Exit Sub
+        End If
+        ' Eine Seite ganz ohne Einstrahlung (Nacht) hat den Mittelwert 0.
+        Dim hellTeiler As Integer = Math.Max(hell, 1)
+
+        Teilergebnis(res.Read_ResX(language, 264), Format(ptotS / teiler, "n"), " Wh/m²", Format(ptotS / hellTeiler, "n"), " W/m²", Format(ptotM, "n"), " W/m²")
+        If berechnet Then
+            Teilergebnis(res.Read_ResX(language, 278), Format(pmppS / teiler, "n"), " Wh", Format(pmppS / hellTeiler, "n"), " W", Format(pmppM, "n"), " W")
+            Teilergebnis(res.Read_ResX(language, 268), Format(imppS / teiler, "n"), " Ah", Format(imppS / hellTeiler, "n"), " A", Format(imppM, "n"), " A")
+        End If
+        Teilergebnis(res.Read_ResX(language, 266), "-", "-", Format(tmesS / anzahl, "n"), " °C", Format(tmesM, "n"), " °C")
+        If berechnet Then
+            Teilergebnis(res.Read_ResX(language, 269), "-", "-", Format(tmodS / anzahl, "n"), " °C", Format(tmodM, "n"), " °C")
+            Teilergebnis(res.Read_ResX(language, 279), Format(pmppvS / teiler, "n"), " Wh", Format(pmppvS / hellTeiler, "n"), " W", Format(pmppvM, "n"), " W")
+            Teilergebnis(res.Read_ResX(language, 280), Format((pmppS - pmppvS) / teiler, "n"), " Wh", Format((pmppS - pmppvS) / hellTeiler, "n"), " W", Format(pmppM - pmppvM, "n"), " W")
+        End If
+    End Sub
+
+    Private Sub Teilergebnis(ByVal bezeichnung As String, ByVal gesamt As String, ByVal einheit1 As String, ByVal durchschnitt As String, ByVal einheit2 As String, ByVal maximum As String, ByVal einheit3 As String)
+        Dim zeile As DataRow = resultPartTable.NewRow
+        zeile("Bezeichnung") = bezeichnung
+        zeile("Gesamt") = gesamt
+        zeile("Einheit1") = einheit1
+        zeile("Durchschnitt") = durchschnitt
+        zeile("Einheit2") = einheit2
+        zeile("Maximum") = maximum
+        zeile("Einheit3") = einheit3
+        resultPartTable.Rows.Add(zeile)
+    End Sub
 #End Region
 
     ''' <summary>

@@ -1,10 +1,6 @@
 Imports System.IO
 Imports System.Reflection
 
-' Mono's WinForms (ResXResourceReader, form construction) is not thread-safe: test classes that
-' build the program's forms at the same time failed now and then ("Item has already been added").
-<Assembly: CollectionBehavior(DisableTestParallelization:=True)>
-
 ''' <summary>
 ''' Das Messgerät: Auslesen über USB (Stand-in der HID-Brücke, libSLABHIDtoUART.so neben den
 ''' Tests), Auswerten der Zeilen, Einstellen; die serielle Schnittstelle über den Stand-in

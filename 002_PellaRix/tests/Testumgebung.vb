@@ -3,6 +3,10 @@ Imports System.Reflection
 Imports SysaVo.ChartFX
 Imports SysaVo.ChartFX.Base
 
+' Mono's WinForms (ResXResourceReader, form construction, fonts) is not thread-safe: test classes
+' that build the program's forms at the same time failed now and then, so they run one after another.
+<Assembly: CollectionBehavior(DisableTestParallelization:=True)>
+
 ''' <summary>
 ''' Was jeder Test des Programms braucht: er beginnt hinter der Lizenzprüfung des Diagramms
 ''' (der Test legt selbst eine ChartLicense in RegistryLicenseProvider.CachedLicense), und das
