@@ -124,10 +124,18 @@ Public Class datenbank
     ''' Fills the manufacturer box of the module tab with every manufacturer that has modules.
     ''' </summary>
     Public Sub herstellersuchen()
-        frmPellaRix.cbhersteller.Items.Clear()
-        For Each hersteller As DataRow In dsKennlinien.Tables("Hersteller").Select("", "Name")
-            If dsKennlinien.Tables("Module").Select("HerstellerNr = " & hersteller("HerstellerNr")).Length > 0 Then
-                frmPellaRix.cbhersteller.Items.Add(hersteller("Name"))
+        Herstellerfuellen(dsKennlinien, "Module", frmPellaRix.cbhersteller)
+    End Sub
+
+    ''' <summary>
+    ''' Fills a manufacturer box with every manufacturer that has rows in the table (Module or
+    ''' Inverter), sorted by name.
+    ''' </summary>
+    Friend Shared Sub Herstellerfuellen(ByVal ds As DataSet, ByVal tabelle As String, ByVal box As ComboBox)
+        box.Items.Clear()
+        For Each hersteller As DataRow In ds.Tables("Hersteller").Select("", "Name")
+            If ds.Tables(tabelle).Select("HerstellerNr = " & hersteller("HerstellerNr")).Length > 0 Then
+                box.Items.Add(hersteller("Name"))
             End If
         Next
     End Sub

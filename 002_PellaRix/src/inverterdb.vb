@@ -17,12 +17,7 @@ Public Class inverterdb
     ''' Fills the manufacturer box of the inverter tab with every manufacturer that has inverters.
     ''' </summary>
     Public Sub invherstellersuchen()
-        frmPellaRix.cbinverterhersteller.Items.Clear()
-        For Each hersteller As DataRow In dsKennlinien.Tables("Hersteller").Select("", "Name")
-            If dsKennlinien.Tables("Inverter").Select("HerstellerNr = " & hersteller("HerstellerNr")).Length > 0 Then
-                frmPellaRix.cbinverterhersteller.Items.Add(hersteller("Name"))
-            End If
-        Next
+        datenbank.Herstellerfuellen(dsKennlinien, "Inverter", frmPellaRix.cbinverterhersteller)
     End Sub
 
     ''' <summary>
