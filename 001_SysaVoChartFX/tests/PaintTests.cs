@@ -4,6 +4,7 @@ using System.Drawing.Drawing2D;
 using System.Drawing.Imaging;
 using System.Reflection;
 using System.Runtime.Serialization;
+using System.Windows.Forms;
 using SysaVo.ChartFX;
 using SysaVo.ChartFX.Base;
 using SysaVo.ChartFX.GalleryObj;
@@ -179,6 +180,99 @@ namespace SysaVo.ChartFX.Tests
 			Assert.Equal(4, ValueAt(paint, 0, 1));
 			Assert.Equal(3.0 / 8, paint.m_dMarkerValue / paint.m_dTotalSeries, 9);
 			Assert.Equal(8, ValueAt(paint, 0, 2));
+		}
+	}
+
+	[Collection("Chart licence")]
+	public class PieChartTests
+	{
+		// Four slices of 10, 20, 30 and 40 % on a shown form, clockwise from the top.
+		static Chart PieOnForm(Form form)
+		{
+			Chart chart = CoreTests.NewChart();
+			chart.OpenData(DataAccessMode.Values, 1, 4);
+			for (int p = 0; p < 4; p++)
+				chart.ChartArea.DataArray[0, p] = 10 * (p + 1);
+			chart.CloseData(DataAccessMode.Values);
+			chart.Gallery = Gallery.Pie;
+			chart.Dock = DockStyle.Fill;
+			form.ClientSize = new Size(400, 300);
+			form.Controls.Add(chart);
+			form.Show();
+			Application.DoEvents();
+			return chart;
+		}
+
+		static Bitmap PaintPanel(Chart chart)
+		{
+			Bitmap bmp = new Bitmap(chart.aek.Width, chart.aek.Height);
+			using (Graphics g = Graphics.FromImage(bmp))
+				typeof(Control).GetMethod("OnPaint", BindingFlags.Instance | BindingFlags.NonPublic)
+					.Invoke(chart.aek, new object[] { new PaintEventArgs(g, chart.aek.ClientRectangle) });
+			return bmp;
+		}
+
+		// The middle of the pixels where test holds.
+		static Point Centre(Bitmap bmp, Func<int, int, bool> test)
+		{
+			long sx = 0, sy = 0, n = 0;
+			for (int y = 0; y < bmp.Height; y++)
+				for (int x = 0; x < bmp.Width; x++)
+					if (test(x, y))
+					{
+						sx += x; sy += y; n++;
+					}
+			Assert.True(n > 0);
+			return new Point((int)(sx / n), (int)(sy / n));
+		}
+
+		[Fact]
+		public void EachSlicesLabelShowsItsShareBesideTheSlice()
+		{
+			using (Form form = new Form())
+			{
+				Chart chart = PieOnForm(form);
+				chart.Series[0].PointLabels = true;
+				chart.AxisY.Notify = true;
+				int shown = -1;
+				string text = null;
+				chart.GetPointLabel += (s, e) => { if (e.Point == shown) text = e.Label; else e.Handled = true; };
+				// The pie with room for labels, but none drawn.
+				Bitmap plain = PaintPanel(chart);
+				for (shown = 0; shown < 4; shown++)
+				{
+					Bitmap labelled = PaintPanel(chart);
+					Assert.Contains((10 * (shown + 1)).ToString("f2") + "%", text);
+					// The label's ink lies on its own slice.
+					Point label = Centre(labelled, (x, y) => labelled.GetPixel(x, y) != plain.GetPixel(x, y));
+					Assert.Equal(chart.acd.SeriesColor(shown).ToArgb(), plain.GetPixel(label.X, label.Y).ToArgb());
+				}
+			}
+		}
+
+		[Fact]
+		public void AClickInsideASliceHitsThatPointAndOutsideThePieNone()
+		{
+			using (Form form = new Form())
+			{
+				Chart chart = PieOnForm(form);
+				Bitmap bmp = PaintPanel(chart);
+				MouseEventArgsX got = null;
+				chart.MouseDown += (s, e) => got = e;
+				MethodInfo down = typeof(ChartPanel).GetMethod("OnMouseDown", BindingFlags.Instance | BindingFlags.NonPublic, null, new[] { typeof(MouseEventArgs) }, null);
+				for (int p = 0; p < 4; p++)
+				{
+					int colour = chart.acd.SeriesColor(p).ToArgb();
+					Point inside = Centre(bmp, (x, y) => bmp.GetPixel(x, y).ToArgb() == colour);
+					down.Invoke(chart.aek, new object[] { new MouseEventArgs(MouseButtons.Left, 1, inside.X, inside.Y, 0) });
+					Assert.Equal(HitType.DataPoint, got.HitType);
+					Assert.Equal(0, got.Series);
+					Assert.Equal(p, got.Point);
+				}
+				down.Invoke(chart.aek, new object[] { new MouseEventArgs(MouseButtons.Left, 1, 5, bmp.Height - 5, 0) });
+				Assert.NotEqual(HitType.DataPoint, got.HitType);
+				Assert.Equal(-1, got.Point);
+			}
 		}
 	}
 
