@@ -276,6 +276,33 @@ namespace SysaVo.ChartFX.Tests
 		}
 	}
 
+	[Collection("Chart licence")]
+	public class PriceGalleryTests
+	{
+		[Fact]
+		public void AHighLowChartWithoutAWholeGroupOfSeriesPaintsNothing()
+		{
+			using (Chart chart = CoreTests.NewChart())
+			{
+				// Low, close and high make a group: two series are one short.
+				chart.OpenData(DataAccessMode.Values, 2, 3);
+				for (int p = 0; p < 3; p++)
+				{
+					chart.ChartArea.DataArray[0, p] = 2 + p;
+					chart.ChartArea.DataArray[1, p] = 6 + p;
+				}
+				chart.CloseData(DataAccessMode.Values);
+				chart.Gallery = Gallery.HighLow;
+				chart.ExportSize = new Size(300, 200);
+				Bitmap bmp = (Bitmap)chart.GetExportedImage(null);
+				int series = chart.acd.SeriesColor(0).ToArgb();
+				for (int y = 0; y < bmp.Height; y++)
+					for (int x = 0; x < bmp.Width; x++)
+						Assert.NotEqual(series, bmp.GetPixel(x, y).ToArgb());
+			}
+		}
+	}
+
 	public class MarkerTests
 	{
 		static Bitmap DrawMarker(MarkerShape shape, int series)

@@ -351,7 +351,7 @@ namespace SysaVo.ChartFX.Base
 		CreateObject = 10,
 		ResetObject = 11,
 		AttrList = 12,
-		OhlcSeriesNum = 13,
+		OhlcSeriesNum = Index,	// the price galleries answer the painter's Index call with their group's series
 		RandomDesigner = 14,
 		LegendItem = 15,
 		Defaults = 16,
@@ -429,7 +429,7 @@ namespace SysaVo.ChartFX.Base
 		ZeroBased = AbsoluteValues,
 		AreaVisual = 1L << 28,
 		HasBorders = AreaVisual,
-		UsesAttributes = 1L << 29,
+		UsesAttributes = ExtraScrollAccounting,	// HiLow's 39072 carries it
 		DoubleY = 1L << 30,
 		InitialNone = 1L << 31,
 		HasVariations = 1L << 32,
