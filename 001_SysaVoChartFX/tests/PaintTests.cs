@@ -187,14 +187,14 @@ namespace SysaVo.ChartFX.Tests
 	public class PieChartTests
 	{
 		// Four slices of 10, 20, 30 and 40 % on a shown form, clockwise from the top.
-		static Chart PieOnForm(Form form)
+		static Chart PieOnForm(Form form, Gallery gallery = Gallery.Pie)
 		{
 			Chart chart = CoreTests.NewChart();
 			chart.OpenData(DataAccessMode.Values, 1, 4);
 			for (int p = 0; p < 4; p++)
 				chart.ChartArea.DataArray[0, p] = 10 * (p + 1);
 			chart.CloseData(DataAccessMode.Values);
-			chart.Gallery = Gallery.Pie;
+			chart.Gallery = gallery;
 			chart.Dock = DockStyle.Fill;
 			form.ClientSize = new Size(400, 300);
 			form.Controls.Add(chart);
@@ -247,6 +247,21 @@ namespace SysaVo.ChartFX.Tests
 					Point label = Centre(labelled, (x, y) => labelled.GetPixel(x, y) != plain.GetPixel(x, y));
 					Assert.Equal(chart.acd.SeriesColor(shown).ToArgb(), plain.GetPixel(label.X, label.Y).ToArgb());
 				}
+			}
+		}
+
+		[Fact]
+		public void ADoughnutLeavesItsMiddleEmpty()
+		{
+			using (Form form = new Form())
+			{
+				Chart chart = PieOnForm(form, Gallery.Doughnut);
+				Bitmap bmp = PaintPanel(chart);
+				int[] slices = new int[4];
+				for (int p = 0; p < 4; p++)
+					slices[p] = chart.acd.SeriesColor(p).ToArgb();
+				Point centre = Centre(bmp, (x, y) => Array.IndexOf(slices, bmp.GetPixel(x, y).ToArgb()) >= 0);
+				Assert.DoesNotContain(bmp.GetPixel(centre.X, centre.Y).ToArgb(), slices);
 			}
 		}
 

@@ -331,8 +331,8 @@ namespace SysaVo.ChartFX.Base
 		None = 0,
 		InvertColor = 0x10,
 		NoFrontBack = 0x20,
-		SingleBorderSided = 0x40,
-		SingleSided = 0x80,
+		SingleBorderSided = ClosePath,	// a doughnut's slice: the renderer closes it round the hole
+		SingleSided = StandardPath,	// a pie's or exploded slice: outlined all round
 		SidePoint = 0x100,
 	}
 
