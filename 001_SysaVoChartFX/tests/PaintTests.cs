@@ -316,6 +316,29 @@ namespace SysaVo.ChartFX.Tests
 						Assert.NotEqual(series, bmp.GetPixel(x, y).ToArgb());
 			}
 		}
+
+		[Fact]
+		public void A3DHighLowChartDrawsItsBoxes()
+		{
+			using (Chart chart = CoreTests.NewChart())
+			{
+				chart.OpenData(DataAccessMode.Values, 3, 3);
+				for (int s = 0; s < 3; s++)
+					for (int p = 0; p < 3; p++)
+						chart.ChartArea.DataArray[s, p] = 2 + 2 * s + p;
+				chart.CloseData(DataAccessMode.Values);
+				chart.Gallery = Gallery.HighLow;
+				chart.Chart3D = true;
+				chart.ExportSize = new Size(300, 200);
+				Bitmap bmp = (Bitmap)chart.GetExportedImage(null);
+				int series = chart.acd.SeriesColor(0).ToArgb(), n = 0;
+				for (int y = 0; y < bmp.Height; y++)
+					for (int x = 0; x < bmp.Width; x++)
+						if (bmp.GetPixel(x, y).ToArgb() == series)
+							n++;
+				Assert.True(n > 100, "series pixels: " + n);
+			}
+		}
 	}
 
 	public class MarkerTests

@@ -221,6 +221,10 @@ namespace SysaVo.ChartFX.GalleryObj
 			if ((fDir & Face.Side) == Face.Side && (fDir & Face.All3D) != Face.All3D)
 				fDir |= paintBase.m_scaleInfo.m_bHorizontal ? Face.Top | Face.Bottom :
 					((fDir & Face.Back) != 0 ? Face.Top : 0) | ((fDir & Face.Front) != 0 ? Face.Bottom : 0);
+			// The price and Pareto bars name no face of the renderer's (only Front or the cluster
+			// separator): they are whole boxes, as a plain bar.
+			else if ((fDir & Face.All3D) == 0)
+				fDir |= Face.All3D;
 
 			if (paintBase.m_attributesThis.m_nCylSides != 0)
             {
