@@ -318,6 +318,29 @@ namespace SysaVo.ChartFX.Tests
 		}
 
 		[Fact]
+		public void AParetoChartDrawsItsCumulativeLine()
+		{
+			using (Chart chart = CoreTests.NewChart())
+			{
+				double[] values = { 40, 25, 15, 10, 6, 4 };
+				chart.OpenData(DataAccessMode.Values, 1, values.Length);
+				for (int p = 0; p < values.Length; p++)
+					chart.ChartArea.DataArray[0, p] = values[p];
+				chart.CloseData(DataAccessMode.Values);
+				chart.Gallery = Gallery.Pareto;
+				chart.ExportSize = new Size(400, 300);
+				Bitmap bmp = (Bitmap)chart.GetExportedImage(null);
+				// Over the middle of the last bar, far above it, only the line can be drawn.
+				Rectangle plot = (Rectangle)chart.acx.m_rcChart;
+				int x = plot.Left + plot.Width * 11 / 12, n = 0;
+				for (int y = plot.Top; y < chart.AxisY.ValueToPixel(10); y++)
+					if (bmp.GetPixel(x, y).ToArgb() != Color.White.ToArgb())
+						n++;
+				Assert.True(n > 0);
+			}
+		}
+
+		[Fact]
 		public void A3DHighLowChartDrawsItsBoxes()
 		{
 			using (Chart chart = CoreTests.NewChart())

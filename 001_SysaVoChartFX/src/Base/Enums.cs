@@ -371,11 +371,11 @@ namespace SysaVo.ChartFX.Base
 		None = 0,
 		AlwaysGlobal = 1L << 0,	// point legends show markers
 		HasMarkers = AlwaysGlobal,
-		Connector = 1L << 1,
+		Line = 1L << 1,			// Pareto's 136466506 has it alone: its own cumulative line needs the line pen
+		ExtOne = Line,
+		Connector = 1L << 2,
 		Connected = Connector,
 		IsRadar = Connector,
-		Line = 1L << 2,
-		ExtOne = Line,
 		NoSideBySide = 1L << 3,
 		CanYGrid = NoSideBySide,
 		Pie = 1L << 4,
