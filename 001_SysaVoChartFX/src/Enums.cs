@@ -186,7 +186,7 @@ namespace SysaVo.ChartFX
 		Radar = 1L << 32,
 		Pie3D = 1L << 33,
 		Pie = 1L << 34,
-		NoPy3D = 1L << 35,
+		NoPy3D = Gallery3D,			// the pyramid and radar painting make room for the oblique depth on this bit
 		NoLg3D = 1L << 36,
 		mLegendBox = 1L << 37,
 		mToolBar = 1L << 38,

@@ -266,6 +266,28 @@ namespace SysaVo.ChartFX.Tests
 		}
 
 		[Fact]
+		public void A3DPyramidStaysInsideThePlot()
+		{
+			using (Chart chart = CoreTests.NewChart())
+			{
+				chart.OpenData(DataAccessMode.Values, 1, 4);
+				for (int p = 0; p < 4; p++)
+					chart.ChartArea.DataArray[0, p] = 10 * (p + 1);
+				chart.CloseData(DataAccessMode.Values);
+				chart.Gallery = Gallery.Pyramid;
+				chart.Chart3D = true;
+				chart.ExportSize = new Size(400, 300);
+				Bitmap bmp = (Bitmap)chart.GetExportedImage(null);
+				Rectangle plot = (Rectangle)chart.acx.m_rcChart;
+				plot.Inflate(2, 2);
+				for (int y = 4; y < bmp.Height - 4; y++)
+					for (int x = 4; x < bmp.Width - 4; x++)
+						if (!plot.Contains(x, y))
+							Assert.Equal(Color.White.ToArgb(), bmp.GetPixel(x, y).ToArgb());
+			}
+		}
+
+		[Fact]
 		public void AClickInsideASliceHitsThatPointAndOutsideThePieNone()
 		{
 			using (Form form = new Form())
