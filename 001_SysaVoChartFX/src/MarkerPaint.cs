@@ -152,6 +152,10 @@ namespace SysaVo.ChartFX
 						baseAttributes.m_dwTypeMask |= ChartType.SideBySide;
 				}
 			}
+			// A surface's series stand one behind another, a cluster each (ChartDisplayInfo
+			// counts them into the depth).
+			else if ((m_dwTypeProp & GalleryProp.MultiCluster) != 0)
+				baseAttributes.m_dwTypeMask |= ChartType.SideBySide;
 
 			if (!bMulti) 
 			{

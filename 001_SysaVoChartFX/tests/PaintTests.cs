@@ -386,6 +386,36 @@ namespace SysaVo.ChartFX.Tests
 		}
 	}
 
+	[Collection("Chart licence")]
+	public class SurfaceTests
+	{
+		[Fact]
+		public void A3DSurfaceStartsAtItsFrontRow()
+		{
+			using (Chart chart = CoreTests.NewChart())
+			{
+				// A hill: five rows of five points, 3 in the middle of the front row, 9 at the top.
+				double[] profile = { 1, 2, 3, 2, 1 };
+				chart.OpenData(DataAccessMode.Values, 5, 5);
+				for (int s = 0; s < 5; s++)
+					for (int p = 0; p < 5; p++)
+						chart.ChartArea.DataArray[s, p] = profile[p] * profile[s];
+				chart.CloseData(DataAccessMode.Values);
+				chart.Gallery = Gallery.Surface;
+				chart.Chart3D = true;
+				chart.ExportSize = new Size(400, 300);
+				Bitmap bmp = (Bitmap)chart.GetExportedImage(null);
+				Rectangle plot = (Rectangle)chart.acx.m_rcChart;
+				// Just above the front row's middle the surface rises to the rows behind it; below
+				// the front row's lowest value nothing is drawn.
+				Assert.NotEqual(Color.White.ToArgb(), bmp.GetPixel(plot.Left + plot.Width * 2 / 5, chart.AxisY.ValueToPixel(3.5)).ToArgb());
+				for (int y = chart.AxisY.ValueToPixel(0.9); y < plot.Bottom - 2; y++)
+					for (int x = plot.Left + 3; x < plot.Right; x++)
+						Assert.Equal(Color.White.ToArgb(), bmp.GetPixel(x, y).ToArgb());
+			}
+		}
+	}
+
 	public class MarkerTests
 	{
 		static Bitmap DrawMarker(MarkerShape shape, int series)
