@@ -387,6 +387,29 @@ namespace SysaVo.ChartFX.Tests
 	}
 
 	[Collection("Chart licence")]
+	public class CurveAreaTests
+	{
+		[Fact]
+		public void A3DCurveAreaIsFilledDownToTheAxis()
+		{
+			using (Chart chart = CoreTests.NewChart())
+			{
+				double[] values = { 4, 8, 6, 2, 5, 7 };
+				chart.OpenData(DataAccessMode.Values, 1, values.Length);
+				for (int p = 0; p < values.Length; p++)
+					chart.ChartArea.DataArray[0, p] = values[p];
+				chart.CloseData(DataAccessMode.Values);
+				chart.Gallery = Gallery.CurveArea;
+				chart.Chart3D = true;
+				chart.ExportSize = new Size(400, 300);
+				Bitmap bmp = (Bitmap)chart.GetExportedImage(null);
+				Rectangle plot = (Rectangle)chart.acx.m_rcChart;
+				Assert.NotEqual(Color.White.ToArgb(), bmp.GetPixel(plot.Left + plot.Width / 2, chart.AxisY.ValueToPixel(0.5)).ToArgb());
+			}
+		}
+	}
+
+	[Collection("Chart licence")]
 	public class SurfaceTests
 	{
 		[Fact]

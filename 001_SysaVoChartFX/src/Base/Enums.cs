@@ -311,8 +311,8 @@ namespace SysaVo.ChartFX.Base
 		RightEdge = 1L << 26,
 		LeftEdge = 1L << 27,
 		AlwaysPaintBottom3D = 1L << 28,
-		// the faces of a ribbon (a line or area edge in depth): its top, and top and bottom
-		F3 = Top,
+		// a curve area's slice adds its front and back (F3) to the ribbon's top and bottom (F34)
+		F3 = Near | Far,
 		F34 = Top | Bottom,
 		None = 0,
 		ClusterSep = 1L << 32,
