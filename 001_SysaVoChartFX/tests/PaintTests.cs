@@ -387,6 +387,31 @@ namespace SysaVo.ChartFX.Tests
 	}
 
 	[Collection("Chart licence")]
+	public class StackedAreaTests
+	{
+		[Fact]
+		public void AStackedAreaLaysEachSeriesOnTheOneBelow()
+		{
+			using (Chart chart = CoreTests.NewChart())
+			{
+				chart.OpenData(DataAccessMode.Values, 2, 3);
+				for (int s = 0; s < 2; s++)
+					for (int p = 0; p < 3; p++)
+						chart.ChartArea.DataArray[s, p] = 4;
+				chart.CloseData(DataAccessMode.Values);
+				chart.Gallery = Gallery.Area;
+				chart.Stacked = Stacked.Stacked;
+				chart.ExportSize = new Size(400, 300);
+				Bitmap bmp = (Bitmap)chart.GetExportedImage(null);
+				Rectangle plot = (Rectangle)chart.acx.m_rcChart;
+				int x = plot.Left + plot.Width / 2;
+				Assert.Equal(chart.acd.SeriesColor(0).ToArgb(), bmp.GetPixel(x, chart.AxisY.ValueToPixel(2)).ToArgb());
+				Assert.Equal(chart.acd.SeriesColor(1).ToArgb(), bmp.GetPixel(x, chart.AxisY.ValueToPixel(6)).ToArgb());
+			}
+		}
+	}
+
+	[Collection("Chart licence")]
 	public class CurveAreaTests
 	{
 		[Fact]

@@ -311,9 +311,10 @@ namespace SysaVo.ChartFX.Base
 		RightEdge = 1L << 26,
 		LeftEdge = 1L << 27,
 		AlwaysPaintBottom3D = 1L << 28,
-		// a curve area's slice adds its front and back (F3) to the ribbon's top and bottom (F34)
+		// a slice of a curve area or of a stacked area: its front and back (F3), with the top and
+		// bottom of its ribbon (F34)
 		F3 = Near | Far,
-		F34 = Top | Bottom,
+		F34 = F3 | Top | Bottom,
 		None = 0,
 		ClusterSep = 1L << 32,
 		Cap = 1L << 33,
