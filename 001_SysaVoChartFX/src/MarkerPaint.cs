@@ -168,7 +168,7 @@ namespace SysaVo.ChartFX
 				// A pie is always drawn as a 3D view seen straight on: 90 degrees on X, no
 				// perspective. Its depth follows the aspect ratio, e.g. a 400x200 control gives
 				// 100*400/200 = 200.
-				if (chart.ade.m_nGallery == Gallery.Pie)
+				if (chart.ade.m_nGallery == Gallery.Pie || chart.ade.m_nGallery == Gallery.Doughnut)
 				{
 					// The chart's own 3D setting decides whether the pie has a side wall.
 					if ((baseAttributes.m_dwTypeMask & ChartType.Z) != 0)

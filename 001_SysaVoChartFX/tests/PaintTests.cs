@@ -266,6 +266,29 @@ namespace SysaVo.ChartFX.Tests
 		}
 
 		[Fact]
+		public void A3DDoughnutIsTiltedAsA3DPie()
+		{
+			using (Form form = new Form())
+			{
+				Chart chart = PieOnForm(form, Gallery.Doughnut);
+				chart.Chart3D = true;
+				Bitmap bmp = PaintPanel(chart);
+				int[] slices = new int[4];
+				for (int p = 0; p < 4; p++)
+					slices[p] = chart.acd.SeriesColor(p).ToArgb();
+				int left = int.MaxValue, right = -1, top = int.MaxValue, bottom = -1;
+				for (int y = 0; y < bmp.Height; y++)
+					for (int x = 0; x < bmp.Width; x++)
+						if (Array.IndexOf(slices, bmp.GetPixel(x, y).ToArgb()) >= 0)
+						{
+							left = Math.Min(left, x); right = Math.Max(right, x);
+							top = Math.Min(top, y); bottom = Math.Max(bottom, y);
+						}
+				Assert.True(right - left > (bottom - top) * 5 / 4, "ring " + (right - left) + " x " + (bottom - top));
+			}
+		}
+
+		[Fact]
 		public void A3DPyramidStaysInsideThePlot()
 		{
 			using (Chart chart = CoreTests.NewChart())
