@@ -289,28 +289,6 @@ namespace SysaVo.ChartFX.Tests
 		}
 
 		[Fact]
-		public void A3DPyramidStaysInsideThePlot()
-		{
-			using (Chart chart = CoreTests.NewChart())
-			{
-				chart.OpenData(DataAccessMode.Values, 1, 4);
-				for (int p = 0; p < 4; p++)
-					chart.ChartArea.DataArray[0, p] = 10 * (p + 1);
-				chart.CloseData(DataAccessMode.Values);
-				chart.Gallery = Gallery.Pyramid;
-				chart.Chart3D = true;
-				chart.ExportSize = new Size(400, 300);
-				Bitmap bmp = (Bitmap)chart.GetExportedImage(null);
-				Rectangle plot = (Rectangle)chart.acx.m_rcChart;
-				plot.Inflate(2, 2);
-				for (int y = 4; y < bmp.Height - 4; y++)
-					for (int x = 4; x < bmp.Width - 4; x++)
-						if (!plot.Contains(x, y))
-							Assert.Equal(Color.White.ToArgb(), bmp.GetPixel(x, y).ToArgb());
-			}
-		}
-
-		[Fact]
 		public void AClickInsideASliceHitsThatPointAndOutsideThePieNone()
 		{
 			using (Form form = new Form())
@@ -337,94 +315,77 @@ namespace SysaVo.ChartFX.Tests
 	}
 
 	[Collection("Chart licence")]
-	public class PriceGalleryTests
+	public class GalleryPaintTests
 	{
+		// A 400 x 300 chart of the gallery, one array of values per series.
+		static Chart ChartOf(Gallery gallery, bool threeD, params double[][] series)
+		{
+			Chart chart = CoreTests.NewChart();
+			chart.OpenData(DataAccessMode.Values, series.Length, series[0].Length);
+			for (int s = 0; s < series.Length; s++)
+				for (int p = 0; p < series[s].Length; p++)
+					chart.ChartArea.DataArray[s, p] = series[s][p];
+			chart.CloseData(DataAccessMode.Values);
+			chart.Gallery = gallery;
+			chart.Chart3D = threeD;
+			chart.ExportSize = new Size(400, 300);
+			return chart;
+		}
+
+		static int Count(Bitmap bmp, Rectangle r, Func<int, bool> test)
+		{
+			int n = 0;
+			for (int y = Math.Max(r.Top, 0); y < Math.Min(r.Bottom, bmp.Height); y++)
+				for (int x = Math.Max(r.Left, 0); x < Math.Min(r.Right, bmp.Width); x++)
+					if (test(bmp.GetPixel(x, y).ToArgb()))
+						n++;
+			return n;
+		}
+
+		static readonly int White = Color.White.ToArgb();
+
 		[Fact]
 		public void AHighLowChartWithoutAWholeGroupOfSeriesPaintsNothing()
 		{
-			using (Chart chart = CoreTests.NewChart())
+			// Low, close and high make a group: two series are one short.
+			using (Chart chart = ChartOf(Gallery.HighLow, false, new double[] { 2, 3, 4 }, new double[] { 6, 7, 8 }))
 			{
-				// Low, close and high make a group: two series are one short.
-				chart.OpenData(DataAccessMode.Values, 2, 3);
-				for (int p = 0; p < 3; p++)
-				{
-					chart.ChartArea.DataArray[0, p] = 2 + p;
-					chart.ChartArea.DataArray[1, p] = 6 + p;
-				}
-				chart.CloseData(DataAccessMode.Values);
-				chart.Gallery = Gallery.HighLow;
-				chart.ExportSize = new Size(300, 200);
 				Bitmap bmp = (Bitmap)chart.GetExportedImage(null);
 				int series = chart.acd.SeriesColor(0).ToArgb();
-				for (int y = 0; y < bmp.Height; y++)
-					for (int x = 0; x < bmp.Width; x++)
-						Assert.NotEqual(series, bmp.GetPixel(x, y).ToArgb());
-			}
-		}
-
-		[Fact]
-		public void AParetoChartDrawsItsCumulativeLine()
-		{
-			using (Chart chart = CoreTests.NewChart())
-			{
-				double[] values = { 40, 25, 15, 10, 6, 4 };
-				chart.OpenData(DataAccessMode.Values, 1, values.Length);
-				for (int p = 0; p < values.Length; p++)
-					chart.ChartArea.DataArray[0, p] = values[p];
-				chart.CloseData(DataAccessMode.Values);
-				chart.Gallery = Gallery.Pareto;
-				chart.ExportSize = new Size(400, 300);
-				Bitmap bmp = (Bitmap)chart.GetExportedImage(null);
-				// Over the middle of the last bar, far above it, only the line can be drawn.
-				Rectangle plot = (Rectangle)chart.acx.m_rcChart;
-				int x = plot.Left + plot.Width * 11 / 12, n = 0;
-				for (int y = plot.Top; y < chart.AxisY.ValueToPixel(10); y++)
-					if (bmp.GetPixel(x, y).ToArgb() != Color.White.ToArgb())
-						n++;
-				Assert.True(n > 0);
+				Assert.Equal(0, Count(bmp, new Rectangle(Point.Empty, bmp.Size), c => c == series));
 			}
 		}
 
 		[Fact]
 		public void A3DHighLowChartDrawsItsBoxes()
 		{
-			using (Chart chart = CoreTests.NewChart())
+			using (Chart chart = ChartOf(Gallery.HighLow, true, new double[] { 2, 3, 4 }, new double[] { 4, 5, 6 }, new double[] { 6, 7, 8 }))
 			{
-				chart.OpenData(DataAccessMode.Values, 3, 3);
-				for (int s = 0; s < 3; s++)
-					for (int p = 0; p < 3; p++)
-						chart.ChartArea.DataArray[s, p] = 2 + 2 * s + p;
-				chart.CloseData(DataAccessMode.Values);
-				chart.Gallery = Gallery.HighLow;
-				chart.Chart3D = true;
-				chart.ExportSize = new Size(300, 200);
 				Bitmap bmp = (Bitmap)chart.GetExportedImage(null);
-				int series = chart.acd.SeriesColor(0).ToArgb(), n = 0;
-				for (int y = 0; y < bmp.Height; y++)
-					for (int x = 0; x < bmp.Width; x++)
-						if (bmp.GetPixel(x, y).ToArgb() == series)
-							n++;
-				Assert.True(n > 100, "series pixels: " + n);
+				int series = chart.acd.SeriesColor(0).ToArgb();
+				Assert.True(Count(bmp, new Rectangle(Point.Empty, bmp.Size), c => c == series) > 100);
 			}
 		}
-	}
 
-	[Collection("Chart licence")]
-	public class StackedAreaTests
-	{
+		[Fact]
+		public void AParetoChartDrawsItsCumulativeLine()
+		{
+			using (Chart chart = ChartOf(Gallery.Pareto, false, new double[] { 40, 25, 15, 10, 6, 4 }))
+			{
+				Bitmap bmp = (Bitmap)chart.GetExportedImage(null);
+				// Over the middle of the last bar, far above it, only the line can be drawn.
+				Rectangle plot = (Rectangle)chart.acx.m_rcChart;
+				Rectangle above = Rectangle.FromLTRB(plot.Left + plot.Width * 11 / 12, plot.Top, plot.Left + plot.Width * 11 / 12 + 1, chart.AxisY.ValueToPixel(10));
+				Assert.True(Count(bmp, above, c => c != White) > 0);
+			}
+		}
+
 		[Fact]
 		public void AStackedAreaLaysEachSeriesOnTheOneBelow()
 		{
-			using (Chart chart = CoreTests.NewChart())
+			using (Chart chart = ChartOf(Gallery.Area, false, new double[] { 4, 4, 4 }, new double[] { 4, 4, 4 }))
 			{
-				chart.OpenData(DataAccessMode.Values, 2, 3);
-				for (int s = 0; s < 2; s++)
-					for (int p = 0; p < 3; p++)
-						chart.ChartArea.DataArray[s, p] = 4;
-				chart.CloseData(DataAccessMode.Values);
-				chart.Gallery = Gallery.Area;
 				chart.Stacked = Stacked.Stacked;
-				chart.ExportSize = new Size(400, 300);
 				Bitmap bmp = (Bitmap)chart.GetExportedImage(null);
 				Rectangle plot = (Rectangle)chart.acx.m_rcChart;
 				int x = plot.Left + plot.Width / 2;
@@ -432,57 +393,52 @@ namespace SysaVo.ChartFX.Tests
 				Assert.Equal(chart.acd.SeriesColor(1).ToArgb(), bmp.GetPixel(x, chart.AxisY.ValueToPixel(6)).ToArgb());
 			}
 		}
-	}
 
-	[Collection("Chart licence")]
-	public class CurveAreaTests
-	{
 		[Fact]
 		public void A3DCurveAreaIsFilledDownToTheAxis()
 		{
-			using (Chart chart = CoreTests.NewChart())
+			using (Chart chart = ChartOf(Gallery.CurveArea, true, new double[] { 4, 8, 6, 2, 5, 7 }))
 			{
-				double[] values = { 4, 8, 6, 2, 5, 7 };
-				chart.OpenData(DataAccessMode.Values, 1, values.Length);
-				for (int p = 0; p < values.Length; p++)
-					chart.ChartArea.DataArray[0, p] = values[p];
-				chart.CloseData(DataAccessMode.Values);
-				chart.Gallery = Gallery.CurveArea;
-				chart.Chart3D = true;
-				chart.ExportSize = new Size(400, 300);
 				Bitmap bmp = (Bitmap)chart.GetExportedImage(null);
 				Rectangle plot = (Rectangle)chart.acx.m_rcChart;
-				Assert.NotEqual(Color.White.ToArgb(), bmp.GetPixel(plot.Left + plot.Width / 2, chart.AxisY.ValueToPixel(0.5)).ToArgb());
+				Assert.NotEqual(White, bmp.GetPixel(plot.Left + plot.Width / 2, chart.AxisY.ValueToPixel(0.5)).ToArgb());
 			}
 		}
-	}
 
-	[Collection("Chart licence")]
-	public class SurfaceTests
-	{
 		[Fact]
 		public void A3DSurfaceStartsAtItsFrontRow()
 		{
-			using (Chart chart = CoreTests.NewChart())
+			// A hill: five rows of five points, 3 in the middle of the front row, 9 at the top.
+			double[] profile = { 1, 2, 3, 2, 1 };
+			double[][] rows = new double[5][];
+			for (int s = 0; s < 5; s++)
+				rows[s] = Array.ConvertAll(profile, v => v * profile[s]);
+			using (Chart chart = ChartOf(Gallery.Surface, true, rows))
 			{
-				// A hill: five rows of five points, 3 in the middle of the front row, 9 at the top.
-				double[] profile = { 1, 2, 3, 2, 1 };
-				chart.OpenData(DataAccessMode.Values, 5, 5);
-				for (int s = 0; s < 5; s++)
-					for (int p = 0; p < 5; p++)
-						chart.ChartArea.DataArray[s, p] = profile[p] * profile[s];
-				chart.CloseData(DataAccessMode.Values);
-				chart.Gallery = Gallery.Surface;
-				chart.Chart3D = true;
-				chart.ExportSize = new Size(400, 300);
 				Bitmap bmp = (Bitmap)chart.GetExportedImage(null);
 				Rectangle plot = (Rectangle)chart.acx.m_rcChart;
 				// Just above the front row's middle the surface rises to the rows behind it; below
 				// the front row's lowest value nothing is drawn.
-				Assert.NotEqual(Color.White.ToArgb(), bmp.GetPixel(plot.Left + plot.Width * 2 / 5, chart.AxisY.ValueToPixel(3.5)).ToArgb());
-				for (int y = chart.AxisY.ValueToPixel(0.9); y < plot.Bottom - 2; y++)
-					for (int x = plot.Left + 3; x < plot.Right; x++)
-						Assert.Equal(Color.White.ToArgb(), bmp.GetPixel(x, y).ToArgb());
+				Assert.NotEqual(White, bmp.GetPixel(plot.Left + plot.Width * 2 / 5, chart.AxisY.ValueToPixel(3.5)).ToArgb());
+				Rectangle below = Rectangle.FromLTRB(plot.Left + 3, chart.AxisY.ValueToPixel(0.9), plot.Right, plot.Bottom - 2);
+				Assert.Equal(0, Count(bmp, below, c => c != White));
+			}
+		}
+
+		[Fact]
+		public void A3DPyramidStaysInsideThePlot()
+		{
+			using (Chart chart = ChartOf(Gallery.Pyramid, true, new double[] { 10, 20, 30, 40 }))
+			{
+				Bitmap bmp = (Bitmap)chart.GetExportedImage(null);
+				Rectangle plot = (Rectangle)chart.acx.m_rcChart;
+				plot.Inflate(2, 2);
+				int n = 0;
+				for (int y = 4; y < bmp.Height - 4; y++)
+					for (int x = 4; x < bmp.Width - 4; x++)
+						if (!plot.Contains(x, y) && bmp.GetPixel(x, y).ToArgb() != White)
+							n++;
+				Assert.Equal(0, n);
 			}
 		}
 	}
