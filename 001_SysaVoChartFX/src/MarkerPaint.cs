@@ -165,7 +165,7 @@ namespace SysaVo.ChartFX
 				if ((m_dwTypeProp & GalleryProp.ForceConnector) != 0)
 					baseAttributes.m_dwTypeMask |= ChartType.Connector;
 
-				// A pie is always drawn as a 3D view seen straight on: 90 degrees on X, no
+				// A pie or doughnut is always drawn as a 3D view seen straight on: 90 degrees on X, no
 				// perspective. Its depth follows the aspect ratio, e.g. a 400x200 control gives
 				// 100*400/200 = 200.
 				if (chart.ade.m_nGallery == Gallery.Pie || chart.ade.m_nGallery == Gallery.Doughnut)
