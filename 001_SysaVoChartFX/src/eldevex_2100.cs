@@ -172,6 +172,8 @@ namespace SysaVo.ChartFX {
 			// Convert men into a menu item
 			//
 			this.OwnerDraw = true;
+			// Mono measures an owner-drawn item only when a MeasureItem handler is attached.
+			this.MeasureItem += delegate { };
 
 			// if this is -1 then there is no command
 			// i.e. place a blank horizontal spacer
