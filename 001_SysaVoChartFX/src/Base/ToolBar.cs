@@ -115,7 +115,7 @@ namespace SysaVo.ChartFX.Base
 				int length;
 				if ((int) m_items[i] == -1)
 					length = cSeparator;
-				else if (!ShowImages && cmd != null && cmd.Text != null)
+				else if (!ShowsPicture(cmd) && cmd != null && cmd.Text != null)
 					length = TextRenderer.MeasureText(cmd.Text.Replace("...", ""), ToolFont).Width + 8;
 				else
 					length = thick;
@@ -127,6 +127,14 @@ namespace SysaVo.ChartFX.Base
 			}
 			m_rects = rects;
 			return vertical ? new Size(thick + 2 * cGap, pos + 2 * cGap) : new Size(pos + 2 * cGap, thick + 2 * cGap);
+		}
+
+		/// <summary>
+		/// A command without a picture (the command table ships none) shows its text, so its button can be seen.
+		/// </summary>
+		private bool ShowsPicture(Command cmd)
+		{
+			return ShowImages && cmd != null && Commands.GetPicture(cmd.Picture) != null;
 		}
 
 		private int ButtonAt(int x, int y)
@@ -245,7 +253,7 @@ namespace SysaVo.ChartFX.Base
 			}
 			if (down)
 				rFace.Offset(1, 1);
-			if (ShowImages) {
+			if (ShowsPicture(cmd)) {
 				Image picture = Commands.GetPicture(cmd.Picture);
 				int size = Commands.PictureSize;
 				Rectangle rPic = new Rectangle(rFace.Left + (rFace.Width - size) / 2, rFace.Top + (rFace.Height - size) / 2, size, size);
