@@ -151,6 +151,7 @@ namespace SysaVo.ChartFX
 		Chart3D = Gallery3D,
 		Z = Gallery3D,
 		Area = Gallery3D,
+		Gantt = Gallery3D,			// the toolbar's 3D command is checked by it (UpdateCommandStates)
 		ToolBar = 1L << 5,
 		MenuBar = 1L << 6,
 		SerLegBox = 1L << 7,
@@ -167,7 +168,6 @@ namespace SysaVo.ChartFX
 		SideBySide = 1L << 16,
 		Bar = 1L << 17,
 		Horizontal = Bar,
-		Gantt = Bar,
 		PaintOverride = 1L << 18,
 		Mesh = 1L << 19,
 		Manhattan = 1L << 20,
@@ -188,12 +188,14 @@ namespace SysaVo.ChartFX
 		Pie = 1L << 34,
 		NoPy3D = 1L << 35,
 		NoLg3D = 1L << 36,
-		mLegendBox = 1L << 37,
-		mToolBar = 1L << 38,
-		mDataLegendBox = 1L << 39,
-		mDataEditor = 1L << 40,
-		mUserLegendBox = 1L << 41,
-		mAnnEditToolBar = 1L << 42,
+		// The kinds of bar: a shown bar sets its kind in the chart's mask (written as 32 bits) and
+		// is saved with its kind as an int ID, so each is the bit of its visibility setting.
+		mLegendBox = LegendBox,
+		mToolBar = ToolBar,
+		mDataLegendBox = SerLegBox,
+		mDataEditor = DataEditor,
+		mUserLegendBox = UserLegendBox,
+		mAnnEditToolBar = 1L << 30,
 	}
 
 	[Flags]
