@@ -1,5 +1,6 @@
 using System;
 using System.Drawing;
+using System.IO;
 using System.Reflection;
 using System.Resources;
 using System.Runtime.Serialization;
@@ -139,6 +140,28 @@ namespace SysaVo.ChartFX.Tests
 			Assert.Equal((int) CommandID.Print, toolBar[9]);
 		}
 
+		[Fact]
+		public void MonoMeasuresAMenuItemThroughTheCommandPainter()
+		{
+			ICommandBar commands = LoadTable();
+			ContextMenu menu = new ContextMenu();
+			CommandMenuItem.AddMenuItems(commands, commands.GetCommandFromPos(0x1e), menu, null, false, null, null);
+			// Mono's menu asks an owner-drawn item for its size only when it has a MeasureItem handler.
+			Assert.True((bool) typeof(MenuItem).GetProperty("MeasureEventDefined", BindingFlags.Instance | BindingFlags.NonPublic).GetValue(menu.MenuItems[0]));
+		}
+
+		[Fact]
+		public void AButtonWithoutAPictureIsAsWideAsItsText()
+		{
+			CommandBar bar = LoadTable();
+			ToolBar toolBar = new ToolBar();
+			toolBar.Commands = bar;
+			((IToolBar) toolBar).Init(new int[] { (int) CommandID.Print });
+			BarBestSize size = new BarBestSize();
+			toolBar.BarEvent(BarEvent.BestSize, size);
+			Assert.True(size.size.Width > TextRenderer.MeasureText("Print", Control.DefaultFont).Width);
+		}
+
 		class MouseExtension : IExtensionX, IMouseX
 		{
 			internal int Downs;
@@ -159,6 +182,40 @@ namespace SysaVo.ChartFX.Tests
 			Assert.True(manager.InvokeExtensionMethod(TickKind.MouseX, IMouseXMethod.OnMouseDown, e));
 			Assert.False(manager.InvokeExtensionMethod(TickKind.MouseX, IMouseXMethod.OnMouseUp, e));
 			Assert.Equal(1, extension.Downs);
+		}
+	}
+
+	[Collection("Chart licence")]
+	public class ChartCommandTests
+	{
+		[Fact]
+		public void TheCommandsOfAChartStayEnabledAndShowItsState()
+		{
+			using (Chart chart = CoreTests.NewChart()) {
+				ICommandBar commands = ChartBarHelper.GetOrCreateCommandBar(chart, false);
+				((IUIObject) new PointHitTarget(chart, 0, 1)).GetCommandMenu(null, 0, 0);
+				Assert.True(commands.GetCommandFromPos(0x1e).Enabled);
+				chart.Chart3D = true;
+				chart.ael.UpdateCommandStates(SetPropFlag.General | SetPropFlag.SeriesProps);
+				Assert.True(commands[(int) CommandID.SeriesTypeMixedProps].Enabled);
+				Assert.True(commands[(int) CommandID.SeriesTypeMixedProps].Checked);
+				Assert.True(commands[(int) CommandID.GalleryStacked].Enabled);
+			}
+		}
+
+		[Fact]
+		public void AChartWithItsToolbarShownGoesToAChartFileAndBack()
+		{
+			using (Chart chart = CoreTests.NewChart())
+			using (Chart copy = CoreTests.NewChart())
+			using (MemoryStream file = new MemoryStream()) {
+				chart.Gallery = Gallery.Bar;
+				chart.ToolBar = true;
+				chart.Export(FileFormat.Binary, file);
+				file.Position = 0;
+				copy.Import(FileFormat.Binary, file);
+				Assert.Equal(Gallery.Bar, copy.Gallery);
+			}
 		}
 	}
 }
