@@ -778,14 +778,15 @@ namespace SysaVo.ChartFX
 					ade.m_dwTypeMask &= ~ChartType.Z;
 				// the renderer projects depth only when it is told to
 				abz.Show3D = value;
-				OnSetProp(SetPropFlag.AxisProp | SetPropFlag.Layout);
+				// SeriesProps: the toolbar's 3D and rotate commands follow it
+				OnSetProp(SetPropFlag.AxisProp | SetPropFlag.Layout | SetPropFlag.SeriesProps);
 			}
 		}
 
 		public bool View3D
 		{
 			get { return abz.Show3DView; }
-			set { abz.Show3DView = value; OnSetProp(SetPropFlag.AxisProp | SetPropFlag.Layout); }
+			set { abz.Show3DView = value; OnSetProp(SetPropFlag.AxisProp | SetPropFlag.Layout | SetPropFlag.SeriesProps); }
 		}
 
 		public int AngleX

@@ -192,11 +192,11 @@ namespace SysaVo.ChartFX.Tests
 		public void TheCommandsOfAChartStayEnabledAndShowItsState()
 		{
 			using (Chart chart = CoreTests.NewChart()) {
-				ICommandBar commands = ChartBarHelper.GetOrCreateCommandBar(chart, false);
+				chart.ToolBar = true;
+				ICommandBar commands = chart.aeb;
 				((IUIObject) new PointHitTarget(chart, 0, 1)).GetCommandMenu(null, 0, 0);
 				Assert.True(commands.GetCommandFromPos(0x1e).Enabled);
 				chart.Chart3D = true;
-				chart.ael.UpdateCommandStates(SetPropFlag.General | SetPropFlag.SeriesProps);
 				Assert.True(commands[(int) CommandID.SeriesTypeMixedProps].Enabled);
 				Assert.True(commands[(int) CommandID.SeriesTypeMixedProps].Checked);
 				Assert.True(commands[(int) CommandID.GalleryStacked].Enabled);
