@@ -287,6 +287,14 @@ namespace SysaVo.ChartFX
 				r.Y = DrawingUtils.MultiplyDivide(r1.Y, m_chart.pDisplayInfo.m_nLogY, 100);
 				r.Height = DrawingUtils.MultiplyDivide(r1.Height, m_chart.pDisplayInfo.m_nLogY, 100);
 			}
+			else if (!m_printDocument.PrintController.IsPreview)
+			{	// Mono's printer Graphics places text in points whatever the PageUnit, lines follow
+				// it: the page is laid out in points, where both agree (text was misplaced or cut).
+				// The preview draws on a bitmap, which keeps to the PageUnit.
+				e.Graphics.PageUnit = GraphicsUnit.Point;
+				r = Rectangle.FromLTRB(DrawingUtils.MultiplyDivide(r.Left, 72, 100), DrawingUtils.MultiplyDivide(r.Top, 72, 100),
+					DrawingUtils.MultiplyDivide(r.Right, 72, 100), DrawingUtils.MultiplyDivide(r.Bottom, 72, 100));
+			}
 			IGraphicsEx printGraphics = new GraphicsEx(e.Graphics);
 			PaintBar paintBar = PaintBar.BackColor|PaintBar.Forecolor;
 			if (m_bDrawBack)

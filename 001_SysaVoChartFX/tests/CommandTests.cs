@@ -204,6 +204,34 @@ namespace SysaVo.ChartFX.Tests
 		}
 
 		[Fact]
+		public void APrintedChartHasItsLabelsOnThePage()
+		{
+			string file = Path.Combine(Path.GetTempPath(), "chart-print-test.ps");
+			using (Chart chart = CoreTests.NewChart()) {
+				chart.OpenData(DataAccessMode.Values, 1, 3);
+				for (int p = 0; p < 3; p++)
+					chart.ChartArea.DataArray[0, p] = p + 1;
+				chart.CloseData(DataAccessMode.Values);
+				chart.Printer.Document.PrinterSettings.PrintToFile = true;
+				chart.Printer.Document.PrinterSettings.PrintFileName = file;
+				chart.Printer.Print();
+			}
+			// cairo's PostScript places each text with "a b c d x y Tm" in points; the page is A4
+			// with margins of half an inch.
+			int texts = 0;
+			foreach (string line in File.ReadAllLines(file)) {
+				string[] w = line.Split(' ');
+				if (w.Length != 7 || w[6] != "Tm")
+					continue;
+				texts++;
+				double x = double.Parse(w[4], System.Globalization.CultureInfo.InvariantCulture), y = double.Parse(w[5], System.Globalization.CultureInfo.InvariantCulture);
+				Assert.True(x >= 36 && x <= 559 && y >= 36 && y <= 806, line);
+			}
+			File.Delete(file);
+			Assert.True(texts >= 6, texts + " texts");
+		}
+
+		[Fact]
 		public void AChartWithItsToolbarShownGoesToAChartFileAndBack()
 		{
 			using (Chart chart = CoreTests.NewChart())
