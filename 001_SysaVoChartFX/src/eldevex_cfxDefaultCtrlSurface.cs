@@ -177,6 +177,8 @@ namespace SysaVo.ChartFX
 		}
 		protected override void OnMouseDown(MouseEventArgs ev)
 		{
+			// A button may drop a menu down: the tip would stay over its first item under Mono.
+			this.ToolTips.HideToolTip();
 			MouseEventArgsX evax = this.CreateMouseEventArgsX(ev);
 
 			if(Ambient != null && evax != null)
@@ -1107,6 +1109,7 @@ namespace SysaVo.ChartFX
 			}
 
 			this.toolTipText = null;
+			this.ToolTip.Hide(this.Host);
 		}
 
 		internal Control Host;
