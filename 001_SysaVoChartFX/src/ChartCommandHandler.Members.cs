@@ -192,6 +192,34 @@ namespace SysaVo.ChartFX
 		}
 
 		/// <summary>
+		/// Runs before UpdateCommandStates, which checks the chart's gallery, stacking, axes style
+		/// and scheme but unchecks no other choice of their lists, and checks no built-in gallery
+		/// after Doughnut (it looks those up as extension IDs): so each list shows the one choice
+		/// in force.
+		/// </summary>
+		internal void UpdateChoices(SetPropFlag flags)
+		{
+			ICommandBar bar = chart.aeb;
+			if ((flags & SetPropFlag.Gallery) != 0) {
+				foreach (int id in ((Command) bar.GetCommandFromPos(0x1e)).SubCommandID)
+					if (id != -1 && bar[id] != null)
+						bar[id].Checked = false;
+				Gallery gallery = chart.ade.m_nGallery;
+				if (gallery >= Gallery.Line && gallery <= Gallery.Bar)
+					ChartBarHelper.GetGalleryCommand(bar, gallery).Checked = true;
+			}
+			Uncheck(bar, CommandID.Stacked0, cStackedCount);
+			Uncheck(bar, CommandID.Appearance2D, cAxesStyleCount);
+			Uncheck(bar, CommandID.ColorsScheme2, cSchemeCount);
+		}
+
+		private static void Uncheck(ICommandBar bar, CommandID first, int count)
+		{
+			for (int i = 0; i < count; i++)
+				bar.GetCommandFromPos(first - CommandID.LegendBox + i).Checked = false;
+		}
+
+		/// <summary>
 		/// From the menu of a series the gallery of that series changes, else that of all series.
 		/// </summary>
 		private void SetGallery(CommandsEventArgs e, int gallery)

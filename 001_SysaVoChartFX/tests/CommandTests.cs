@@ -45,7 +45,7 @@ namespace SysaVo.ChartFX.Tests
 			}
 			Assert.Equal("Bar", ChartBarHelper.GetGalleryCommand(bar, Gallery.Bar).Text);
 			Assert.Equal("Line", ChartBarHelper.GetGalleryCommand(bar, Gallery.Line).Text);
-			foreach (int menu in new int[] { 0x1e, 0x25, 42, 102, (int) CommandMenu.PointCtx, (int) CommandMenu.Stripe, (int) CommandID.TitleMenu - 0x7300 })
+			foreach (int menu in new int[] { 0x1e, 0x25, 42, 102, (int) CommandID.PaletteName - 0x7300, (int) CommandMenu.PointCtx, (int) CommandMenu.Stripe, (int) CommandID.TitleMenu - 0x7300 })
 				Assert.NotEqual(0, bar.GetCommandFromPos(menu).SubCommandID.Count);
 			Assert.Equal(CommandID.View_ShowValuesOnPoints, (CommandID) bar.GetCommandFromPos((int) CommandMenuPos.View_ShowValuesOnPoints).ID);
 		}
@@ -200,6 +200,19 @@ namespace SysaVo.ChartFX.Tests
 				Assert.True(commands[(int) CommandID.SeriesTypeMixedProps].Enabled);
 				Assert.True(commands[(int) CommandID.SeriesTypeMixedProps].Checked);
 				Assert.True(commands[(int) CommandID.GalleryStacked].Enabled);
+			}
+		}
+
+		[Fact]
+		public void TheGalleryMenuChecksTheOneGalleryInForce()
+		{
+			using (Chart chart = CoreTests.NewChart()) {
+				chart.ToolBar = true;
+				ICommandBar commands = chart.aeb;
+				chart.Gallery = Gallery.Area;
+				chart.Gallery = Gallery.Bar;
+				Assert.False(ChartBarHelper.GetGalleryCommand(commands, Gallery.Area).Checked);
+				Assert.True(ChartBarHelper.GetGalleryCommand(commands, Gallery.Bar).Checked);
 			}
 		}
 
