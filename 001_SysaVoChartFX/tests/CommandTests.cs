@@ -1,5 +1,6 @@
 using System;
 using System.Drawing;
+using System.IO;
 using System.Reflection;
 using System.Resources;
 using System.Runtime.Serialization;
@@ -44,7 +45,7 @@ namespace SysaVo.ChartFX.Tests
 			}
 			Assert.Equal("Bar", ChartBarHelper.GetGalleryCommand(bar, Gallery.Bar).Text);
 			Assert.Equal("Line", ChartBarHelper.GetGalleryCommand(bar, Gallery.Line).Text);
-			foreach (int menu in new int[] { 0x1e, 0x25, 42, 102, (int) CommandMenu.PointCtx, (int) CommandMenu.Stripe, (int) CommandID.TitleMenu - 0x7300 })
+			foreach (int menu in new int[] { 0x1e, 0x25, 42, 102, (int) CommandID.PaletteName - 0x7300, (int) CommandMenu.PointCtx, (int) CommandMenu.Stripe, (int) CommandID.TitleMenu - 0x7300 })
 				Assert.NotEqual(0, bar.GetCommandFromPos(menu).SubCommandID.Count);
 			Assert.Equal(CommandID.View_ShowValuesOnPoints, (CommandID) bar.GetCommandFromPos((int) CommandMenuPos.View_ShowValuesOnPoints).ID);
 		}
@@ -139,6 +140,28 @@ namespace SysaVo.ChartFX.Tests
 			Assert.Equal((int) CommandID.Print, toolBar[9]);
 		}
 
+		[Fact]
+		public void MonoMeasuresAMenuItemThroughTheCommandPainter()
+		{
+			ICommandBar commands = LoadTable();
+			ContextMenu menu = new ContextMenu();
+			CommandMenuItem.AddMenuItems(commands, commands.GetCommandFromPos(0x1e), menu, null, false, null, null);
+			// Mono's menu asks an owner-drawn item for its size only when it has a MeasureItem handler.
+			Assert.True((bool) typeof(MenuItem).GetProperty("MeasureEventDefined", BindingFlags.Instance | BindingFlags.NonPublic).GetValue(menu.MenuItems[0]));
+		}
+
+		[Fact]
+		public void AButtonWithoutAPictureIsAsWideAsItsText()
+		{
+			CommandBar bar = LoadTable();
+			ToolBar toolBar = new ToolBar();
+			toolBar.Commands = bar;
+			((IToolBar) toolBar).Init(new int[] { (int) CommandID.Print });
+			BarBestSize size = new BarBestSize();
+			toolBar.BarEvent(BarEvent.BestSize, size);
+			Assert.True(size.size.Width > TextRenderer.MeasureText("Print", Control.DefaultFont).Width);
+		}
+
 		class MouseExtension : IExtensionX, IMouseX
 		{
 			internal int Downs;
@@ -159,6 +182,81 @@ namespace SysaVo.ChartFX.Tests
 			Assert.True(manager.InvokeExtensionMethod(TickKind.MouseX, IMouseXMethod.OnMouseDown, e));
 			Assert.False(manager.InvokeExtensionMethod(TickKind.MouseX, IMouseXMethod.OnMouseUp, e));
 			Assert.Equal(1, extension.Downs);
+		}
+	}
+
+	[Collection("Chart licence")]
+	public class ChartCommandTests
+	{
+		[Fact]
+		public void TheCommandsOfAChartStayEnabledAndShowItsState()
+		{
+			using (Chart chart = CoreTests.NewChart()) {
+				chart.ToolBar = true;
+				ICommandBar commands = chart.aeb;
+				((IUIObject) new PointHitTarget(chart, 0, 1)).GetCommandMenu(null, 0, 0);
+				Assert.True(commands.GetCommandFromPos(0x1e).Enabled);
+				chart.Chart3D = true;
+				Assert.True(commands[(int) CommandID.SeriesTypeMixedProps].Enabled);
+				Assert.True(commands[(int) CommandID.SeriesTypeMixedProps].Checked);
+				Assert.True(commands[(int) CommandID.GalleryStacked].Enabled);
+			}
+		}
+
+		[Fact]
+		public void TheGalleryMenuChecksTheOneGalleryInForce()
+		{
+			using (Chart chart = CoreTests.NewChart()) {
+				chart.ToolBar = true;
+				ICommandBar commands = chart.aeb;
+				chart.Gallery = Gallery.Area;
+				chart.Gallery = Gallery.Bar;
+				Assert.False(ChartBarHelper.GetGalleryCommand(commands, Gallery.Area).Checked);
+				Assert.True(ChartBarHelper.GetGalleryCommand(commands, Gallery.Bar).Checked);
+			}
+		}
+
+		[Fact]
+		public void APrintedChartHasItsLabelsOnThePage()
+		{
+			string file = Path.Combine(Path.GetTempPath(), "chart-print-test.ps");
+			using (Chart chart = CoreTests.NewChart()) {
+				chart.OpenData(DataAccessMode.Values, 1, 3);
+				for (int p = 0; p < 3; p++)
+					chart.ChartArea.DataArray[0, p] = p + 1;
+				chart.CloseData(DataAccessMode.Values);
+				chart.Printer.Document.PrinterSettings.PrintToFile = true;
+				chart.Printer.Document.PrinterSettings.PrintFileName = file;
+				chart.Printer.Print();
+			}
+			// cairo's PostScript places each text with "a b c d x y Tm" in points; the page is A4
+			// with margins of half an inch.
+			int texts = 0;
+			foreach (string line in File.ReadAllLines(file)) {
+				string[] w = line.Split(' ');
+				if (w.Length != 7 || w[6] != "Tm")
+					continue;
+				texts++;
+				double x = double.Parse(w[4], System.Globalization.CultureInfo.InvariantCulture), y = double.Parse(w[5], System.Globalization.CultureInfo.InvariantCulture);
+				Assert.True(x >= 36 && x <= 559 && y >= 36 && y <= 806, line);
+			}
+			File.Delete(file);
+			Assert.True(texts >= 6, texts + " texts");
+		}
+
+		[Fact]
+		public void AChartWithItsToolbarShownGoesToAChartFileAndBack()
+		{
+			using (Chart chart = CoreTests.NewChart())
+			using (Chart copy = CoreTests.NewChart())
+			using (MemoryStream file = new MemoryStream()) {
+				chart.Gallery = Gallery.Bar;
+				chart.ToolBar = true;
+				chart.Export(FileFormat.Binary, file);
+				file.Position = 0;
+				copy.Import(FileFormat.Binary, file);
+				Assert.Equal(Gallery.Bar, copy.Gallery);
+			}
 		}
 	}
 }
