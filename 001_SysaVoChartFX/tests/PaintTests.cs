@@ -380,10 +380,12 @@ namespace SysaVo.ChartFX.Tests
 			}
 		}
 
-		[Fact]
-		public void AStackedAreaLaysEachSeriesOnTheOneBelow()
+		[Theory]
+		[InlineData(false)]
+		[InlineData(true)]
+		public void AStackedAreaLaysEachSeriesOnTheOneBelow(bool threeD)
 		{
-			using (Chart chart = ChartOf(Gallery.Area, false, new double[] { 4, 4, 4 }, new double[] { 4, 4, 4 }))
+			using (Chart chart = ChartOf(Gallery.Area, threeD, new double[] { 4, 4, 4 }, new double[] { 4, 4, 4 }))
 			{
 				chart.Stacked = Stacked.Stacked;
 				Bitmap bmp = (Bitmap)chart.GetExportedImage(null);

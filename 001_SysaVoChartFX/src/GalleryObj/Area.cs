@@ -233,10 +233,9 @@ namespace SysaVo.ChartFX.GalleryObj
 			paintBase.m_xyValue += paintBase.m_xyIncre;
 			paintBase.GetPointPos();
 			
-			// Stacked or multi-stacked 2D and radar charts advance the color; all other cases
-			// advance the object.
-			if(((paintBase.IsType(ChartType.Radar)) || !paintBase.IsType(ChartType.Chart3D)) &&
-                (paintBase.m_attributesThis.m_nStacked != 0 || paintBase.m_scaleInfo.m_bMultiStacked))
+			// Stacked or multi-stacked charts advance the color, in 3D too: the stacking sums
+			// restart at each point (MarkerPaint.BeginLoop); all other cases advance the object.
+			if((paintBase.m_attributesThis.m_nStacked != 0 || paintBase.m_scaleInfo.m_bMultiStacked))
 			{
 				nColor = 1;
 				nObject = 0;
