@@ -27,7 +27,11 @@ namespace SysaVo.ChartFX
 		{
 			AxisCollection axes = new AxisCollection();
 			axes.Add(new Axis(true, true, (int)YAxis.Primary));
-			axes.Add(new Axis(true, false, (int)YAxis.Secondary));
+			Axis y2 = new Axis(true, false, (int)YAxis.Secondary);
+			// the secondary Y axis shows only when a caller makes it visible (the program sets
+			// AxisY2.Visible = True where it puts a series on it)
+			y2.style |= AxisStyle.Hide;
+			axes.Add(y2);
 			Axis x = new Axis(false, true, (int)AxisItem.AxisX);
 			// Categories are numbered from 1; ChartDisplayInfo.ComputeAxisRange centres the slots
 			// on them.

@@ -148,6 +148,7 @@ namespace SysaVo.ChartFX.Tests
 			AxisCollection axes = Axes();
 			Axis y = axes.KB((short)YAxis.Primary);
 			Axis y2 = axes.KB((short)YAxis.Secondary);
+			y2.Visible = true;
 			axes.K1();
 			y.ExpandRange(96);
 			y2.ExpandRange(950);

@@ -397,6 +397,18 @@ namespace SysaVo.ChartFX.Tests
 		}
 
 		[Fact]
+		public void TheSecondaryYAxisIsNotDrawnUntilItIsShown()
+		{
+			using (Chart chart = ChartOf(Gallery.Bar, false, new double[] { 4, 8, 6 }))
+			{
+				Bitmap bmp = (Bitmap)chart.GetExportedImage(null);
+				Rectangle plot = (Rectangle)chart.acx.m_rcChart;
+				Rectangle right = Rectangle.FromLTRB(plot.Right - 1, plot.Top + 2, plot.Right + 3, plot.Bottom - 2);
+				Assert.Equal(0, Count(bmp, right, c => c != White));
+			}
+		}
+
+		[Fact]
 		public void A3DCurveAreaIsFilledDownToTheAxis()
 		{
 			using (Chart chart = ChartOf(Gallery.CurveArea, true, new double[] { 4, 8, 6, 2, 5, 7 }))
