@@ -97,12 +97,12 @@ namespace SysaVo.ChartFX
 		Highlighted = 4,
 		ThreeD = 5,
 		Shadow = 6,
-		Dark = 7,
+		Dark = Flat,				// the painters ask it for a darker border of the fill (GetBorderEffectColor)
 		Etched = 8,
 		Inset = 9,
 		FlatShadow = 10,
 		ThreeDEdged = 11,
-		Vertical = 12,
+		Vertical = Dark,			// the series' default: a darker outline, which the price ticks are drawn with
 		NONE = None,
 	}
 

@@ -211,17 +211,15 @@ namespace SysaVo.ChartFX.Tests
 				chart.Gallery = Gallery.Line;
 				chart.ExportSize = new Size(400, 300);
 				Bitmap bmp = (Bitmap) chart.GetExportedImage(null);
-				// the line is drawn in the series colour, or its border shade (MarkerPaint.CreateBorderLinePen)
+				// the line is drawn in the series colour (smoothed, so its edge pixels come near it)
 				Color c = chart.acd.SeriesColor(0);
-				int series = c.ToArgb() & 0xFFFFFF;
-				int shade = DrawingUtils.GetBorderEffectColor(chart.BorderEffect, c).ToArgb() & 0xFFFFFF;
 				Rectangle plot = (Rectangle) chart.acx.m_rcChart;
 				int n = 0;
 				for (int y = plot.Top; y < plot.Bottom; y++)
 					for (int x = plot.Left; x < plot.Right; x++)
 					{
-						int rgb = bmp.GetPixel(x, y).ToArgb() & 0xFFFFFF;
-						if (rgb == series || rgb == shade)
+						Color p = bmp.GetPixel(x, y);
+						if (Math.Abs(p.R - c.R) + Math.Abs(p.G - c.G) + Math.Abs(p.B - c.B) < 100)
 							n++;
 					}
 				// three segments across the plot, at least a pixel wide

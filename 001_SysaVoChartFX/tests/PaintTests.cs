@@ -368,6 +368,20 @@ namespace SysaVo.ChartFX.Tests
 		}
 
 		[Fact]
+		public void AnOpenHighLowCloseBarHasItsOpenAndCloseTicks()
+		{
+			// low, open, close, high
+			using (Chart chart = ChartOf(Gallery.OpenHighLowClose, false, new double[] { 2, 2 }, new double[] { 4, 4 }, new double[] { 6, 6 }, new double[] { 8, 8 }))
+			{
+				Bitmap bmp = (Bitmap)chart.GetExportedImage(null);
+				Rectangle plot = (Rectangle)chart.acx.m_rcChart;
+				// The row of the open value is wider than a row of the body alone by the tick.
+				Func<double, int> inked = v => Count(bmp, new Rectangle(plot.Left, chart.AxisY.ValueToPixel(v) - 1, plot.Width, 3), c => c != White);
+				Assert.True(inked(4) > inked(7), inked(4) + " <= " + inked(7));
+			}
+		}
+
+		[Fact]
 		public void AParetoChartDrawsItsCumulativeLine()
 		{
 			using (Chart chart = ChartOf(Gallery.Pareto, false, new double[] { 40, 25, 15, 10, 6, 4 }))
@@ -390,7 +404,7 @@ namespace SysaVo.ChartFX.Tests
 				chart.Stacked = Stacked.Stacked;
 				Bitmap bmp = (Bitmap)chart.GetExportedImage(null);
 				Rectangle plot = (Rectangle)chart.acx.m_rcChart;
-				int x = plot.Left + plot.Width / 2;
+				int x = plot.Left + plot.Width / 3;	// between two points: each segment is outlined
 				Assert.Equal(chart.acd.SeriesColor(0).ToArgb(), bmp.GetPixel(x, chart.AxisY.ValueToPixel(2)).ToArgb());
 				Assert.Equal(chart.acd.SeriesColor(1).ToArgb(), bmp.GetPixel(x, chart.AxisY.ValueToPixel(6)).ToArgb());
 			}
