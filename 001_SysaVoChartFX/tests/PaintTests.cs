@@ -407,6 +407,9 @@ namespace SysaVo.ChartFX.Tests
 				int x = plot.Left + plot.Width / 3;	// between two points: each segment is outlined
 				Assert.Equal(chart.acd.SeriesColor(0).ToArgb(), bmp.GetPixel(x, chart.AxisY.ValueToPixel(2)).ToArgb());
 				Assert.Equal(chart.acd.SeriesColor(1).ToArgb(), bmp.GetPixel(x, chart.AxisY.ValueToPixel(6)).ToArgb());
+				// In 3D the stack ends in a wall behind its last point.
+				if (threeD)
+					Assert.NotEqual(White, bmp.GetPixel(chart.AxisX.ValueToPixel(3) + 3, chart.AxisY.ValueToPixel(2)).ToArgb());
 			}
 		}
 

@@ -185,7 +185,7 @@ namespace SysaVo.ChartFX.GalleryObj
 				// when not detecting or on the last series.
 				if (paintBase.m_attributesThis.m_nStacked != 0)
 				{
-					fDir = Face.F34;
+					fDir = Face.F34 | Face.Right;	// the next segment covers the right face; the last one is the end wall
 					if (!paintBase.m_bDetecting || paintBase.m_nCurSer == paintBase.m_nLastSer)
 					{
 						// With multi-stacking the cap goes on the segment whose marker equals its
