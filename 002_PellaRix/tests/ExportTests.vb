@@ -91,6 +91,7 @@ Friend Class DialogBediener14
         Thread.CurrentThread.CurrentCulture = New CultureInfo("de-DE")
         Dim f As frmPellaRix = PellaRix.My.MyProject.Forms.frmPellaRix
         f.Show()
+        Testumgebung.StartbildschirmAbwarten()
         Application.DoEvents()
         Return f
     End Function

@@ -82,6 +82,7 @@ Public Class MenueTests
         Dim haupt As frmPellaRix = PellaRix.My.MyProject.Forms.frmPellaRix
         Using bediener As New Dialogbediener()
             haupt.Show()
+            Testumgebung.StartbildschirmAbwarten()
         End Using
         Using bediener As New Dialogbediener("Save", "Yes")
             GetType(frmdateinanhängen).GetMethod("btnverbinden_Click", BindingFlags.NonPublic Or BindingFlags.Instance).Invoke(frm, {frm.btnverbinden, EventArgs.Empty})
@@ -125,6 +126,7 @@ Public Class MenueTests
         Dim haupt As New frmPellaRix()
         Using bediener As New Dialogbediener()
             haupt.Show()
+            Testumgebung.StartbildschirmAbwarten()
         End Using
         Using bediener As New Dialogbediener()
             haupt.leseDatei(datei)

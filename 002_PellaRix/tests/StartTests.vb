@@ -24,6 +24,7 @@ Public Class StartTests
         Thread.CurrentThread.CurrentCulture = New CultureInfo(kultur)
         Try
             f.Show()
+            Testumgebung.StartbildschirmAbwarten()
             Application.DoEvents()
         Finally
             f.Hide()

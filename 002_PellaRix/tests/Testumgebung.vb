@@ -23,6 +23,18 @@ Friend Module Testumgebung
         Dim feld As FieldInfo = GetType(RegistryLicenseProvider).GetField("CachedLicense", BindingFlags.Static Or BindingFlags.NonPublic)
         feld.SetValue(Nothing, New ChartLicense(GetType(Chart)))
         ProgrammordnerBereitstellen()
+        StartbildschirmAbwarten()
+    End Sub
+
+    ''' <summary>
+    ''' Wartet, bis der Startbildschirm zu ist, den PellaRix_load auf seinem eigenen Thread
+    ''' (Thread1) zeigt. Monos X11-Treiber hat eine Schreibmarke für alle Threads: malt der
+    ''' Startbildschirm, während ein Textfeld auf dem Thread des Tests seine Schreibmarke anlegt
+    ''' oder entfernt, stürzt der Testhost in XDrawLine ab. Nach jedem Zeigen des Hauptfensters.
+    ''' </summary>
+    Friend Sub StartbildschirmAbwarten()
+        Dim t As Threading.Thread = Thread1
+        If t IsNot Nothing Then t.Join(TimeSpan.FromSeconds(30))
     End Sub
 
     Private Sub ProgrammordnerBereitstellen()
