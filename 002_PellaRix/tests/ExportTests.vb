@@ -20,6 +20,7 @@ Friend Class DialogBediener14
     Friend Sub New()
         uhr.Interval = 30
         AddHandler uhr.Tick, AddressOf Ticken
+        Testumgebung.NachrichtenschlangeAnlegen()
         uhr.Start()
     End Sub
 

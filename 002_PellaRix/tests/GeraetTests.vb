@@ -135,7 +135,7 @@ Public Class GeraetTests
                       vbTab & "1000" & vbTab & 204.7D, vbTab & "7" & vbTab & 25D, vbTab & "4095" & vbTab & -20.5D}, Messdaten(sld))
     End Sub
 
-    <Fact(Skip:="Hängt im ganzen Lauf unter Mono (nach den übrigen Klassen) bis zum Abbruch: zu klären.")>
+    <Fact>
     Public Sub EinstellenSendetDenGewaehltenRahmen()
         Dim log As String = Path.Combine(Ordner(), "geraet.log")
         Environment.SetEnvironmentVariable("PELLARIX_DEVICE_LOG", log)
@@ -223,6 +223,7 @@ Friend Class Meldungen
     Friend ReadOnly Texte As New List(Of String)
 
     Friend Sub New()
+        Testumgebung.NachrichtenschlangeAnlegen()
         uhr.Start()
     End Sub
 

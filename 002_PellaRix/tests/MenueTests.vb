@@ -234,6 +234,7 @@ Friend Class Dialogbediener
 
     Friend Sub New(ByVal ParamArray knoepfe() As String)
         Me.knoepfe = New Queue(Of String)(knoepfe)
+        Testumgebung.NachrichtenschlangeAnlegen()
         uhr.Start()
     End Sub
 

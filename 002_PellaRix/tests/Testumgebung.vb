@@ -17,6 +17,7 @@ Imports SysaVo.ChartFX.Base
 ''' </summary>
 Friend Module Testumgebung
     Private ReadOnly angelegt As New List(Of String)
+    <ThreadStatic> Private anker As Control
     Private bereit As Boolean = False
 
     Friend Sub Starten()
@@ -35,6 +36,20 @@ Friend Module Testumgebung
     Friend Sub StartbildschirmAbwarten()
         Dim t As Threading.Thread = Thread1
         If t IsNot Nothing Then t.Join(TimeSpan.FromSeconds(30))
+    End Sub
+
+    ''' <summary>
+    ''' Legt die Nachrichtenschlange des Threads an (mit dem Griff eines unsichtbaren Steuerelements),
+    ''' bevor ein Test dort einen Zeitgeber startet, der Meldungsfenster schließt. Monos X11-Treiber
+    ''' parkt einen Zeitgeber, dessen Thread noch keine Schlange hat, und gibt ihn dem Thread, der
+    ''' als nächster ein Fenster aktiviert, auch einem anderen (dem Startbildschirm eines früheren
+    ''' Tests): endet der, tickt der Zeitgeber nie, und die Meldung des Tests bleibt für immer offen.
+    ''' </summary>
+    Friend Sub NachrichtenschlangeAnlegen()
+        If anker Is Nothing Then
+            anker = New Control()
+            Dim griff As IntPtr = anker.Handle
+        End If
     End Sub
 
     Private Sub ProgrammordnerBereitstellen()
