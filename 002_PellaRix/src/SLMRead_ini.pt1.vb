@@ -36,6 +36,11 @@ Public Class splashscreen
 
         Me.Invoke(New MethodInvoker(AddressOf Me.Close)) ' schließt den Dialog auf seinem Thread (Mono bricht ShowDialog mit Abort nicht ab)
         Try
+            ' Unter Mono sperrt die modale Schleife des Startbildschirms alle Fenster, auch das
+            ' Hauptfenster, und gibt sie erst an ihrem Ende wieder frei; ein Abort davor ließ das
+            ' Hauptfenster gesperrt oder beendete das Programm (ThreadAbortException in der Schleife).
+            ' Darum erst warten, bis der Thread nach dem Schließen von selbst endet.
+            Thread1.Join(5000)
             Thread1.Abort()
         Catch ex As Exception
         End Try
