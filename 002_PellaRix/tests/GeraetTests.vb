@@ -60,6 +60,11 @@ Public Class GeraetTests
             Assert.True(f.VerbindungErstellen())
             f.filename = sld
             f.leseUSB(sld)
+            ' dateiladen hat die Datei dem Hauptfenster gegeben, dessen Zeitgeber sie einliest
+            Dim haupt As frmPellaRix = PellaRix.My.MyProject.Forms.frmPellaRix
+            Assert.Equal(sld, haupt.strDateiname)
+            Assert.True(haupt.tmrStartLaden.Enabled)
+            Assert.Equal(res.Read_ResX(language, 164), haupt.lblStatus_Anzeige.Text)
             Aufraeumen()
             Assert.Empty(m.Texte)
         End Using
@@ -79,6 +84,25 @@ Public Class GeraetTests
         Assert.Equal("Datum" & vbTab & CStr(New Date(2026, 1, 15)), kopf(8))
         Assert.Equal(240, werte.Count)
         Assert.Equal(werte, Messdaten(sld))
+    End Sub
+
+    <Fact>
+    Public Sub OhneGeraetMeldungUndKeineDatei()
+        Dim sld As String = Path.Combine(Ordner(), "leer.sld")
+        Environment.SetEnvironmentVariable("PELLARIX_DEVICE_ABSENT", "1")
+        Try
+            Using m As New Meldungen()
+                Dim f As SLMRead = Lesefenster()
+                f.baudrate = 115200
+                f.filename = sld
+                f.USBlesen()
+                Aufraeumen()
+                Assert.Equal({res.Read_ResX(language, 463)}, m.Texte)
+            End Using
+        Finally
+            Environment.SetEnvironmentVariable("PELLARIX_DEVICE_ABSENT", Nothing)
+        End Try
+        Assert.Empty(Directory.GetFiles(Path.GetDirectoryName(sld)))
     End Sub
 
     <Fact>
