@@ -20,6 +20,7 @@ Friend Class DialogBediener14
     Friend Sub New()
         uhr.Interval = 30
         AddHandler uhr.Tick, AddressOf Ticken
+        Testumgebung.NachrichtenschlangeAnlegen()
         uhr.Start()
     End Sub
 
@@ -91,6 +92,7 @@ Friend Class DialogBediener14
         Thread.CurrentThread.CurrentCulture = New CultureInfo("de-DE")
         Dim f As frmPellaRix = PellaRix.My.MyProject.Forms.frmPellaRix
         f.Show()
+        Testumgebung.StartbildschirmAbwarten()
         Application.DoEvents()
         Return f
     End Function

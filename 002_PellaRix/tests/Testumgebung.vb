@@ -17,12 +17,39 @@ Imports SysaVo.ChartFX.Base
 ''' </summary>
 Friend Module Testumgebung
     Private ReadOnly angelegt As New List(Of String)
+    <ThreadStatic> Private anker As Control
     Private bereit As Boolean = False
 
     Friend Sub Starten()
         Dim feld As FieldInfo = GetType(RegistryLicenseProvider).GetField("CachedLicense", BindingFlags.Static Or BindingFlags.NonPublic)
         feld.SetValue(Nothing, New ChartLicense(GetType(Chart)))
         ProgrammordnerBereitstellen()
+        StartbildschirmAbwarten()
+    End Sub
+
+    ''' <summary>
+    ''' Wartet, bis der Startbildschirm zu ist, den PellaRix_load auf seinem eigenen Thread
+    ''' (Thread1) zeigt. Monos X11-Treiber hat eine Schreibmarke für alle Threads: malt der
+    ''' Startbildschirm, während ein Textfeld auf dem Thread des Tests seine Schreibmarke anlegt
+    ''' oder entfernt, stürzt der Testhost in XDrawLine ab. Nach jedem Zeigen des Hauptfensters.
+    ''' </summary>
+    Friend Sub StartbildschirmAbwarten()
+        Dim t As Threading.Thread = Thread1
+        If t IsNot Nothing Then t.Join(TimeSpan.FromSeconds(30))
+    End Sub
+
+    ''' <summary>
+    ''' Legt die Nachrichtenschlange des Threads an (mit dem Griff eines unsichtbaren Steuerelements),
+    ''' bevor ein Test dort einen Zeitgeber startet, der Meldungsfenster schließt. Monos X11-Treiber
+    ''' parkt einen Zeitgeber, dessen Thread noch keine Schlange hat, und gibt ihn dem Thread, der
+    ''' als nächster ein Fenster aktiviert, auch einem anderen (dem Startbildschirm eines früheren
+    ''' Tests): endet der, tickt der Zeitgeber nie, und die Meldung des Tests bleibt für immer offen.
+    ''' </summary>
+    Friend Sub NachrichtenschlangeAnlegen()
+        If anker Is Nothing Then
+            anker = New Control()
+            Dim griff As IntPtr = anker.Handle
+        End If
     End Sub
 
     Private Sub ProgrammordnerBereitstellen()
