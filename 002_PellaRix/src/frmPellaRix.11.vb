@@ -285,8 +285,8 @@ Partial Public Class frmPellaRix
 
                 End If
 
-                ' Same override for power paired with module temperature. It sets the same limits,
-                ' titles and legends as the block above.
+                ' Same override for power paired with module temperature. It sets the same titles and
+                ' legends as the block above; the °F limits are those of Ftmod.
                 If (chc1String = "ChcPtot" And chcStringa = "ChcTmod") Or (chc1String = "ChcTmod" And chcStringa = "ChcPtot") Then
                     Titel.Text = res.Read_ResX(language, 264)
                     .AxisY.Max = ptotMax + 50
@@ -295,8 +295,8 @@ Partial Public Class frmPellaRix
                     .Series(1).Legend = res.Read_ResX(language, 225)
                     If MenOptTempFahr.Checked Then
                         Titel.Text = res.Read_ResX(language, 266)
-                        .AxisY2.Max = maxFtmes + 8
-                        .AxisY2.Min = minfmes - 1
+                        .AxisY2.Max = maxFtmod + 8
+                        .AxisY2.Min = minfmod - 1
                         .AxisY2.Title.Text = res.Read_ResX(language, 332) + vbLf + " "
                         .Series(0).Legend = res.Read_ResX(language, 332)
                     Else
@@ -376,8 +376,14 @@ Partial Public Class frmPellaRix
                     .DataType(9) = DataType.Category
                 End If
 
-                .DataType(10) = DataType.Category
-                .DataType(11) = DataType.Category
+                ' With °F the ticked temperatures are drawn from Ftmes and Ftmod (10, 11) in place of
+                ' Tmes and Tmod (3, 4).
+                .DataType(10) = If(MenOptTempFahr.Checked, .DataType(3), DataType.Category)
+                .DataType(11) = If(MenOptTempFahr.Checked, .DataType(4), DataType.Category)
+                If MenOptTempFahr.Checked Then
+                    .DataType(3) = DataType.Category
+                    .DataType(4) = DataType.Category
+                End If
                 .DataType(13) = DataType.Category
                 ' Binding comes last, after every column has its DataType and the series settings
                 ' are in place.

@@ -259,7 +259,8 @@ Partial Public Class frmPellaRix
         row("Umpp") = modulumppberechnet
         ' Recomputed without the 1.001 factor or formatting, replacing the value written above.
         row("Tmod") = (row("Tmes") + 100) * (1 + intAufstellung * row("Ptot") / 1000) - 100
-        row("Ftmod") = (row("Ftmes") + 100) * (1 + intAufstellung * row("Ptot") / 1000) - 100
+        ' Fahrenheit of the module temperature just computed, as in the Ptot 0 branch above.
+        row("Ftmod") = row("Tmod") * 9 / 5 + 32
 
         'Wenn der InverterPaket ausgewählt und erweiterung EinsPmppT auch ausgewählt, bezieht sich Pmpp nicht auf das Solarmoduleingabe sonder auf die Invertereingabe.
 
@@ -333,6 +334,9 @@ Partial Public Class frmPellaRix
 
       If invLeistung > dblInvmax Then dblInvmax = invLeistung
     Next
+    ' The Fahrenheit limits of the module temperature axis, as leseDatei sets those of Tmes.
+    maxFtmod = CSng(table.Compute("Max(Ftmod)", ""))
+    minfmod = CDbl(table.Compute("Min(Ftmod)", ""))
 
     Dim row1 As DataRow
     Dim row2 As DataRow

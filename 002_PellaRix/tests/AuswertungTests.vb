@@ -283,6 +283,36 @@ Public Class AuswertungTests
         Assert.Equal(System.Drawing.Color.Blue, f.ChcTmod.ForeColor)
         Assert.Equal(System.Drawing.Color.Black, f.ChcUmpp.ForeColor)
     End Sub
+
+    ''' <summary>
+    ''' °F zeigt Ptot und Tmod mit Tmod in Fahrenheit, die Achse reicht über die Werte; °C wieder
+    ''' in Celsius. Zeile 80: Tmod 32,087312 °C = 89,7571616 °F.
+    ''' </summary>
+    <Fact>
+    Public Sub FahrenheitZeigtDieTemperaturInFahrenheit()
+        Dim f As frmPellaRix = Geladen()
+        AnlageEinstellen(f)
+        Assert.True(CBool(Aufruf(f, "berechnenTabelle")))
+        f.pageCounter = 0
+        Aufruf(f, "Blaettern")
+        f.ChcPtot.Checked = True
+        f.ChcTmod.Checked = True
+        f.checkboxcheck()
+
+        f.MenOptTempFahr.PerformClick()
+        Dim werte As SysaVo.ChartFX.Base.IDataArrayEx = f.ChartImpp.abp.Values
+        Assert.Equal(80, f.smaltable.DefaultView(79)("Nummer"))
+        Assert.Equal(826.0, werte(0, 79))
+        Assert.Equal(89.7571616, werte(1, 79), 6)
+        Dim hoechste As Double = 0
+        For k As Integer = 0 To f.smaltable.DefaultView.Count - 1
+            hoechste = Math.Max(hoechste, werte(1, k))
+        Next
+        Assert.InRange(hoechste, f.ChartImpp.AxisY2.Min, f.ChartImpp.AxisY2.Max)
+
+        f.menOptTempCels.PerformClick()
+        Assert.Equal(32.087312, f.ChartImpp.abp.Values(1, 79), 6)
+    End Sub
 End Class
 
 ''' <summary>
