@@ -16,6 +16,8 @@ Partial Public Class frmPellaRix
 
         menAnz.Enabled = True
         strProjekt = SR01.ReadLine
+        ' Die erste Zeile hat den Aufbau von Vergleich1prjladen; dieser Aufbau steht in der zweiten.
+        strProjekt = SR01.ReadLine
 
         ' Each field below is built one character at a time by appending. These targets must be
         ' emptied first, or loading a second project would append to the first one's values.
@@ -77,10 +79,10 @@ Partial Public Class frmPellaRix
                     strDBNam &= Mid(strProjekt, a05, 1)
 
                 Case 14
-                    ' Every character of this field is converted on its own and overwrites the
-                    ' last, so the final digit is what remains. A non-digit character throws here,
-                    ' outside the Try below.
-                    intmodulanzahl = CInt(Mid(strProjekt, a05, 1))
+                    ' The digits are read one at a time; the first one (just after ";") starts
+                    ' the number, each further one shifts it a place. A non-digit character
+                    ' throws here, outside the Try below.
+                    intmodulanzahl = If(Mid(strProjekt, a05 - 1, 1) = ";", 0, intmodulanzahl * 10) + CInt(Mid(strProjekt, a05, 1))
 
                 Case 15
                 ' Single-digit codes select the mounting: 1 free, 2 3 cm, 3 insulated. Any other

@@ -11,7 +11,8 @@ Partial Public Class frmPellaRix
     ''' stehen die Felder, wie Vergleich2prjladen sie zählt: 14 Modulanzahl, 15 frei ("!"),
     ''' 16 Aufstellung (1 frei, 2 3 cm, 3 isoliert), 17 Inverterkennlinie (1 an, 2 aus), und
     ''' 18 die Datei der Inverterkennlinie (Vergleich2prjladen liest sie an Stelle 3, wo hier Verlust
-    ''' 4 steht). Zahlen in der Schreibweise der eingestellten Kultur, wie CDbl sie zurückliest.
+    ''' 4 steht). Eine zweite Zeile trägt dieselbe Auswertung im Aufbau von Vergleich2prjladen.
+    ''' Zahlen in der Schreibweise der eingestellten Kultur, wie CDbl sie zurückliest.
     ''' Ohne Projektnamen wird er mit SaveProjekt erfragt.
     ''' </summary>
     Sub ProjektSpeichern()
@@ -64,9 +65,18 @@ Partial Public Class frmPellaRix
             & modulname & ";" & strInvNAme & ";" & strings & ";" & moduleJeString & ";" & kennlinie & ";" & q & ";" & max & ";" & min & ";" _
             & intmodulanzahl & ";" & "!" & ";" & aufstellung & ";" & wrKennlinie & ";" & frmwr.dateiKennlinieWR
 
+        ' Zweite Zeile im Aufbau, den Vergleich2prjladen liest: 1 Messdatei, 3 Datei der
+        ' Inverterkennlinie, 6, 7, 9, 10, 11 Verlust 1, 2, 4, 5, 6, 12 Invertername, 13 Modulname,
+        ' 14 Modulanzahl, 16 Aufstellung, 17 Inverterkennlinie. Der Leser überliest "!": es hält
+        ' leere Felder besetzt, denn ein Feld gleich hinter ";" zählt er nicht als Trenner.
+        Dim zeileB As String = "!;!" & strDateiname & ";!;!" & frmwr.dateiKennlinieWR & ";!;!;" & tboVerlust1.Value & ";" & tboVerlust2.Value & ";!;" _
+            & tboVerlust4.Value & ";" & tboVerlust5.Value & ";" & tboVerlust6.Value & ";!" & strInvNAme & ";!" & modulname & ";" _
+            & intmodulanzahl & ";!;" & aufstellung & ";" & wrKennlinie
+
         Try
             Dim sw As New StreamWriter(dateiProjekt, False)
             sw.WriteLine(strProjekt)
+            sw.WriteLine(zeileB)
             sw.Close()
         Catch ex As Exception
             MessageBox.Show(res.Read_ResX(language, 403), "Speichern nicht möglich!", MessageBoxButtons.OK, MessageBoxIcon.Asterisk)

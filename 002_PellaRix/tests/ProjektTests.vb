@@ -47,7 +47,7 @@ Public Class ProjektTests
         f.einlesenOK = False
     End Sub
 
-    <Fact(Skip:="Im ganzen Lauf (nach anderen Testklassen) tickt tmrStartLaden eines Fensters ohne Statusleisten-Panels: zu klären; allein läuft der Test durch.")>
+    <Fact>
     Public Sub ProjektWirdAngelegtUndGeoeffnet()
         Dim f As frmPellaRix = DialogBediener14.Hauptfenster()
         Dim ordner As String = DialogBediener14.Arbeitsordner()
@@ -116,11 +116,12 @@ Public Class ProjektTests
     End Sub
 
     ''' <summary>
-    ''' Der Leser des ersten Vergleichs liest das gespeicherte Projekt: Messdatei, Verluste, Modul,
-    ''' Inverter und Kennlinie; Pmpp, I und U werden berechnet.
+    ''' Die Leser beider Vergleiche lesen das gespeicherte Projekt: Messdatei, Modul und Inverter,
+    ''' der erste auch Verluste und Kennlinie, der zweite Modulanzahl und Aufstellung; Pmpp, I und
+    ''' U werden berechnet.
     ''' </summary>
     <Fact>
-    Public Sub ErsterVergleichLiestDasProjekt()
+    Public Sub BeideVergleicheLesenDasProjekt()
         Dim f As frmPellaRix = DialogBediener14.Hauptfenster()
         Dim ordner As String = DialogBediener14.Arbeitsordner()
         Using b As New DialogBediener14()
@@ -148,6 +149,19 @@ Public Class ProjektTests
             Assert.True(CDbl(mittag("U")) > 0)
             Assert.True(CDbl(mittag("I")) > 0)
             Assert.Equal(CDbl(mittag("U")) * CDbl(mittag("I")), CDbl(mittag("Pmpp")), 6)
+
+            ' Der zweite Vergleich wie btnvergleichDatei2_Click mit einer .prj (sein Dateidialog
+            ' zeigt nur .sld; Monos Dialog nimmt beim zweiten Öffnen den getippten Namen nicht immer an).
+            Verstellen(f)
+            boolverglich2IstProjektDatei = True
+            f.Vergleich2prjladen(Path.Combine(ordner, "anlage.prj"))
+            Assert.Equal(sld, f.strDateiname)
+            Assert.Equal("SW 235P", modulname)
+            Assert.Equal("IV 3000", strInvNAme)
+            Assert.Equal(10, intmodulanzahl)
+            Assert.True(f.radAUFfrei.Checked)
+            Assert.Equal(dtvergleich2.Rows.Count, dtVergleich2Berechnung.Rows.Count)
+            Assert.True(CDbl(dtVergleich2Berechnung.Rows(75)("Pmpp")) > 0)
             Assert.Empty(b.Meldungen)
         End Using
     End Sub
