@@ -89,6 +89,32 @@ namespace SysaVo.ChartFX.Tests
 			}
 		}
 
+		/// <summary>
+		/// The chart walks its rows by moving a binding manager's Position. A grid on the same form
+		/// bound to the same view, on a tab not yet shown, must not follow: Mono's DataGrid throws
+		/// "CurrentCell cannot be set at this time." when its manager moves before it has a handle.
+		/// </summary>
+		[Fact]
+		public void DataSourceWalkLeavesTheFormsGridWhereItIs()
+		{
+			DataTable t = new DataTable();
+			t.Columns.Add("When", typeof(DateTime));
+			t.Columns.Add("A", typeof(double));
+			for (int i = 0; i < 4; i++)
+				t.Rows.Add(new DateTime(2024, 5, 1).AddHours(i), i * 10.0);
+			using (Form form = new Form())
+			using (Chart chart = NewChart())
+			{
+				DataGrid grid = new DataGrid();
+				form.Controls.Add(grid);
+				form.Controls.Add(chart);
+				grid.DataSource = t.DefaultView;
+				chart.DataSource = t.DefaultView;
+				Assert.Equal(4, chart.NValues);
+				Assert.Equal(0, form.BindingContext[t.DefaultView].Position);
+			}
+		}
+
 		static Chart Roundtrip(Chart chart, FileFormat format)
 		{
 			MemoryStream ms = new MemoryStream();
