@@ -99,6 +99,9 @@ Partial Public Class frmPellaRix
             ' Binding to DefaultView means sorting and filtering act on the view, not on the
             ' table.
             dgSmaltable2.DataSource = smaltable.DefaultView
+            ' Monos DataGrid wirft, wenn sich die Position seiner Liste ändert, solange es kein Handle hat
+            ' (sein Register ist noch nicht gezeigt), und baut dann seine Zeilen nicht auf.
+            Dim dgGriff As IntPtr = dgSmaltable2.Handle
             dgResultPartTable.DataSource = resultPartTable.DefaultView
             dgResultAllTable.DataSource = resultAllTable.DefaultView
 

@@ -109,6 +109,20 @@ Public Class AuswertungTests
         Assert.Equal(Format(New DateTime(2026, 6, 12, 5, 54, 0), res.Read_ResX(language, 208)), info(res.Read_ResX(language, 207)))
     End Sub
 
+    ''' <summary>
+    ''' Die Tabelle der Messwerte (Register Messwerte, noch nicht gezeigt) zeigt nach dem Laden ihre
+    ''' Zeilen: ohne Handle wirft Monos DataGrid, wenn sich die Position seiner Liste ändert, und
+    ''' baut seine Zeilen nie auf.
+    ''' </summary>
+    <Fact>
+    Public Sub MesswertetabelleZeigtNachDemLadenIhreZeilen()
+        Dim f As frmPellaRix = DialogBediener14.Hauptfenster()
+        f.leseDatei(Messdatei())
+        Application.DoEvents()
+        Assert.Equal(180, f.smaltable.DefaultView.Count)
+        Assert.True(f.dgSmaltable2.VisibleRowCount > 0)
+    End Sub
+
     <Fact>
     Public Sub KaputterKopfWirdMitMeldungAbgewiesen()
         Dim datei As String = Path.Combine(Path.GetTempPath(), "kaputt_" & Guid.NewGuid().ToString("N") & ".sld")
