@@ -4,14 +4,14 @@ Partial Public Class frmPellaRix
     Inherits System.Windows.Forms.Form
 
     ''' <summary>
-    ''' Projekt (.prj) speichern. Die Datei hat eine Zeile, die Felder durch ";" getrennt, so wie
+    ''' Projekt (.prj) speichern. Die erste Zeile hat die Felder durch ";" getrennt, so wie
     ''' Vergleich1prjladen sie liest: 0 Messdatei, 1 bis 5 Verlust 1, 2, 4, 5, 6, 6 Modulname,
     ''' 7 Invertername, 8 Anzahl Strings, 9 Module je String, 10 Art der Kennlinie (B
     ''' benutzerdefiniert, 0, 1, 2 die Vorgaben, leer ohne Kennlinie), 11 Q, 12 Max, 13 Min. Dahinter
-    ''' stehen die Felder, wie Vergleich2prjladen sie zählt: 14 Modulanzahl, 15 frei ("!"),
-    ''' 16 Aufstellung (1 frei, 2 3 cm, 3 isoliert), 17 Inverterkennlinie (1 an, 2 aus), und
-    ''' 18 die Datei der Inverterkennlinie (Vergleich2prjladen liest sie an Stelle 3, wo hier Verlust
-    ''' 4 steht). Eine zweite Zeile trägt dieselbe Auswertung im Aufbau von Vergleich2prjladen.
+    ''' stehen die Felder, die Projekt_erstellen beim Öffnen dazu liest: 14 Modulanzahl,
+    ''' 15 frei ("!"), 16 Aufstellung (1 frei, 2 3 cm, 3 isoliert), 17 Inverterkennlinie (1 an, 2 aus),
+    ''' 18 die Datei der Inverterkennlinie. Eine zweite Zeile trägt dieselbe Auswertung im Aufbau von
+    ''' Vergleich2prjladen.
     ''' Zahlen in der Schreibweise der eingestellten Kultur, wie CDbl sie zurückliest.
     ''' Ohne Projektnamen wird er mit SaveProjekt erfragt.
     ''' </summary>
