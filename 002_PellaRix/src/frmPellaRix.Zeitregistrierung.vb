@@ -6,9 +6,11 @@ Partial Public Class frmPellaRix
     ''' <summary>
     ''' Zeitregistrierung: unter HKCU\Software\PellaRix2 (neben, nicht in Values) steht je ein
     ''' Uhrensatz mit der spätesten Uhrzeit (UTC-Ticks), die das Programm gesehen hat: "Uhr" ist
-    ''' der globale Satz, "Uhr_&lt;MacNo&gt;" der Satz einer Gerätenummer. Values listet nur die
+    ''' der globale Satz, "Uhr_&lt;MacNo&gt;" der Satz einer Gerätenummer; daneben steht unter
+    ''' "Beginn" &amp; Satzname die Zeit der ersten Benutzung. Values listet nur die
     ''' freigeschalteten Geräte (Reg_frm). Eine erste Benutzung und eine Uhr, die nicht hinter dem
-    ''' Satz steht, bestehen die Prüfung; eine vor den Satz zurückgestellte Uhr nicht.
+    ''' Satz steht, bestehen die Prüfung, solange der Auswertezeitraum seit der ersten Benutzung
+    ''' läuft; eine vor den Satz zurückgestellte Uhr und ein abgelaufener Zeitraum nicht.
     ''' </summary>
     Const zeitregSchluessel As String = "Software\PellaRix2"
     Const freigabeSchluessel As String = "Software\PellaRix2\Values"
@@ -17,6 +19,11 @@ Partial Public Class frmPellaRix
     ''' Spielraum für das Nachstellen der Uhr durch die Zeitsynchronisation.
     ''' </summary>
     Const uhrSpielraumMinuten As Integer = 10
+    ''' <summary>
+    ''' Auswertezeitraum eines nicht freigeschalteten Messgeräts ab der ersten Benutzung.
+    ''' </summary>
+    Const auswertezeitraumTage As Integer = 30
+    Const beginnVorsilbe As String = "Beginn"
 
     ''' <summary>
     ''' True, wenn die Gerätenummer (6 Zeichen, MacNo) freigeschaltet ist: Reg_frm hat unter
@@ -102,14 +109,19 @@ Partial Public Class frmPellaRix
     End Sub
 
     ''' <summary>
-    ''' True bei erster Benutzung (der Satz wird angelegt) und wenn die Uhr nicht vor dem Satz
-    ''' steht (der Satz wird nachgeführt).
+    ''' True bei erster Benutzung (der Satz und seine erste Benutzung werden angelegt) und wenn
+    ''' die Uhr nicht vor dem Satz oder der ersten Benutzung steht (der Satz wird nachgeführt)
+    ''' und der Auswertezeitraum seit der ersten Benutzung nicht abgelaufen ist.
     ''' </summary>
     Private Function UhrPruefen(ByVal name As String) As Boolean
         Try
             Dim jetzt As DateTime = DateTime.UtcNow
             Dim satz As Nullable(Of DateTime) = UhrLesen(name)
             If satz.HasValue AndAlso jetzt.AddMinutes(uhrSpielraumMinuten) < satz.Value Then
+                Return False
+            End If
+            Dim beginn As DateTime = BeginnSetzen(name, satz, jetzt)
+            If jetzt.AddMinutes(uhrSpielraumMinuten) < beginn OrElse jetzt > beginn.AddDays(auswertezeitraumTage) Then
                 Return False
             End If
             If Not satz.HasValue OrElse jetzt > satz.Value Then UhrSchreiben(name, jetzt)
@@ -123,9 +135,22 @@ Partial Public Class frmPellaRix
         Try
             Dim jetzt As DateTime = DateTime.UtcNow
             Dim satz As Nullable(Of DateTime) = UhrLesen(name)
+            BeginnSetzen(name, satz, jetzt)
             If Not satz.HasValue OrElse jetzt > satz.Value Then UhrSchreiben(name, jetzt)
         Catch
         End Try
     End Sub
+
+    ''' <summary>
+    ''' Liest die erste Benutzung des Satzes; fehlt sie, wird sie angelegt: mit der Zeit des
+    ''' Satzes, wenn es ihn schon gibt, sonst mit jetzt.
+    ''' </summary>
+    Private Function BeginnSetzen(ByVal name As String, ByVal satz As Nullable(Of DateTime), ByVal jetzt As DateTime) As DateTime
+        Dim beginn As Nullable(Of DateTime) = UhrLesen(beginnVorsilbe & name)
+        If beginn.HasValue Then Return beginn.Value
+        Dim erste As DateTime = If(satz.HasValue AndAlso satz.Value < jetzt, satz.Value, jetzt)
+        UhrSchreiben(beginnVorsilbe & name, erste)
+        Return erste
+    End Function
 
 End Class

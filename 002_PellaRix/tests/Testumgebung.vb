@@ -24,7 +24,20 @@ Friend Module Testumgebung
         Dim feld As FieldInfo = GetType(RegistryLicenseProvider).GetField("CachedLicense", BindingFlags.Static Or BindingFlags.NonPublic)
         feld.SetValue(Nothing, New ChartLicense(GetType(Chart)))
         ProgrammordnerBereitstellen()
+        UhrsaetzeNeu()
         StartbildschirmAbwarten()
+    End Sub
+
+    ''' <summary>
+    ''' Die Uhrensätze der Zeitregistrierung beginnen jetzt: ein Test lädt innerhalb des
+    ''' Auswertezeitraums, wie alt die Sätze früherer Läufe auf diesem Rechner auch sind.
+    ''' </summary>
+    Private Sub UhrsaetzeNeu()
+        Dim oKey As Microsoft.Win32.RegistryKey = Microsoft.Win32.Registry.CurrentUser.CreateSubKey("Software\PellaRix2")
+        For Each name As String In oKey.GetValueNames()
+            oKey.DeleteValue(name, False)
+        Next
+        oKey.Close()
     End Sub
 
     ''' <summary>

@@ -57,6 +57,39 @@ Public Class ZeitregistrierungTests
         End Try
     End Sub
 
+    ''' <summary>
+    ''' Ein Gerät, das nicht freigeschaltet ist, wird abgewiesen, wenn seit der ersten Benutzung
+    ''' mehr als der Auswertezeitraum (30 Tage) vergangen ist: über den globalen Satz mit Meldung
+    ''' 317, über den Satz der Gerätenummer mit 318/319; ein neuer Satz lädt.
+    ''' </summary>
+    <Fact>
+    Public Sub AbgelaufenerAuswertezeitraumWeistDasLadenAb()
+        Dim f As frmPellaRix = DialogBediener14.Hauptfenster()
+        Dim sld As String = DialogBediener14.Messdatei("Vergleich1.sld", DialogBediener14.Arbeitsordner())
+        Using b As New DialogBediener14()
+            Dim laden = Function() As String
+                            f.einlesenOK = False
+                            b.Meldungen.Clear()
+                            b.Datei(f.NeuDlg, sld)
+                            DialogBediener14.Klick(f, "btnMesswerte_einlesen_Click")
+                            DialogBediener14.Warten(Function() Not f.tmrStartLaden.Enabled AndAlso (f.einlesenOK OrElse b.Meldungen.Count > 0))
+                            Return String.Join(" | ", b.Meldungen)
+                        End Function
+            UhrsatzSchreiben("BeginnUhr", DateTime.UtcNow.AddDays(-31))
+            Assert.StartsWith(res.Read_ResX(language, 317) & vbLf & res.Read_ResX(language, 297), laden())
+            Assert.False(f.einlesenOK)
+
+            UhrsatzSchreiben("BeginnUhr", DateTime.UtcNow.AddDays(-29))
+            UhrsatzSchreiben("BeginnUhr_120042", DateTime.UtcNow.AddDays(-31))
+            Assert.StartsWith(res.Read_ResX(language, 318) & " 120042 " & res.Read_ResX(language, 319), laden())
+            Assert.False(f.einlesenOK)
+
+            UhrsatzLoeschen("BeginnUhr_120042")
+            Assert.Equal("", laden())
+            Assert.True(f.einlesenOK)
+        End Using
+    End Sub
+
     <Fact>
     Public Sub FreigeschaltetesGeraetBestehtCodefrageAnderesNicht()
         Dim f As frmPellaRix = Hauptfenster()
