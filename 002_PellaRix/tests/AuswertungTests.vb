@@ -339,9 +339,10 @@ Friend Class Meldungsfaenger
     Friend ReadOnly Texte As New List(Of String)
     Private laeuft As Boolean = True
     Private ReadOnly gesehen As New List(Of Form)
+    Private ReadOnly t As Thread
 
     Friend Sub New()
-        Dim t As New Thread(AddressOf Beobachten)
+        t = New Thread(AddressOf Beobachten)
         t.IsBackground = True
         t.Start()
     End Sub
@@ -376,7 +377,11 @@ Friend Class Meldungsfaenger
         Loop
     End Sub
 
+    ''' <summary>
+    ''' Wartet das Ende des Beobachters ab: sonst fängt er noch die Meldung des nächsten Tests.
+    ''' </summary>
     Public Sub Dispose() Implements IDisposable.Dispose
         laeuft = False
+        t.Join()
     End Sub
 End Class
