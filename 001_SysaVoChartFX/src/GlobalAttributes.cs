@@ -40,7 +40,7 @@ namespace SysaVo.ChartFX
 			MultiFlag.f_LabelAlign,				// %ATTR_LABELALIGN
 			MultiFlag.f_CylSides,				// %ATTR_CYLSIDES
 			MultiFlag.Scheme,					// %ATTR_SCHEME
-			MultiFlag.Stacked,					// %ATTR_STACKED
+			MultiFlag.ForeColorModified,		// %ATTR_COLOR
 			MultiFlag.PointLabels,				// %ATTR_POINTLABEL
 			MultiFlag.BorderEffect, 			// %ATTR_BORDEREFFECT
 			MultiFlag.AngleStep,				// %ATTR_ANGLESTEP

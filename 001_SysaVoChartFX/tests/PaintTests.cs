@@ -91,6 +91,8 @@ namespace SysaVo.ChartFX.Tests
 			Assert.Equal(MultiFlag.Visible, GlobalAttributes.FlagFor(AttributeCode.eVisible));
 			Assert.Equal(MultiFlag.Stacked, GlobalAttributes.FlagFor(AttributeCode.eStacked));
 			Assert.Equal(MultiFlag.Marker, GlobalAttributes.FlagFor(AttributeCode.MarkerShape));
+			// a series' own colour is no stacking: bars stay side by side
+			Assert.Equal(MultiFlag.ForeColorModified, GlobalAttributes.FlagFor(AttributeCode.Color));
 			// Codes past the first 27 still have a place in the table.
 			GlobalAttributes.FlagFor(AttributeCode.LineEndCap);
 		}
