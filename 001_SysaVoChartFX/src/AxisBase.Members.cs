@@ -191,7 +191,7 @@ namespace SysaVo.ChartFX
 			Axis axis = (Axis)this;
 			bool fSections = sections != null && sections.Count != 0 && !paint.m_bDetecting;
 			Font font = EffectiveFont;
-			DrawText text = null;
+			DrawText text = new DrawText(TextColor, StringAlignment.Center, StringAlignment.Center);
 			Pen pen = null;
 			TickMark tick = MinorTickMarkKind;
 			Color tickColor = Color.Empty;
@@ -200,9 +200,10 @@ namespace SysaVo.ChartFX
 			{
 				if (fSections)
 					sections.ResetState(this, false);
+				// a section's settings hold from the step that enters it to the one that leaves it
+				bool fGrid = minorGridlinesValue;
 				foreach (double v in GetStepValues(false))
 				{
-					bool fGrid = minorGridlinesValue;
 					if (fSections)
 						sections.FindSectionForValue(paint, false, ScaleToValue(v), ref font, ref text, ref fGrid, ref pen, ref tick, ref tickColor);
 					if (fGrid)
@@ -231,9 +232,9 @@ namespace SysaVo.ChartFX
 			{
 				if (fSections)
 					sections.ResetState(this, false);
+				bool fGrid = gridlinesValue;
 				foreach (double v in GetStepValues(true))
 				{
-					bool fGrid = gridlinesValue;
 					if (fSections)
 						sections.FindSectionForValue(paint, true, ScaleToValue(v), ref font, ref text, ref fGrid, ref pen, ref tick, ref tickColor);
 					if (fGrid)
@@ -285,20 +286,27 @@ namespace SysaVo.ChartFX
 			Font font = EffectiveFont;
 			bool fSections = sections != null && sections.Count != 0 && !paint.m_bDetecting;
 			DrawText textStyle = new DrawText(TextColor, fHorizontal ? StringAlignment.Center : (fFar ? StringAlignment.Near : StringAlignment.Far), fHorizontal ? (fFar ? StringAlignment.Far : StringAlignment.Near) : StringAlignment.Center);
+			// This walk comes after the series: walked as a major pass over a minor one, it leaves
+			// the sections' backgrounds to the grid pass under them. A section's text and ticks
+			// hold from the step that enters it to the one that leaves it.
+			double dMinor = minorStep;
 			if (fSections)
+			{
 				sections.ResetState(this, false);
+				minorStep = Math.Abs(stepBase);
+			}
 			int nGap = metrics.Left + metrics.Spacing;
 			int nRow = 0;
+			Font fontLabel = font;
+			DrawText textLabel = textStyle;
+			Pen penTick = pen;
+			TickMark tick = MajorTickMark;
+			Color tickColor = Color.Empty;
+			bool fGrid = false;
 			foreach (double v in GetStepValues(true))
 			{
 				double dValue = ScaleToValue(v);
 				int xy = ValueToPixel(dValue);
-				Font fontLabel = font;
-				DrawText textLabel = textStyle;
-				Pen penTick = pen;
-				TickMark tick = MajorTickMark;
-				Color tickColor = Color.Empty;
-				bool fGrid = false;
 				if (fSections)
 					sections.FindSectionForValue(paint, true, dValue, ref fontLabel, ref textLabel, ref fGrid, ref penTick, ref tick, ref tickColor);
 				DrawTick(gx, penTick, tick, xy, nLine, nDir, nTick, fHorizontal);
@@ -324,6 +332,7 @@ namespace SysaVo.ChartFX
 			}
 			if (fSections)
 				sections.ReleaseResources();
+			minorStep = dMinor;
 			textStyle.Dispose();
 			pen.Dispose();
 

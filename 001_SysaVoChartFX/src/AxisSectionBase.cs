@@ -78,7 +78,8 @@ namespace SysaVo.ChartFX
 			set
 			{
 				textColorValue = value;
-				DisplayInfo.NotifySetProp (SetPropFlag.Full);
+				if (DisplayInfo != null)
+					DisplayInfo.NotifySetProp (SetPropFlag.Full);
 			}
 		}
 

@@ -428,6 +428,30 @@ namespace SysaVo.ChartFX.Tests
 		}
 
 		[Fact]
+		public void AnAxisSectionColoursItsLabelsAndLiesUnderTheSeries()
+		{
+			using (Chart chart = ChartOf(Gallery.Line, false, new double[] { 5, 5, 5 }, new double[] { 8, 8, 8 }))
+			{
+				AxisSection section = new AxisSection();
+				section.From = 4;
+				section.To = 6;
+				section.TextColor = Color.Red;
+				section.BackColor = Color.Yellow;
+				chart.AxisY.Sections.Add(section);
+				Bitmap bmp = (Bitmap)chart.GetExportedImage(null);
+				Rectangle plot = (Rectangle)chart.acx.m_rcChart;
+				int y5 = chart.AxisY.ValueToPixel(5);
+				Assert.Equal(chart.acd.SeriesColor(0).ToArgb(), bmp.GetPixel(plot.Left + plot.Width / 3, y5).ToArgb());
+				Assert.Equal(Color.Yellow.ToArgb(), bmp.GetPixel(plot.Left + plot.Width / 3, y5 + 8).ToArgb());
+				// the label in the middle of the section is red, the one above it is not
+				Func<int, int, Rectangle> label = (y, h) => Rectangle.FromLTRB(0, y - h, plot.Left - 2, y + h);
+				Func<int, bool> red = c => Color.FromArgb(c).R > 160 && Color.FromArgb(c).G < 100;
+				Assert.True(Count(bmp, label(y5, 6), red) > 5);
+				Assert.Equal(0, Count(bmp, label(chart.AxisY.ValueToPixel(8), 6), red));
+			}
+		}
+
+		[Fact]
 		public void A3DCurveAreaIsFilledDownToTheAxis()
 		{
 			using (Chart chart = ChartOf(Gallery.CurveArea, true, new double[] { 4, 8, 6, 2, 5, 7 }))
