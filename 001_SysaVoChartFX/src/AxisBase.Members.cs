@@ -126,8 +126,12 @@ namespace SysaVo.ChartFX
 			}
 			if (scaleStrategy == null)
 				scaleStrategy = ScaleFactory.Create(this);
+			// the scale's base is its minimum; a category axis walks from the middle of its first
+			// slot, where its point stands (a data-driven walk counts points from there)
+			if (IsDependent() && !DisplayInfo.m_bUseXData)
+				lo += 0.5;
 			bool bLabelGrid = false;
-			double value = lo + scaleStrategy.ComputeStep(fMajor, lo, hi, 0, ref bLabelGrid);
+			double value = lo + scaleStrategy.ComputeStep(fMajor, lo, Math.Min(scaledMin, scaledMax), 0, ref bLabelGrid);
 			double lastValue = value;
 			// The guard stops a walk that a strategy would not end (a step far below a pixel).
 			for (int n = 0; value <= hi + tolerance && n < 2000; n++)

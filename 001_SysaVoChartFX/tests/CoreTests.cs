@@ -89,6 +89,24 @@ namespace SysaVo.ChartFX.Tests
 			}
 		}
 
+		[Fact]
+		public void ABarChartOfDatesLabelsEachBarWithItsDate()
+		{
+			DataTable t = new DataTable();
+			t.Columns.Add("When", typeof(DateTime));
+			t.Columns.Add("A", typeof(double));
+			for (int i = 0; i < 4; i++)
+				t.Rows.Add(new DateTime(2024, 5, 1).AddDays(i), 4.0 + i);
+			using (Chart chart = NewChart())
+			{
+				chart.Gallery = Gallery.Bar;
+				chart.DataSource = t;
+				chart.ExportSize = chart.Size;
+				chart.GetExportedImage(null);
+				Assert.Equal(new[] { 1, 2, 3, 4 }, System.Linq.Enumerable.Select(chart.AxisX.GetStepValues(true), v => DateTime.FromOADate(v).Day));
+			}
+		}
+
 		/// <summary>
 		/// The chart walks its rows by moving a binding manager's Position. A grid on the same form
 		/// bound to the same view, on a tab not yet shown, must not follow: Mono's DataGrid throws
