@@ -91,6 +91,9 @@ namespace SysaVo.ChartFX
 			chart.m_inPaint++;
 			try
 			{
+				// the panes share the plot the layout has just set (their margin pass came before it)
+				Rectangle rPanes = Rectangle.Empty;
+				chart.adk.RR(PendingSetProp, ref rPanes, pm.m_gx);
 				chart.adc.UpdateScale(pm);
 			}
 			finally

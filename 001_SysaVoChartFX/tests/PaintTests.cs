@@ -452,6 +452,24 @@ namespace SysaVo.ChartFX.Tests
 		}
 
 		[Fact]
+		public void AnAxisInTheSecondPaneHasTheLowerPartOfThePlot()
+		{
+			using (Chart chart = ChartOf(Gallery.Line, false, new double[] { 4, 8, 6 }, new double[] { 300, 500, 700 }))
+			{
+				chart.Series[1].YAxis = YAxis.Secondary;
+				chart.AxisY2.Visible = true;
+				chart.Panes.Add(new Pane());
+				chart.Panes.Add(new Pane());
+				chart.AxisY2.Pane = 1;
+				chart.GetExportedImage(null);
+				Rectangle plot = (Rectangle)chart.acx.m_rcChart;
+				Assert.True(chart.Panes[0].Bounds.Bottom < plot.Top + plot.Height * 2 / 3, chart.Panes[0].Bounds.ToString());
+				Assert.True(chart.Panes[1].Bounds.Top >= chart.Panes[0].Bounds.Bottom, chart.Panes[1].Bounds.ToString());
+				Assert.True(chart.AxisY2.ValueToPixel(700) > chart.Panes[0].Bounds.Bottom);
+			}
+		}
+
+		[Fact]
 		public void A3DCurveAreaIsFilledDownToTheAxis()
 		{
 			using (Chart chart = ChartOf(Gallery.CurveArea, true, new double[] { 4, 8, 6, 2, 5, 7 }))
