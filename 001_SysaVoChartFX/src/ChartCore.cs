@@ -174,7 +174,15 @@ namespace SysaVo.ChartFX
 		internal LabelList SeriesLabels { get { return abp.SeriesLabels; } }
 		internal LabelList SeriesKeyLabels { get { return abp.ValueLabels; } }
 		internal LabelList adu { get { return abp.SeriesLabels; } }
-		internal UserLegendBox UserLegendBoxObj { get { return ady; } }
+		internal UserLegendBox UserLegendBoxObj
+		{
+			get
+			{
+				if (ady == null)
+					ChartBarHelper.UpdateBarType(this, true, false, null, ChartType.mUserLegendBox);
+				return ady;
+			}
+		}
 		internal ILink Link { get { return acs; } }
 		internal Font DefaultAxisFont { get { return Font; } }
 		internal Font defaultFont { get { return Font; } }

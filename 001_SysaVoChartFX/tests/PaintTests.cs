@@ -470,6 +470,24 @@ namespace SysaVo.ChartFX.Tests
 		}
 
 		[Fact]
+		public void AConditionColoursThePointsItHolds()
+		{
+			using (Chart chart = ChartOf(Gallery.Bar, false, new double[] { 2, 8, 3 }))
+			{
+				ConditionalAttributes condition = new ConditionalAttributes();
+				condition.Color = Color.Red;
+				condition.Condition.From = 5;
+				condition.Condition.To = 10;
+				chart.ConditionalAttributes.Add(condition);
+				Bitmap bmp = (Bitmap)chart.GetExportedImage(null);
+				Rectangle plot = (Rectangle)chart.acx.m_rcChart;
+				int y = chart.AxisY.ValueToPixel(1);
+				Assert.Equal(Color.Red.ToArgb(), bmp.GetPixel(plot.Left + plot.Width / 2, y).ToArgb());
+				Assert.Equal(chart.acd.SeriesColor(0).ToArgb(), bmp.GetPixel(plot.Left + plot.Width / 6, y).ToArgb());
+			}
+		}
+
+		[Fact]
 		public void A3DCurveAreaIsFilledDownToTheAxis()
 		{
 			using (Chart chart = ChartOf(Gallery.CurveArea, true, new double[] { 4, 8, 6, 2, 5, 7 }))
