@@ -188,7 +188,9 @@ namespace SysaVo.ChartFX
 		internal Font defaultFont { get { return Font; } }
 		internal Font adt { get { return Font; } }
 		internal LegendBox LegendBox { get { return adw; } }
-		internal string PointLabelFormat { get { return ada.LabelsFormat.CustomFormat; } }
+		// no mask of the chart's own: a point's label is its value in the Y axis's format (its
+		// custom format included), not that format read as a mask
+		internal string PointLabelFormat { get { return null; } }
 		internal int AxesFlags { get { return (int) AxesStyle; } }
 		internal int StyleFlags { get { return (int) m_ChartStyle; } }
 		internal object PlotObject { get { return acx; } }

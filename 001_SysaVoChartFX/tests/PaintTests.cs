@@ -487,6 +487,22 @@ namespace SysaVo.ChartFX.Tests
 			}
 		}
 
+		[Theory]
+		[InlineData(Gallery.Bar)]
+		[InlineData(Gallery.Line)]
+		public void PointLabelsShowTheValues(Gallery gallery)
+		{
+			using (Chart chart = ChartOf(gallery, false, new double[] { 2, 8, 3 }))
+			{
+				chart.Series[0].PointLabels = true;
+				chart.AxisY.Notify = true;
+				System.Collections.Generic.List<string> labels = new System.Collections.Generic.List<string>();
+				chart.GetPointLabel += (s, e) => labels.Add(e.Label);
+				chart.GetExportedImage(null);
+				Assert.Equal(new[] { "2.00", "8.00", "3.00" }, labels.ToArray());
+			}
+		}
+
 		[Fact]
 		public void A3DCurveAreaIsFilledDownToTheAxis()
 		{
