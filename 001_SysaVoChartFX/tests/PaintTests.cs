@@ -91,6 +91,8 @@ namespace SysaVo.ChartFX.Tests
 			Assert.Equal(MultiFlag.Visible, GlobalAttributes.FlagFor(AttributeCode.eVisible));
 			Assert.Equal(MultiFlag.Stacked, GlobalAttributes.FlagFor(AttributeCode.eStacked));
 			Assert.Equal(MultiFlag.Marker, GlobalAttributes.FlagFor(AttributeCode.MarkerShape));
+			// a series' own colour is no stacking: bars stay side by side
+			Assert.Equal(MultiFlag.ForeColorModified, GlobalAttributes.FlagFor(AttributeCode.Color));
 			// Codes past the first 27 still have a place in the table.
 			GlobalAttributes.FlagFor(AttributeCode.LineEndCap);
 		}
@@ -422,6 +424,82 @@ namespace SysaVo.ChartFX.Tests
 				Rectangle plot = (Rectangle)chart.acx.m_rcChart;
 				Rectangle right = Rectangle.FromLTRB(plot.Right - 1, plot.Top + 2, plot.Right + 3, plot.Bottom - 2);
 				Assert.Equal(0, Count(bmp, right, c => c != White));
+			}
+		}
+
+		[Fact]
+		public void AnAxisSectionColoursItsLabelsAndLiesUnderTheSeries()
+		{
+			using (Chart chart = ChartOf(Gallery.Line, false, new double[] { 5, 5, 5 }, new double[] { 8, 8, 8 }))
+			{
+				AxisSection section = new AxisSection();
+				section.From = 4;
+				section.To = 6;
+				section.TextColor = Color.Red;
+				section.BackColor = Color.Yellow;
+				chart.AxisY.Sections.Add(section);
+				Bitmap bmp = (Bitmap)chart.GetExportedImage(null);
+				Rectangle plot = (Rectangle)chart.acx.m_rcChart;
+				int y5 = chart.AxisY.ValueToPixel(5);
+				Assert.Equal(chart.acd.SeriesColor(0).ToArgb(), bmp.GetPixel(plot.Left + plot.Width / 3, y5).ToArgb());
+				Assert.Equal(Color.Yellow.ToArgb(), bmp.GetPixel(plot.Left + plot.Width / 3, y5 + 8).ToArgb());
+				// the label in the middle of the section is red, the one above it is not
+				Func<int, int, Rectangle> label = (y, h) => Rectangle.FromLTRB(0, y - h, plot.Left - 2, y + h);
+				Func<int, bool> red = c => Color.FromArgb(c).R > 160 && Color.FromArgb(c).G < 100;
+				Assert.True(Count(bmp, label(y5, 6), red) > 5);
+				Assert.Equal(0, Count(bmp, label(chart.AxisY.ValueToPixel(8), 6), red));
+			}
+		}
+
+		[Fact]
+		public void AnAxisInTheSecondPaneHasTheLowerPartOfThePlot()
+		{
+			using (Chart chart = ChartOf(Gallery.Line, false, new double[] { 4, 8, 6 }, new double[] { 300, 500, 700 }))
+			{
+				chart.Series[1].YAxis = YAxis.Secondary;
+				chart.AxisY2.Visible = true;
+				chart.Panes.Add(new Pane());
+				chart.Panes.Add(new Pane());
+				chart.AxisY2.Pane = 1;
+				chart.GetExportedImage(null);
+				Rectangle plot = (Rectangle)chart.acx.m_rcChart;
+				Assert.True(chart.Panes[0].Bounds.Bottom < plot.Top + plot.Height * 2 / 3, chart.Panes[0].Bounds.ToString());
+				Assert.True(chart.Panes[1].Bounds.Top >= chart.Panes[0].Bounds.Bottom, chart.Panes[1].Bounds.ToString());
+				Assert.True(chart.AxisY2.ValueToPixel(700) > chart.Panes[0].Bounds.Bottom);
+			}
+		}
+
+		[Fact]
+		public void AConditionColoursThePointsItHolds()
+		{
+			using (Chart chart = ChartOf(Gallery.Bar, false, new double[] { 2, 8, 3 }))
+			{
+				ConditionalAttributes condition = new ConditionalAttributes();
+				condition.Color = Color.Red;
+				condition.Condition.From = 5;
+				condition.Condition.To = 10;
+				chart.ConditionalAttributes.Add(condition);
+				Bitmap bmp = (Bitmap)chart.GetExportedImage(null);
+				Rectangle plot = (Rectangle)chart.acx.m_rcChart;
+				int y = chart.AxisY.ValueToPixel(1);
+				Assert.Equal(Color.Red.ToArgb(), bmp.GetPixel(plot.Left + plot.Width / 2, y).ToArgb());
+				Assert.Equal(chart.acd.SeriesColor(0).ToArgb(), bmp.GetPixel(plot.Left + plot.Width / 6, y).ToArgb());
+			}
+		}
+
+		[Theory]
+		[InlineData(Gallery.Bar)]
+		[InlineData(Gallery.Line)]
+		public void PointLabelsShowTheValues(Gallery gallery)
+		{
+			using (Chart chart = ChartOf(gallery, false, new double[] { 2, 8, 3 }))
+			{
+				chart.Series[0].PointLabels = true;
+				chart.AxisY.Notify = true;
+				System.Collections.Generic.List<string> labels = new System.Collections.Generic.List<string>();
+				chart.GetPointLabel += (s, e) => labels.Add(e.Label);
+				chart.GetExportedImage(null);
+				Assert.Equal(new[] { "2.00", "8.00", "3.00" }, labels.ToArray());
 			}
 		}
 
