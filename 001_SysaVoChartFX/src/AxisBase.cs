@@ -236,9 +236,10 @@ namespace SysaVo.ChartFX
     style |= (axsOld & AxisStyle.Hide);
    }
 
-   // Serialize Scale Title
+   // Serialize Scale Title; it is read into the axis's own, whose side and alignment a file
+   // leaves out as defaults
    if ((mask & FileMask.Title) != 0)
-    title = (Title)act.Serialize ("Title", title,
+    title = (Title)act.Serialize ("Title", fSaving ? title : Title,
      "Title", B.ObjFlags.None);
 
    if (act.FileVersion >= 20)

@@ -1046,6 +1046,8 @@ namespace SysaVo.ChartFX
 			m_axisY2 = (Axis) Keep(po.Serialize("AxisY2", m_axisY2, null, ObjFlags.None), m_axisY2);
 			ias = (TitleCollection) Keep(po.Serialize("Titles", ias, null, ListFlags), ias);
 			adg = (SeriesAttributesCollection) Keep(po.Serialize("Series", adg, null, ListFlags), adg);
+			adi = (ConstantLineCollection) Keep(po.Serialize("ConstantLines", adi, null, ListFlags), adi);
+			m_stripes = (StripeCollection) Keep(po.Serialize("Stripes", m_stripes, null, ListFlags), m_stripes);
 			abz = (I3DX) Keep(po.Serialize("View", abz, null, ObjFlags.None), abz);
 
 			Color clr = m_backColor;
@@ -1081,7 +1083,7 @@ namespace SysaVo.ChartFX
 				adc[0] = ada;
 				adc[1] = m_axisY2;
 				adc[2] = adb;
-				foreach (object part in new object[] { adb, ada, m_axisY2, adg, ias, abp.SeriesLabels, adb.labels })
+				foreach (object part in new object[] { adb, ada, m_axisY2, adg, ias, adi, m_stripes, abp.SeriesLabels, adb.labels })
 					DrawingUtils.SetDisplayInfoRecursive(part, acx);
 				adg.EnsureSeriesCount(Math.Max(0, abp.SeriesCount - 1));
 				OnSetProp(SetPropFlag.General);
@@ -1147,7 +1149,7 @@ namespace SysaVo.ChartFX
 				{
 					BinaryPersister bp = new BinaryPersister(stream);
 					bp.Start(this, FileSignature, PersFlags.File, null);
-					PersistChart(true, bp, format == FileFormat.Binary);
+					PersistChart(true, bp, format != FileFormat.BinaryTemplate);
 					bp.End();
 					return null;
 				}
@@ -1155,6 +1157,7 @@ namespace SysaVo.ChartFX
 				{
 					XmlPersistWriter xw = new XmlPersistWriter(stream, CultureInfo.InvariantCulture);
 					xw.Start(this, FileSignature, PersFlags.File | PersFlags.XmlFormat, null);
+					xw.Flags |= PersFlags.Named;	// attributes as elements of their names
 					PersistChart(true, xw, true);
 					xw.End();
 					return null;
@@ -1250,14 +1253,17 @@ namespace SysaVo.ChartFX
 					BinaryPersistReader br = new BinaryPersistReader(stream);
 					if (!br.Start(this, FileSignature, PersFlags.File, new EventHandler(OnCreateSerializedObject)))
 						throw new FormatException("Not a chart file");
-					PersistChart(false, br, format == FileFormat.Binary);
+					PersistChart(false, br, format != FileFormat.BinaryTemplate);
 					br.End();
 					break;
 				}
 				case FileFormat.XML:
 				{
 					XmlPersistReader xr = new XmlPersistReader(stream, this, CultureInfo.InvariantCulture);
-					xr.Start(this, FileSignature, PersFlags.File | PersFlags.XmlFormat, new EventHandler(OnCreateSerializedObject));
+					if (!xr.Start(this, FileSignature, PersFlags.File | PersFlags.XmlFormat, new EventHandler(OnCreateSerializedObject)))
+						throw new FormatException("Not a chart file");
+					// into the chart's own parts, which keep what the file leaves out as their default
+					xr.Flags |= PersFlags.Named | PersFlags.ProtectDefaultValues;
 					PersistChart(false, xr, true);
 					xr.End();
 					break;

@@ -261,9 +261,9 @@ namespace SysaVo.ChartFX
 			pers.Serialize("Value", ref value, 0d);
 			cflags = (ConstantFlag)pers.Serialize("Flags", cflags, ConstantFlag.Default);
 
-			// From file version 28, saving also writes the NoLabel, LineHidden and InsideText bits
-			// as separately named values.
-			if (saving && pers.FileVersion >= 28)
+			// From file version 28 the NoLabel, LineHidden and InsideText bits are also written
+			// and read as separately named values.
+			if (pers.FileVersion >= 28)
 			{
 				uint n = (uint)cflags;
 				n = DrawingUtils.SerializeFlag(pers, "ShowText", n, (uint)ConstantFlag.NoLabel, true, false);

@@ -311,7 +311,7 @@ namespace SysaVo.ChartFX
         public bool Start(object objMain, string sSignature, PersFlags flagsInit, EventHandler createDelegate)
         {
             eventHandler = createDelegate;
-            return true;
+            return xmlDoc != null && string.Compare(sSignature, cx.Name, true, m_culture) == 0;
         }
 
         public void End()

@@ -127,6 +127,7 @@ namespace SysaVo.ChartFX.Tests
 		[Theory]
 		[InlineData(FileFormat.XML)]
 		[InlineData(FileFormat.Binary)]
+		[InlineData(FileFormat.Auto)]
 		public void ExportImportKeepsGalleryTitlesSeriesAndValues(FileFormat format)
 		{
 			using (Chart chart = NewChart())
@@ -137,6 +138,8 @@ namespace SysaVo.ChartFX.Tests
 				title.Text = "Yield";
 				chart.Titles.Add(title);
 				chart.Series[1].Legend = "West";
+				chart.Series[0].Color = Color.DarkOrange;
+				chart.AxisX.Label[1] = "Feb";
 				chart.Chart3D = true;
 				chart.AngleX = 25;
 				using (Chart copy = Roundtrip(chart, format))
@@ -146,10 +149,68 @@ namespace SysaVo.ChartFX.Tests
 					Assert.Equal(Gallery.Line, copy.Gallery);
 					Assert.Equal("Yield", copy.Titles[0].Text);
 					Assert.Equal("West", copy.Series[1].Legend);
+					Assert.Equal(Color.DarkOrange.ToArgb(), copy.Series[0].Color.ToArgb());
+					Assert.Equal("Feb", copy.AxisX.Label[1]);
 					Assert.Equal(2, copy.NSeries);
 					Assert.Equal(-4.5, ((IDataArray) copy.abp.Values)[1, 1]);
 				}
 			}
+		}
+
+		[Theory]
+		[InlineData(FileFormat.XML)]
+		[InlineData(FileFormat.Binary)]
+		public void ExportImportKeepsConstantLinesStripesAndSections(FileFormat format)
+		{
+			using (Chart chart = NewChart())
+			{
+				PutData(chart, new[] { new[] { 10.0, 40.0 } });
+				ConstantLine line = new ConstantLine();
+				line.Value = 25;
+				line.Text = "Target";
+				chart.ConstantLines.Add(line);
+				Stripe stripe = new Stripe();
+				stripe.From = 12;
+				stripe.To = 16;
+				chart.Stripes.Add(stripe);
+				AxisSection section = new AxisSection();
+				section.From = 30;
+				section.To = 35;
+				chart.AxisY.Sections.Add(section);
+				using (Chart copy = Roundtrip(chart, format))
+				{
+					Assert.Equal("Target", copy.ConstantLines[0].Text);
+					Assert.Equal(25, copy.ConstantLines[0].Value);
+					Assert.Equal(16, copy.Stripes[0].To);
+					Assert.Equal(35, copy.AxisY.Sections[0].To);
+				}
+			}
+		}
+
+		/// <summary>
+		/// XML leaves out what equals its default: that the X axis lies along the bottom, and the
+		/// side of an axis title. The loaded chart keeps them from its own axes.
+		/// </summary>
+		[Fact]
+		public void AnXmlChartKeepsItsAxesAndTheirTitlesOnTheirSides()
+		{
+			using (Chart chart = NewChart())
+			{
+				PutData(chart, new[] { new[] { 1.0, 2.0 } });
+				chart.AxisY.Title.Text = "kWh";
+				using (Chart copy = Roundtrip(chart, FileFormat.XML))
+				{
+					Assert.False(copy.AxisX.isYAxis);
+					Assert.Equal(DockArea.Left, copy.AxisY.Title.dockAreaValue);
+				}
+			}
+		}
+
+		[Fact]
+		public void AFileThatIsNoChartIsRefusedByTheXmlImport()
+		{
+			using (Chart chart = NewChart())
+				Assert.Throws<FormatException>(() => chart.Import(FileFormat.XML, new MemoryStream(new byte[] { 1, 2, 3 })));
 		}
 
 		[Fact]

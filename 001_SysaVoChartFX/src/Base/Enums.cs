@@ -638,7 +638,8 @@ namespace SysaVo.ChartFX.Base
 		TypeKnown = 0x200000,
 		ReuseItems = 0x400000,
 		CreateNew = 0x800000,
-		FalsePresent = 0x1000000,
+		// a collection the axis keeps (labels, sections): written and read with its items
+		FalsePresent = NonEnumerated | List | Collection,
 		Serialize = 0x2000000,
 		Reference = 0x4000000,
 		TypeOnly = 0x8000000,
