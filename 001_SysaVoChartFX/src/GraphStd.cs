@@ -40,6 +40,10 @@ namespace SysaVo.ChartFX
 			m_chart.aea.ComputeLayoutFlags(gx, ref r, paintBar, out flags, out flagsLightWeight);
 			Rectangle rc = m_chart.aea.mainRect;
 			m_chart.acx.RenderPendingLayers(gx, false, ref rc, 0);
+			// the axes' steps too, which the paging reads before the page is painted
+			MarkerPaint pm = new MarkerPaint(m_chart, false, true);
+			pm.m_gx = gx;
+			m_chart.acx.ScalePass(pm);
 		}
 
 		internal void DrawPageFromRatio(IGraphicsEx gx, ref Rectangle r, PaintBar paintBar, LayoutFlag flags)

@@ -1,5 +1,6 @@
 using System;
 using System.Drawing;
+using System.Drawing.Printing;
 using System.IO;
 using System.Reflection;
 using System.Resources;
@@ -242,6 +243,27 @@ namespace SysaVo.ChartFX.Tests
 			}
 			File.Delete(file);
 			Assert.True(texts >= 6, texts + " texts");
+		}
+
+		/// <summary>
+		/// The pages step along the X axis by its minor step, which a paint computes: a chart
+		/// never shown was printed scrolled off its points.
+		/// </summary>
+		[Fact]
+		public void AChartNeverShownPrintsItsSeriesOnThePage()
+		{
+			PreviewPrintController preview = new PreviewPrintController();
+			using (Chart chart = CoreTests.NewChart()) {
+				chart.OpenData(DataAccessMode.Values, 1, 3);
+				for (int p = 0; p < 3; p++)
+					chart.ChartArea.DataArray[0, p] = p + 1;
+				chart.CloseData(DataAccessMode.Values);
+				chart.Gallery = Gallery.Bar;
+				chart.Printer.Document.PrintController = preview;
+				chart.Printer.Print();
+				Bitmap page = (Bitmap) preview.GetPreviewPageInfo()[0].Image;
+				Assert.True(JoinTests.SeriesPixels(chart, page, 0, new Rectangle(Point.Empty, page.Size)) > 1000);
+			}
 		}
 
 		[Fact]

@@ -112,7 +112,7 @@ namespace SysaVo.ChartFX.Tests
 		}
 
 		// Pixels near the series colour (anti-aliased lines blend at their edges).
-		static int SeriesPixels(Chart chart, Bitmap bmp, int series, Rectangle r)
+		internal static int SeriesPixels(Chart chart, Bitmap bmp, int series, Rectangle r)
 		{
 			Color c = chart.acd.SeriesColor(series);
 			int n = 0;
