@@ -347,13 +347,16 @@ namespace SysaVo.ChartFX.Tests
 			{
 				Chart chart = ChartOnForm(form);
 				GetTipEventArgs got = null;
-				chart.GetTip += (s, e) => { got = e; e.Text = "bar " + e.Point; };
+				string asked = null;
+				chart.GetTip += (s, e) => { got = e; asked = e.Text; e.Text = "bar " + e.Point; };
 				Point p = BarCenter(chart, 1, 2.0);
 				string tip = null;
 				bool hit = ((IHitTester) chart.aek).HitTest2(p, ref tip);
 				Assert.True(hit);
 				Assert.NotNull(got);
 				Assert.Equal(1, got.Point);
+				// the point's own tip (its value) comes with the event
+				Assert.Equal("8.00", asked);
 				Assert.Equal("bar 1", tip);
 			}
 		}

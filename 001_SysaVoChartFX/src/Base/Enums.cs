@@ -876,19 +876,23 @@ namespace SysaVo.ChartFX.Base
 		Markers = IgnoreWrap,
 	}
 
+	/// <summary>
+	/// The two strings an IUIObject answers: its text (the tooltip) and its id (the postback id);
+	/// the spellings different files use for one share its value.
+	/// </summary>
 	public enum UIString
 	{
 		Type = 0,
 		Idname = 1,
-		DataLabelName = 2,
-		DataElementName = 3,
-		ToolTip = 4,
-		Text = 5,
-		Id = 6,
-		InfoText = 7,
-		PostbackId = 8,
-		NULL = 9,
-		TYPENAME = 10,
+		DataLabelName = 0,
+		DataElementName = 1,
+		ToolTip = 0,
+		Text = 0,
+		Id = 1,
+		InfoText = 0,
+		PostbackId = 1,
+		NULL = 0,
+		TYPENAME = 1,
 	}
 
 	public enum UITrackDirection
