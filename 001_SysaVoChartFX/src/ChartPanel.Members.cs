@@ -1,5 +1,7 @@
 using System;
 using System.Drawing;
+using System.Reflection;
+using System.Windows.Forms;
 using SysaVo.ChartFX.Base;
 
 namespace SysaVo.ChartFX
@@ -8,6 +10,19 @@ namespace SysaVo.ChartFX
 	{
 		/// <summary>The object a command menu was opened for; null means the panel itself.</summary>
 		internal IUIObject afu;
+
+		// Mono's ResetMouseEventArgs does nothing; its hover is armed again through XplatUI.
+		private static readonly Type xplatUI = typeof(Control).Assembly.GetType("System.Windows.Forms.XplatUI");
+
+		/// <summary>
+		/// Arms the mouse hover again, so the highlight manager gets the next OnMouseHover.
+		/// </summary>
+		private void ResetMouseHover()
+		{
+			ResetMouseEventArgs();
+			if (xplatUI != null && IsHandleCreated)
+				xplatUI.GetMethod("ResetMouseHover", BindingFlags.Static | BindingFlags.NonPublic).Invoke(null, new object[] { Handle });
+		}
 
 		/// <summary>
 		/// The panel tracks a zoom or crosshair rectangle from the pressed point.

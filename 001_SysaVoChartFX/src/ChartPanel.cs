@@ -145,7 +145,7 @@ namespace SysaVo.ChartFX
 
         void SysaVo.ChartFX.Base.IHighlightSource.ResetMouse()
         {
-            ResetMouseEventArgs();
+            ResetMouseHover();
         }
 
         bool IHitTester.IsActive()

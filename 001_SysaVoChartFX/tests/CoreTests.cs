@@ -362,6 +362,27 @@ namespace SysaVo.ChartFX.Tests
 		}
 
 		[Fact]
+		public void AHighlightedBarIsRepaintedWithTheOthersDimmed()
+		{
+			using (Form form = new Form())
+			{
+				Chart chart = ChartOnForm(form);
+				bool invalidated = false;
+				chart.aek.Invalidated += (s, e) => invalidated = true;
+				Point p = BarCenter(chart, 1, 2.0);
+				HighlightEventArgs args = new HighlightEventArgs();
+				Assert.True(((IHighlightSource) chart.aek).IsHighlight(p, args));
+				chart.HighlightSettings.HighlightItem(chart.aek, args);
+				Assert.True(invalidated);
+				Bitmap bmp = PaintPanel(chart);
+				int series = chart.acd.SeriesColor(0).ToArgb() & 0xFFFFFF;
+				Assert.Equal(series, bmp.GetPixel(p.X, p.Y).ToArgb() & 0xFFFFFF);
+				Point other = BarCenter(chart, 2, 2.0);
+				Assert.NotEqual(series, bmp.GetPixel(other.X, other.Y).ToArgb() & 0xFFFFFF);
+			}
+		}
+
+		[Fact]
 		public void GetAxisLabelChangesTheLabelsDrawn()
 		{
 			using (Form form = new Form())
