@@ -166,7 +166,7 @@ namespace SysaVo.ChartFX.Tests
 		{
 			internal int Downs;
 			public void Attach(IContainerX chart) { }
-			public void InitializeCommands(ICommandBar commands) { }
+			public void InitializeCommands(object commands) { }
 			public bool OnMouseDown(MouseEventArgs e) { Downs++; return true; }
 			public bool OnMouseUp(MouseEventArgs e) { return false; }
 			public bool OnMouseMove(MouseEventArgs e) { return false; }
@@ -175,9 +175,12 @@ namespace SysaVo.ChartFX.Tests
 		[Fact]
 		public void AMouseExtensionGetsTheMouseThroughItsChannel()
 		{
+			// a caller's extension implements what the manager accepts
+			Assert.True(typeof(IExtensionX).IsPublic);
 			ExtensionManager manager = new ExtensionManager();
 			MouseExtension extension = new MouseExtension();
 			manager.Add(extension);
+			Assert.Equal(1, manager.Count);
 			MouseEventArgs e = new MouseEventArgs(MouseButtons.Left, 1, 3, 4, 0);
 			Assert.True(manager.InvokeExtensionMethod(TickKind.MouseX, IMouseXMethod.OnMouseDown, e));
 			Assert.False(manager.InvokeExtensionMethod(TickKind.MouseX, IMouseXMethod.OnMouseUp, e));

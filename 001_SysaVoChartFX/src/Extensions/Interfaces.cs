@@ -9,12 +9,13 @@ using SysaVo.ChartFX.Base;
 namespace SysaVo.ChartFX.Extensions
 {
 	/// <summary>
-	/// An extension attached to a chart; null detaches it. It may add its own commands.
+	/// An extension attached to a chart; null detaches it. It may add its own commands (it is
+	/// given the chart's command bar). A caller's extension implements it beside the hooks below.
 	/// </summary>
-	internal interface IExtensionX
+	public interface IExtensionX
 	{
 		void Attach(IContainerX chart);
-		void InitializeCommands(ICommandBar commands);
+		void InitializeCommands(object commands);
 	}
 
 	/// <summary>
