@@ -148,6 +148,19 @@ namespace SysaVo.ChartFX
 			RequestRepaint(true, true);
 		}
 
+		/// <summary>
+		/// The X and Y axes show the chart's X axis and Y axis menus, their commands checked as
+		/// the axis stands (UpdateAxisCommands pairs the main Y axis with the AxisXScroll commands).
+		/// </summary>
+		protected internal override int GetCmdMenu()
+		{
+			Chart chart = DisplayInfo.OwnerChart;
+			if (this != chart.ada && this != chart.adb)
+				return base.GetCmdMenu();
+			chart.ael.UpdateAxisCommands(chart.Commands, this == chart.ada);
+			return (int) (this == chart.ada ? CommandID.AxisY : CommandID.AxisX);
+		}
+
 		[NotifyParentProperty(true)]
 		[EldevexDescription("Axis.Interlaced")]
 		[DefaultValue(false)]

@@ -207,6 +207,22 @@ namespace SysaVo.ChartFX.Tests
 		}
 
 		[Fact]
+		public void ARightClickOnAnAxisShowsTheMenuOfThatAxis()
+		{
+			using (Chart chart = CoreTests.NewChart()) {
+				ICommandBar commands = chart.Commands;
+				foreach (Axis axis in new[] { chart.AxisX, chart.AxisY }) {
+					int menu = ((IUIObject) axis).GetCommandMenu(null, 0, 0);
+					Assert.NotEqual(-1, menu);
+					// its first item, Gridlines, handed on as the panel does: to the axis, then the chart
+					bool gridlines = axis.Gridlines;
+					((IUIObject) chart.aek).OnCommandEvent(null, new CommandsEventArgs(axis, commands[menu].SubCommandID[0], 0, 0, 0));
+					Assert.NotEqual(gridlines, axis.Gridlines);
+				}
+			}
+		}
+
+		[Fact]
 		public void TheGalleryMenuChecksTheOneGalleryInForce()
 		{
 			using (Chart chart = CoreTests.NewChart()) {
