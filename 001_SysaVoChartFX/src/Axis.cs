@@ -124,14 +124,15 @@ namespace SysaVo.ChartFX
 		}
 
 		/// <summary>
-		/// Shows only dMin..dMax; the next layout snaps the view to whole minor steps. Equal
-		/// limits zoom back out to the whole range.
+		/// Shows only dMin..dMax, given in the axis's direction (the higher first on an inverted
+		/// axis); the next layout snaps the view to whole minor steps. An empty range zooms back
+		/// out to the whole range: equal limits, or a click in zoom mode, which ZoomToTrackRect
+		/// snaps inward to whole categories (2.3 gives 3 to 2).
 		/// </summary>
 		public void Zoom(double dMin, double dMax)
 		{
-			if (dMin > dMax)
-				DrawingUtils.SwapDoubles(ref dMin, ref dMax);
-			if (dMin == dMax || scaledMin == double.MaxValue)
+			bool fInverted = IsInverted();
+			if (dMin == dMax || (dMin > dMax) != fInverted || scaledMin == double.MaxValue)
 			{
 				isScrolling = false;
 				firstLabelIndex = tickCount = 0;
@@ -141,9 +142,8 @@ namespace SysaVo.ChartFX
 			else
 			{
 				isScrolling = true;
-				bool fInverted = IsInverted();
-				visibleMin = ValueToScale(fInverted ? dMax : dMin);
-				visibleMax = ValueToScale(fInverted ? dMin : dMax);
+				visibleMin = ValueToScale(dMin);
+				visibleMax = ValueToScale(dMax);
 			}
 			RequestRepaint(true, true);
 		}

@@ -121,8 +121,13 @@ namespace SysaVo.ChartFX
 				chart.OnSetProp(SetPropFlag.General);
 				break;
 			case CommandID.Palette:
-				// zoom mode: the panel tracks a rectangle to zoom into while it is on
+				// zoom mode: the panel tracks a rectangle to zoom into while it is on; switched off,
+				// the axes show their whole range again
 				chart.abw = !chart.abw;
+				if (!chart.abw)
+					foreach (Axis axis in chart.adc)
+						if (axis != null)
+							axis.Zoom(0, 0);
 				if (cmd != null)
 					cmd.Checked = chart.abw;
 				((ICommandBar) chart.aeb).OnCommandChange(null, -1, -1, -1, -1);

@@ -67,9 +67,9 @@ namespace SysaVo.ChartFX
 		internal ChartLicense act;
 		// The bits that let the properties dialog offer 3D, rotation, the gallery, gridlines and the
 		// scale (min, max, step, log), and the commands (toolbar, menus) theirs: UpdateCommandStates
-		// and the right-click menus set each command's Enabled from them. GalleryGantt (8) is left
-		// out, the axes read that bit for their own use.
-		internal const ChartStyle DialogStyle = (ChartStyle) 0x2000 | ChartStyle.UseDefaultGalleryForSeries | ChartStyle.XY | ChartStyle.NoRange | ChartStyle.Stacked | ChartStyle.TickMarks | (ChartStyle) 0x2000000
+		// and the right-click menus set each command's Enabled from them. The axes read bit 8
+		// (GalleryGantt) too: a zoomed axis shows its scroll bar (AxisBase.ReservesLabelSpace).
+		internal const ChartStyle DialogStyle = (ChartStyle) 0x2000 | ChartStyle.UseDefaultGalleryForSeries | ChartStyle.XY | ChartStyle.NoRange | ChartStyle.Stacked | ChartStyle.TickMarks | (ChartStyle) 0x2000000 | ChartStyle.GalleryGantt
 			| ChartStyle.AllowEdit | ChartStyle.ScrollUp | ChartStyle.Periods3D | ChartStyle.Color | ChartStyle.LegendTitle | ChartStyle.GalleryExtended
 			| ChartStyle.Font | ChartStyle.SeriesTypeMixedProps | ChartStyle.AxisXLabelsProps | ChartStyle.ReverseSeriesData;
 		internal ChartStyle m_ChartStyle = DialogStyle;

@@ -383,6 +383,33 @@ namespace SysaVo.ChartFX.Tests
 		}
 
 		[Fact]
+		public void AZoomedAxisShowsItsScrollBarAndAClickOrTheZoomButtonEndsTheZoom()
+		{
+			using (Form form = new Form())
+			{
+				Chart chart = ChartOnForm(form);
+				Rectangle plot = (Rectangle) chart.acx.m_rcChart;
+				// a drag over the two middle bars, then a click on the second bar
+				chart.aek.ZoomToTrackRect(plot.Left + plot.Width / 4, plot.Top, plot.Left + plot.Width * 3 / 4, plot.Bottom);
+				PaintPanel(chart);
+				Assert.NotEqual(0, chart.AxisX.ScrollSize);
+				Assert.NotNull(chart.AxisX.scrollBar);
+				Point p = BarCenter(chart, 1, 2.0);
+				chart.aek.ZoomToTrackRect(p.X, p.Y, p.X, p.Y);
+				PaintPanel(chart);
+				Assert.Equal(0, chart.AxisX.ScrollSize);
+				// zoomed in zoom mode, the zoom button switched off
+				chart.ael.OnCommand(null, new CommandsEventArgs((int) CommandID.Palette, 0));
+				chart.aek.ZoomToTrackRect(plot.Left + plot.Width / 4, plot.Top, plot.Left + plot.Width * 3 / 4, plot.Bottom);
+				PaintPanel(chart);
+				Assert.NotEqual(0, chart.AxisX.ScrollSize);
+				chart.ael.OnCommand(null, new CommandsEventArgs((int) CommandID.Palette, 0));
+				Assert.False(chart.abw);
+				Assert.Equal(0, chart.AxisX.ScrollSize);
+			}
+		}
+
+		[Fact]
 		public void GetAxisLabelChangesTheLabelsDrawn()
 		{
 			using (Form form = new Form())
