@@ -167,7 +167,7 @@ namespace SysaVo.ChartFX.Tests
 		{
 			internal int Downs;
 			public void Attach(IContainerX chart) { }
-			public void InitializeCommands(ICommandBar commands) { }
+			public void InitializeCommands(object commands) { }
 			public bool OnMouseDown(MouseEventArgs e) { Downs++; return true; }
 			public bool OnMouseUp(MouseEventArgs e) { return false; }
 			public bool OnMouseMove(MouseEventArgs e) { return false; }
@@ -176,9 +176,12 @@ namespace SysaVo.ChartFX.Tests
 		[Fact]
 		public void AMouseExtensionGetsTheMouseThroughItsChannel()
 		{
+			// a caller's extension implements what the manager accepts
+			Assert.True(typeof(IExtensionX).IsPublic);
 			ExtensionManager manager = new ExtensionManager();
 			MouseExtension extension = new MouseExtension();
 			manager.Add(extension);
+			Assert.Equal(1, manager.Count);
 			MouseEventArgs e = new MouseEventArgs(MouseButtons.Left, 1, 3, 4, 0);
 			Assert.True(manager.InvokeExtensionMethod(TickKind.MouseX, IMouseXMethod.OnMouseDown, e));
 			Assert.False(manager.InvokeExtensionMethod(TickKind.MouseX, IMouseXMethod.OnMouseUp, e));
@@ -201,6 +204,22 @@ namespace SysaVo.ChartFX.Tests
 				Assert.True(commands[(int) CommandID.SeriesTypeMixedProps].Enabled);
 				Assert.True(commands[(int) CommandID.SeriesTypeMixedProps].Checked);
 				Assert.True(commands[(int) CommandID.GalleryStacked].Enabled);
+			}
+		}
+
+		[Fact]
+		public void ARightClickOnAnAxisShowsTheMenuOfThatAxis()
+		{
+			using (Chart chart = CoreTests.NewChart()) {
+				ICommandBar commands = chart.Commands;
+				foreach (Axis axis in new[] { chart.AxisX, chart.AxisY }) {
+					int menu = ((IUIObject) axis).GetCommandMenu(null, 0, 0);
+					Assert.NotEqual(-1, menu);
+					// its first item, Gridlines, handed on as the panel does: to the axis, then the chart
+					bool gridlines = axis.Gridlines;
+					((IUIObject) chart.aek).OnCommandEvent(null, new CommandsEventArgs(axis, commands[menu].SubCommandID[0], 0, 0, 0));
+					Assert.NotEqual(gridlines, axis.Gridlines);
+				}
 			}
 		}
 

@@ -426,14 +426,65 @@ namespace SysaVo.ChartFX.Tests
 			{
 				Chart chart = ChartOnForm(form);
 				GetTipEventArgs got = null;
-				chart.GetTip += (s, e) => { got = e; e.Text = "bar " + e.Point; };
+				string asked = null;
+				chart.GetTip += (s, e) => { got = e; asked = e.Text; e.Text = "bar " + e.Point; };
 				Point p = BarCenter(chart, 1, 2.0);
 				string tip = null;
 				bool hit = ((IHitTester) chart.aek).HitTest2(p, ref tip);
 				Assert.True(hit);
 				Assert.NotNull(got);
 				Assert.Equal(1, got.Point);
+				// the point's own tip (its value) comes with the event
+				Assert.Equal("8.00", asked);
 				Assert.Equal("bar 1", tip);
+			}
+		}
+
+		[Fact]
+		public void AHighlightedBarIsRepaintedWithTheOthersDimmed()
+		{
+			using (Form form = new Form())
+			{
+				Chart chart = ChartOnForm(form);
+				bool invalidated = false;
+				chart.aek.Invalidated += (s, e) => invalidated = true;
+				Point p = BarCenter(chart, 1, 2.0);
+				HighlightEventArgs args = new HighlightEventArgs();
+				Assert.True(((IHighlightSource) chart.aek).IsHighlight(p, args));
+				chart.HighlightSettings.HighlightItem(chart.aek, args);
+				Assert.True(invalidated);
+				Bitmap bmp = PaintPanel(chart);
+				int series = chart.acd.SeriesColor(0).ToArgb() & 0xFFFFFF;
+				Assert.Equal(series, bmp.GetPixel(p.X, p.Y).ToArgb() & 0xFFFFFF);
+				Point other = BarCenter(chart, 2, 2.0);
+				Assert.NotEqual(series, bmp.GetPixel(other.X, other.Y).ToArgb() & 0xFFFFFF);
+			}
+		}
+
+		[Fact]
+		public void AZoomedAxisShowsItsScrollBarAndAClickOrTheZoomButtonEndsTheZoom()
+		{
+			using (Form form = new Form())
+			{
+				Chart chart = ChartOnForm(form);
+				Rectangle plot = (Rectangle) chart.acx.m_rcChart;
+				// a drag over the two middle bars, then a click on the second bar
+				chart.aek.ZoomToTrackRect(plot.Left + plot.Width / 4, plot.Top, plot.Left + plot.Width * 3 / 4, plot.Bottom);
+				PaintPanel(chart);
+				Assert.NotEqual(0, chart.AxisX.ScrollSize);
+				Assert.NotNull(chart.AxisX.scrollBar);
+				Point p = BarCenter(chart, 1, 2.0);
+				chart.aek.ZoomToTrackRect(p.X, p.Y, p.X, p.Y);
+				PaintPanel(chart);
+				Assert.Equal(0, chart.AxisX.ScrollSize);
+				// zoomed in zoom mode, the zoom button switched off
+				chart.ael.OnCommand(null, new CommandsEventArgs((int) CommandID.Palette, 0));
+				chart.aek.ZoomToTrackRect(plot.Left + plot.Width / 4, plot.Top, plot.Left + plot.Width * 3 / 4, plot.Bottom);
+				PaintPanel(chart);
+				Assert.NotEqual(0, chart.AxisX.ScrollSize);
+				chart.ael.OnCommand(null, new CommandsEventArgs((int) CommandID.Palette, 0));
+				Assert.False(chart.abw);
+				Assert.Equal(0, chart.AxisX.ScrollSize);
 			}
 		}
 

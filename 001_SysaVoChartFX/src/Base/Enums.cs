@@ -487,24 +487,27 @@ namespace SysaVo.ChartFX.Base
 		LegendPointText = 8192,
 		LegendSeriesPointText = 16384,
 		Series = 2,
-		DataPoint = 4,
-		PointAttr = 512,
+		DataPoint = 8,
+		PointAttr = 64,
 		Queued = 32768,
-		RefreshData = 65536,
-		RefreshDataPoint = 131072,
-		RefreshSeries = 262144,
+		// what a Highlighted event reports changed (HighlightSettings: refresh, point, series)
+		RefreshData = 4096,
+		RefreshDataPoint = 512,
+		RefreshSeries = 1024,
 		ClearPoint = 524288,
 		ClearSeries = 1048576,
 		Legend = 256,
 		ShowUserLegend = 1024,
 		NONE = 0,
-		ModeEnabled = 2097152,
+		// the highlight's mode as HighlightSettings keeps it and the painters read it: active, its
+		// scope (a series, a point in every series, a data point, point attributes), dimmed
+		ModeEnabled = Active,
 		ModeNone = 0,
-		ModeDimNonHighlight = 4194304,
-		ModeAttribute = 8388608,
-		ModePoint = 16777216,
-		ModeSerie = 33554432,
-		ModeCluster = 67108864,
+		ModeDimNonHighlight = 16,
+		ModeAttribute = PointAttr,
+		ModePoint = 4,
+		ModeSerie = DataPoint,
+		ModeCluster = Series,
 		PointSel = 134217728,
 		PanelSel = 268435456,
 	}
@@ -877,19 +880,23 @@ namespace SysaVo.ChartFX.Base
 		Markers = IgnoreWrap,
 	}
 
+	/// <summary>
+	/// The two strings an IUIObject answers: its text (the tooltip) and its id (the postback id);
+	/// the spellings different files use for one share its value.
+	/// </summary>
 	public enum UIString
 	{
 		Type = 0,
 		Idname = 1,
-		DataLabelName = 2,
-		DataElementName = 3,
-		ToolTip = 4,
-		Text = 5,
-		Id = 6,
-		InfoText = 7,
-		PostbackId = 8,
-		NULL = 9,
-		TYPENAME = 10,
+		DataLabelName = 0,
+		DataElementName = 1,
+		ToolTip = 0,
+		Text = 0,
+		Id = 1,
+		InfoText = 0,
+		PostbackId = 1,
+		NULL = 0,
+		TYPENAME = 1,
 	}
 
 	public enum UITrackDirection
