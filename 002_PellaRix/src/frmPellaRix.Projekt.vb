@@ -87,8 +87,8 @@ Partial Public Class frmPellaRix
     ''' Projektdatei anlegen oder öffnen. Eine neue oder leere Datei wird mit der jetzigen
     ''' Auswertung angelegt (ProjektSpeichern). Eine vorhandene wird gelesen (Aufbau bei
     ''' ProjektSpeichern): Verluste, Modul, Inverter, Strings, Module je String und Kennlinie
-    ''' (strdyneta, die eta_frm beim Öffnen übernimmt), Aufstellung und Inverterkennlinie; dann wird
-    ''' die Messdatei eingelesen wie nach btnMesswerte_einlesen, über tmrStartLaden.
+    ''' (strdyneta, über eta_frm mit der Anordnung angewandt), Aufstellung und Inverterkennlinie;
+    ''' dann wird die Messdatei eingelesen wie nach btnMesswerte_einlesen, über tmrStartLaden.
     ''' </summary>
     Sub Projekt_erstellen(ByVal strDatei As String)
         dateiProjekt = strDatei
@@ -104,13 +104,19 @@ Partial Public Class frmPellaRix
 
         Dim parameter As String() = strProjekt.Split(CType(";", Char))
         Try
-            ' Über Text, wie Vergleich2prjladen: die ValueChanged-Handler der Verluste 2 bis 6 lesen
-            ' Text, den ein gesetzter Value erst nach dem Ereignis nachführt.
+            ' Erst Text, wie Vergleich2prjladen: die ValueChanged-Handler der Verluste 2 bis 6 lesen
+            ' Text, den ein gesetzter Value erst nach dem Ereignis nachführt. Dann Value: gesetzten
+            ' Text übernimmt das Feld nicht immer (nach einer Eingabe nicht), Value samt Ereignis schon.
             tboVerlust1.Text = CStr(CDec(CDbl(parameter(1))))
             tboVerlust2.Text = CStr(CDec(CDbl(parameter(2))))
             tboVerlust4.Text = CStr(CDec(CDbl(parameter(3))))
             tboVerlust5.Text = CStr(CDec(CDbl(parameter(4))))
             tboVerlust6.Text = CStr(CDec(CDbl(parameter(5))))
+            tboVerlust1.Value = CDec(CDbl(parameter(1)))
+            tboVerlust2.Value = CDec(CDbl(parameter(2)))
+            tboVerlust4.Value = CDec(CDbl(parameter(3)))
+            tboVerlust5.Value = CDec(CDbl(parameter(4)))
+            tboVerlust6.Value = CDec(CDbl(parameter(5)))
 
             Dim db As New datenbank()
             db.NameSuchen(parameter(6))
@@ -129,6 +135,15 @@ Partial Public Class frmPellaRix
                 boolerweitereModule = True
             Else
                 boolerweitereModule = False
+            End If
+            If parameter(10) <> "" Then
+                ' Kennlinie (200 Stufen) und Anordnung anwenden wie "Übernehmen" in eta_frm
+                ' (Button1_Click), das strdyneta beim Laden liest.
+                ReDim dbldyneta(199)
+                Dim frmKennlinie As New eta_frm()
+                frmKennlinie.Show()
+                frmKennlinie.Button1.Enabled = True
+                frmKennlinie.Button1.PerformClick()
             End If
 
             If parameter.Length > 18 Then

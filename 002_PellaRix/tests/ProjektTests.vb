@@ -42,6 +42,8 @@ Public Class ProjektTests
         intmodulanzahl = 1
         f.radAuf3cmneu.Checked = True
         f.intAufstellung = 0
+        ' Wie nach einem Neustart: die Kennlinie hat ihre 2 Anfangsstufen.
+        ReDim dbldyneta(1)
         f.table.Rows.Clear()
         f.strDateiname = ""
         f.einlesenOK = False
@@ -55,6 +57,15 @@ Public Class ProjektTests
             Dim sld As String = DialogBediener14.Messdatei("Vergleich1.sld", ordner)
             b.Einlesen(f, sld)
             Einstellen(f)
+            ' Wie ein Benutzer: Register Wechselrichter (200 Stufen der Kennlinie), "Übernehmen" in
+            ' eta_frm (Kennlinie und Anordnung), berechnen.
+            f.Register.SelectedIndex = 3
+            Dim eta As New eta_frm()
+            eta.Show()
+            eta.Button1.PerformClick()
+            DialogBediener14.Klick(f, "btnBerechnung_Click_1")
+            Dim pmpp As Double = CDbl(f.table.Rows(75)("Pmpp"))
+            Assert.True(pmpp > 1000)
 
             ' "Projekt öffnen" mit einem neuen Namen legt das Projekt an.
             Dim prj As String = Path.Combine(ordner, "anlage.prj")
@@ -63,8 +74,10 @@ Public Class ProjektTests
             Assert.True(File.Exists(prj))
 
             Verstellen(f)
+            ' Wie ein Benutzer im Register Berechnung einen Verlust eintippt.
+            f.tboVerlust2.Text = "3"
 
-            ' Und öffnet es wieder.
+            ' Und öffnet es wieder; berechnet wie vor dem Speichern.
             b.Datei(f.OpenProjekt, prj)
             DialogBediener14.Klick(f, "btnproopen_Click")
             Assert.True(DialogBediener14.Warten(Function() f.einlesenOK AndAlso Not f.tmrStartLaden.Enabled), String.Join(" | ", b.Meldungen))
@@ -72,7 +85,7 @@ Public Class ProjektTests
             Assert.Equal(sld, f.strDateiname)
             Assert.Equal(660, f.table.Rows.Count)
             Assert.Equal("SW 235P", modulname)
-            Assert.Equal(29.6, dblmodulUmpp)
+            Assert.Equal(29.6 * 5, dblmodulUmpp, 6)
             Assert.Equal("IV 3000", strInvNAme)
             Assert.Equal(2.5D, f.tboVerlust1.Value)
             Assert.Equal(1D, f.tboVerlust2.Value)
@@ -86,6 +99,9 @@ Public Class ProjektTests
             Assert.True(f.radAUFfrei.Checked)
             Assert.Equal(-0.08, f.intAufstellung)
             Assert.Equal(prj, f.dateiProjekt)
+            DialogBediener14.Klick(f, "btnBerechnung_Click_1")
+            Assert.Equal(pmpp, CDbl(f.table.Rows(75)("Pmpp")), 6)
+            Assert.Empty(b.Meldungen)
         End Using
     End Sub
 
