@@ -816,12 +816,12 @@ Public Class eta_frm
         Try
             NumericMn.Value = strKennlinieArray(4)
         Catch ex As Exception
-            NumericMn.Value = 0
+            NumericMn.Value = 1
         End Try
         Try
             NumericSn.Value = strKennlinieArray(5)
         Catch ex As Exception
-            NumericSn.Value = 0
+            NumericSn.Value = 1
         End Try
 
         sr.Close()

@@ -106,6 +106,26 @@ Public Class ProjektTests
     End Sub
 
     ''' <summary>
+    ''' Eine Datei, die keine Kennlinie ist, in "Kennlinie laden" von eta_frm: die Meldung im
+    ''' Fenster, ein Modul in einem String, das Programm läuft weiter.
+    ''' </summary>
+    <Fact>
+    Public Sub KeineKennlinieLaedtMitMeldung()
+        Dim f As frmPellaRix = DialogBediener14.Hauptfenster()
+        Dim ordner As String = DialogBediener14.Arbeitsordner()
+        Using b As New DialogBediener14()
+            Einstellen(f)
+            Dim eta As New eta_frm()
+            eta.Show()
+            b.Datei(eta.openKennliniedlg, DialogBediener14.Messdatei("Vergleich1.sld", ordner))
+            DialogBediener14.Klick(eta, "btnKennlinie_laden_Click")
+            Assert.Equal(1D, eta.NumericMn.Value)
+            Assert.Equal(1D, eta.NumericSn.Value)
+            eta.Close()
+        End Using
+    End Sub
+
+    ''' <summary>
     ''' Eine Vorgabekennlinie (Zeile 2 der Tabelle in eta_frm) kommt als Vorgabe zurück, nicht als
     ''' benutzerdefinierte; ohne Messdatei wird nichts eingelesen.
     ''' </summary>
