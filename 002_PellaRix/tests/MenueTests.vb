@@ -84,6 +84,8 @@ Public Class MenueTests
             haupt.Show()
             Testumgebung.StartbildschirmAbwarten()
         End Using
+        ' Eine früher geladene Messung: die zusammengefügte ersetzt sie.
+        haupt.leseDatei(datei2)
         Using bediener As New Dialogbediener("Save", "Yes")
             GetType(frmdateinanhängen).GetMethod("btnverbinden_Click", BindingFlags.NonPublic Or BindingFlags.Instance).Invoke(frm, {frm.btnverbinden, EventArgs.Empty})
             ' "Laden" gibt die geschriebene Datei an das Hauptfenster, dessen Leser sie liest
@@ -94,6 +96,8 @@ Public Class MenueTests
         End Using
         Assert.Equal(New DateTime(2026, 2, 5, 23, 0, 0), haupt.startZeit)
         Assert.Equal(New DateTime(2026, 2, 6), haupt.endedat)
+        Assert.Equal(181, haupt.table.Rows.Count)
+        Assert.Equal(New DateTime(2026, 2, 5, 23, 0, 0), haupt.smaltable.DefaultView(0)("Zeit"))
 
         Dim zeilen() As String = File.ReadAllLines(ziel & ".sld")
         Assert.Equal(24 + 180, zeilen.Length)
@@ -118,21 +122,29 @@ Public Class MenueTests
         frm.txtmin.Text = "30"
         frm.cbüberschreiben.Checked = True
         Dim zeilen() As String
-        Using bediener As New Dialogbediener("No")
-            frm.btnübernehmen.PerformClick()
-            Assert.Equal({res.Read_ResX("de", 378)}, bediener.Texte.ToArray())
-            zeilen = File.ReadAllLines(datei)
-        End Using
-        Dim haupt As New frmPellaRix()
+        Dim haupt As frmPellaRix = PellaRix.My.MyProject.Forms.frmPellaRix
         Using bediener As New Dialogbediener()
             haupt.Show()
             Testumgebung.StartbildschirmAbwarten()
         End Using
+        ' Eine früher geladene Messung: die geänderte ersetzt sie.
+        Dim frueher As String = Temporaer("frueher.sld")
+        SldSchreiben(frueher, "121234", New DateTime(2026, 1, 10, 8, 0, 0), 6, 30)
+        haupt.leseDatei(frueher)
+        Using bediener As New Dialogbediener("Yes")
+            frm.btnübernehmen.PerformClick()
+            Assert.Equal({res.Read_ResX("de", 378)}, bediener.Texte.ToArray())
+            zeilen = File.ReadAllLines(datei)
+        End Using
+        ' "Ja" gibt die Datei an das Hauptfenster, dessen Leser sie liest
+        haupt.tmrStartLaden.Enabled = False
+        Assert.Equal(datei, haupt.strDateiname)
         Using bediener As New Dialogbediener()
             haupt.leseDatei(datei)
             Assert.Equal(New DateTime(2026, 3, 9, 22, 30, 0), haupt.startZeit)
             Assert.Equal(New DateTime(2026, 3, 10), haupt.endedat)
         End Using
+        Assert.Equal(21, haupt.table.Rows.Count)
         Assert.Equal(24 + 20, zeilen.Length)
         Assert.Equal(New DateTime(2026, 3, 9, 22, 30, 0), CDate(zeilen(8).Substring(6) & " " & zeilen(9).Substring(5)))
         ' 20 Werte zu 6 Minuten: zwei Stunden später, am nächsten Tag
