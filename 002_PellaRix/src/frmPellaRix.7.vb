@@ -260,7 +260,7 @@ Partial Public Class frmPellaRix
                 pbdateiladen.Value = CInt(rowNummer / zählen) * 1000
 
                 If intervall = 60 Then
-                    If Format(row("Zeit"), "HH") = "00" Or Len(CStr(row("Zeit"))) < 11 Then
+                    If rowNummer > 1 And (Format(row("Zeit"), "HH") = "00" Or Len(CStr(row("Zeit"))) < 11) Then
                         ' tagesbedingung(n) holds the row number where day n+1 begins, and
                         ' datum(n+1) holds its time, so datum always has one more filled entry
                         ' than tagesbedingung.
@@ -274,7 +274,7 @@ Partial Public Class frmPellaRix
                     ' With 6-minute steps, exactly one sample per day falls into the six minutes
                     ' 00:00 to 00:05, whatever minute the recording started on, so each day is
                     ' counted once.
-                    If Format(row("Zeit"), "HH:mm") = "00:00" Or Format(row("Zeit"), "HH:mm") = "00:01" Or Format(row("Zeit"), "HH:mm") = "00:02" Or Format(row("Zeit"), "HH:mm") = "00:03" Or Format(row("Zeit"), "HH:mm") = "00:04" Or Format(row("Zeit"), "HH:mm") = "00:05" Or Len(CStr(row("Zeit"))) < 11 Then
+                    If rowNummer > 1 And (Format(row("Zeit"), "HH:mm") = "00:00" Or Format(row("Zeit"), "HH:mm") = "00:01" Or Format(row("Zeit"), "HH:mm") = "00:02" Or Format(row("Zeit"), "HH:mm") = "00:03" Or Format(row("Zeit"), "HH:mm") = "00:04" Or Format(row("Zeit"), "HH:mm") = "00:05" Or Len(CStr(row("Zeit"))) < 11) Then
 
                         tagesbedingung(dayCounter) = row("Nummer")
                         datum(dayCounter + 1) = t
@@ -283,7 +283,7 @@ Partial Public Class frmPellaRix
                     End If
                 End If
                 If intervall = 1 Then
-                    If Format(row("Zeit"), "HH:mm") = "00:00" Or Len(CStr(row("Zeit"))) < 11 Then
+                    If rowNummer > 1 And (Format(row("Zeit"), "HH:mm") = "00:00" Or Len(CStr(row("Zeit"))) < 11) Then
                         tagesbedingung(dayCounter) = row("Nummer")
                         datum(dayCounter + 1) = t
                         dayCounter = dayCounter + 1
@@ -292,7 +292,7 @@ Partial Public Class frmPellaRix
 
                 If intervall = 10 Then
 
-                    If Format(row("Zeit"), "HH:mm:ss") = "00:00:00" Or Len(CStr(row("Zeit"))) < 11 Then
+                    If rowNummer > 1 And (Format(row("Zeit"), "HH:mm:ss") = "00:00:00" Or Len(CStr(row("Zeit"))) < 11) Then
                         tagesbedingung(dayCounter) = row("Nummer")
                         datum(dayCounter + 1) = t
                         dayCounter = dayCounter + 1

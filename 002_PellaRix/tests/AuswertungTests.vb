@@ -144,6 +144,29 @@ Public Class AuswertungTests
     End Sub
 
     ''' <summary>
+    ''' Eine Messung ab 00:00: Zeile 1 ist keine Tagesgrenze, die erste Seite zeigt den ersten Tag.
+    ''' </summary>
+    <Fact>
+    Public Sub MessungAbMitternachtZeigtDenErstenTag()
+        Dim datei As String = Path.Combine(Path.GetTempPath(), "mitternacht_" & Guid.NewGuid().ToString("N") & ".sld")
+        Dim zeilen() As String = File.ReadAllLines(Messdatei())
+        zeilen(9) = "Zeit" & vbTab & "00:00"
+        zeilen(12) = "Datum" & vbTab & "11.06.2026"
+        zeilen(13) = "Zeit" & vbTab & "23:54"
+        File.WriteAllLines(datei, zeilen)
+        Try
+            Dim f As frmPellaRix = Hauptfenster()
+            f.leseDatei(datei)
+            Assert.Equal(1L, f.dayCounter)
+            Assert.Equal(241L, f.tagesbedingung(0))
+            Assert.Equal(240, f.smaltable.DefaultView.Count)
+            Assert.Equal(New DateTime(2026, 6, 10, 0, 0, 0), f.smaltable.DefaultView(0)("Zeit"))
+        Finally
+            File.Delete(datei)
+        End Try
+    End Sub
+
+    ''' <summary>
     ''' Zwei Zeilen von Hand gerechnet (Aufstellung frei hinterlüftet 0.08, Verluste 10 %):
     ''' Tmod = (Tmes + 100) * (1 + 0.08 * Ptot / 1000) - 100,
     ''' eta = dbldyneta((Ptot - 5) / 5), Umpp = eta / 100 * 300 + (-0.4 / 100 * 300) * (Tmes - 25),
