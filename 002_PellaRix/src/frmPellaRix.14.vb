@@ -221,7 +221,8 @@ Partial Public Class frmPellaRix
 
     ''' <summary>
     ''' The project line is split on ";". Field 0 is the data file, 1 to 5 are the loss values, 6 is
-    ''' the module name and 7 the inverter name. Fields 8, 9 and 11 to 13 build strdyneta.
+    ''' the module name and 7 the inverter name. Fields 8, 9 and 11 to 13 build strdyneta; 8 times 9
+    ''' is the module count.
     ''' </summary>
     Public Sub Vergleich1prjladen(ByVal Dateiname As String)
         Dim dateistream As FileStream = New IO.FileStream(Dateiname, IO.FileMode.OpenOrCreate, IO.FileAccess.Read)
@@ -247,6 +248,7 @@ Partial Public Class frmPellaRix
         tboVerlust5.Value = CDec(CDbl(parameter(4)))
         tboVerlust6.Value = CDec(CDbl(parameter(5)))
         strdyneta = "B;" & CInt(parameter(11)) & ";" & CInt(parameter(12)) & ";" & CInt(parameter(13)) & ";" & CInt(parameter(9)) & ";" & CInt(parameter(8))
+        intmodulanzahl = CInt(parameter(8)) * CInt(parameter(9))
         intAufstellung = CInt(parameter(13))
         Dim tmp1 As String = parameter(6)
         Dim tmp2 As String = parameter(7)

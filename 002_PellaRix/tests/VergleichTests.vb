@@ -80,8 +80,11 @@ Public Class VergleichTests
             intmodulanzahl = 1
             intAnzModulString = 1
             intAnzString = 1
+            boolerweitereModule = False
             f.dateiProjekt = Path.Combine(ordner, "anlage.prj")
             f.ProjektSpeichern()
+            ' Wie nach einem Neustart: die Modulanzahl kommt aus dem Projekt.
+            intmodulanzahl = 0
 
             b.Datei(f.OpenFileDialog1, f.dateiProjekt)
             DialogBediener14.Klick(f, "btnvergleichDatei1_Click")
