@@ -394,7 +394,7 @@ Partial Public Class frmPellaRix
 
             For Each oRow_qq In table.Rows
                 If Me.Wertefortschritt.Value = Me.Wertefortschritt.Maximum - 1 Then Me.Wertefortschritt.Value = 0 Else Me.Wertefortschritt.Value = Me.Wertefortschritt.Value + 1
-                csvstring = oRow_qq("Nummer") & ";" & oRow_qq("Zeit") & ";" & oRow_qq("Ptot") & ";" & oRow_qq("Tmes") & ";" & oRow_qq("Tmod") & ";" & oRow_qq("Pmpp") & ";" & oRow_qq("Umpp") & ";" & oRow_qq("Impp") & ";" & oRow_qq("Eta") & ";" & oRow_qq("Pmppv") & ";" & oRow_qq("Ftmes") & ";" & oRow_qq("Ftmod")
+                csvstring = oRow_qq("Nummer") & ";" & oRow_qq("Zeit") & ";" & oRow_qq("Ptot") & ";" & oRow_qq("Tmes") & ";" & oRow_qq("Tmod") & ";" & oRow_qq("Umpp") & ";" & oRow_qq("Impp") & ";" & oRow_qq("Pmpp") & ";" & oRow_qq("Pmppv")
 
                 If language.Equals("gb") Then
                     csvstring = csvstring.Replace(".", ",")

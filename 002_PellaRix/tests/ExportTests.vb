@@ -181,6 +181,33 @@ Public Class ExportTests
         End Using
     End Sub
 
+    ''' <summary>
+    ''' Nach dem Berechnen nennt der Kopf der CSV die Spalten jeder Zeile, in ihrer Reihenfolge.
+    ''' </summary>
+    <Fact>
+    Public Sub BerechneteCsvPasstZumKopf()
+        Dim f As frmPellaRix = DialogBediener14.Hauptfenster()
+        Dim ordner As String = DialogBediener14.Arbeitsordner()
+        Using b As New DialogBediener14()
+            b.Einlesen(f, DialogBediener14.Messdatei("Vergleich1.sld", ordner))
+            Dim db As New datenbank()
+            db.NameSuchen("SW 235P")
+            f.Register.SelectedIndex = 3
+            DialogBediener14.Klick(f, "btnBerechnung_Click_1")
+            Assert.True(f.berechnetOK)
+            f.cbcsv.Checked = True
+            f.cbxml.Checked = False
+            f.cbexcel.Checked = False
+            b.Datei(f.SaveTableDlg, Path.Combine(ordner, "lauf.xls"))
+            DialogBediener14.Klick(f, "btnexport_Click")
+            Dim csv() As String = File.ReadAllLines(Path.Combine(ordner, "lauf.csv"))
+            Dim ab As Integer = Array.FindIndex(csv, Function(z) z.StartsWith("Nr.;"))
+            Assert.Equal("Nr.;Zeit;Ptot [W/m2];Tmes [C];Tmod [C];Umpp [V];Impp [A];Pmpp [W];Pout [W]", csv(ab))
+            Dim r As DataRow = f.table.Rows(100)
+            Assert.Equal(String.Join(";", r("Nummer"), CStr(r("Zeit")), r("Ptot"), r("Tmes"), r("Tmod"), r("Umpp"), r("Impp"), r("Pmpp"), r("Pmppv")), csv(ab + 1 + 100))
+        End Using
+    End Sub
+
     <Fact>
     Public Sub ExportInGesperrtenOrdnerZeigtDieMeldung()
         Dim f As frmPellaRix = DialogBediener14.Hauptfenster()
