@@ -497,9 +497,9 @@ Partial Public Class SLMRead
                                     endminute = timestamp.Substring(8, 2)
                                     endsekunde = timestamp.Substring(10, 2)
                                     enddatum = endTage & "." & endmonat & "." & endjahr
-                                    zeit = endstunde & ":" & endminute
+                                    zeit = endstunde & ":" & endminute & ":" & endsekunde
                                     ' The string is converted to DateTime using the current
-                                    ' culture's date format; the seconds are not used.
+                                    ' culture's date format.
                                     startdatum = enddatum & " " & zeit ' in allen lese formaten Notwendig
 
                                     If boolrb = True And r > 0 Then

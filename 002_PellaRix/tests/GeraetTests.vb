@@ -139,6 +139,26 @@ Public Class GeraetTests
         End Using
     End Sub
 
+    ''' <summary>
+    ''' Ringspeicher mit 10 Sekunden: der Start liegt vier Intervalle vor dem #T, auf die Sekunde.
+    ''' </summary>
+    <Fact>
+    Public Sub RingspeicherMitZehnSekundenBeginntAufDieSekunde()
+        Dim tabelle As New DataTable()
+        tabelle.Columns.Add("strEingelesen", GetType(String))
+        For Each zeile As String In Ringzeilen
+            tabelle.Rows.Add(zeile.Replace("#I00601", "#I00A04").Replace("#T150126082400", "#T150126080040") & vbCr)
+        Next
+        Using m As New Meldungen()
+            Dim f As SLMRead = Lesefenster()
+            f.filename = Path.Combine(Ordner(), "ring10.sld")
+            f.auswerten(tabelle, 115200)
+            Aufraeumen()
+            Assert.Empty(m.Texte)
+            Assert.Equal(New DateTime(2026, 1, 15, 8, 0, 0), f.startdatum)
+        End Using
+    End Sub
+
     <Fact>
     Public Sub DtauswertenNimmtDieZeilenAusDerTelDatei()
         Dim dir As String = Ordner()
