@@ -788,9 +788,9 @@ Public Class eta_frm
         End With
         fs = New FileStream(strDateiName, FileMode.Open, FileAccess.Read)
         sr = New StreamReader(fs)
-        ' Only the first line of the file is read.
+        ' Only the first line of the file is read; Split gives an empty file one empty field.
         strKennlinieLesen = sr.ReadLine
-        strKennlinieArray = strKennlinieLesen.Split(";"c)
+        strKennlinieArray = Split(strKennlinieLesen, ";")
         Try
             ' Formloaded is 2 here, so each assignment fires its handler, which clamps Min and Max
             ' against each other and rebuilds the curve. Setting Max before Min ends on the stored

@@ -106,11 +106,11 @@ Public Class ProjektTests
     End Sub
 
     ''' <summary>
-    ''' Eine Datei, die keine Kennlinie ist, in "Kennlinie laden" von eta_frm: die Meldung im
-    ''' Fenster, ein Modul in einem String, das Programm läuft weiter.
+    ''' Eine Datei, die keine Kennlinie ist, in "Kennlinie laden" von eta_frm: ein Modul in einem
+    ''' String, das Programm läuft weiter.
     ''' </summary>
     <Fact>
-    Public Sub KeineKennlinieLaedtMitMeldung()
+    Public Sub KeineKennlinieLaesstDasProgrammLaufen()
         Dim f As frmPellaRix = DialogBediener14.Hauptfenster()
         Dim ordner As String = DialogBediener14.Arbeitsordner()
         Using b As New DialogBediener14()
@@ -121,6 +121,11 @@ Public Class ProjektTests
             DialogBediener14.Klick(eta, "btnKennlinie_laden_Click")
             Assert.Equal(1D, eta.NumericMn.Value)
             Assert.Equal(1D, eta.NumericSn.Value)
+            ' Eine leere Datei ebenso.
+            File.WriteAllText(Path.Combine(ordner, "leer.mkl"), "")
+            b.Datei(eta.openKennliniedlg, Path.Combine(ordner, "leer.mkl"))
+            DialogBediener14.Klick(eta, "btnKennlinie_laden_Click")
+            Assert.Equal(1D, eta.NumericMn.Value)
             eta.Close()
         End Using
     End Sub
