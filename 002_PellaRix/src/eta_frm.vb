@@ -788,9 +788,9 @@ Public Class eta_frm
         End With
         fs = New FileStream(strDateiName, FileMode.Open, FileAccess.Read)
         sr = New StreamReader(fs)
-        ' Only the first line of the file is read.
+        ' Only the first line of the file is read; Split gives an empty file one empty field.
         strKennlinieLesen = sr.ReadLine
-        strKennlinieArray = strKennlinieLesen.Split(";"c)
+        strKennlinieArray = Split(strKennlinieLesen, ";")
         Try
             ' Formloaded is 2 here, so each assignment fires its handler, which clamps Min and Max
             ' against each other and rebuilds the curve. Setting Max before Min ends on the stored
@@ -816,12 +816,12 @@ Public Class eta_frm
         Try
             NumericMn.Value = strKennlinieArray(4)
         Catch ex As Exception
-            NumericMn.Value = 0
+            NumericMn.Value = 1
         End Try
         Try
             NumericSn.Value = strKennlinieArray(5)
         Catch ex As Exception
-            NumericSn.Value = 0
+            NumericSn.Value = 1
         End Try
 
         sr.Close()
