@@ -56,8 +56,9 @@ namespace SysaVo.ChartFX
 			bool bStacked = chart.ade.m_nStacked != Stacked.None && (m_dwTypeProp & GalleryProp.SupportStacked) != 0;
 			bool bSides = (m_dwTypeProp & GalleryProp.Bar) != 0 && (m_dwTypeProp & GalleryProp.NoSideBySide) == 0 && !bStacked && !m_bMultiStacked;
 			bool bCluster = chart.Cluster && chart.Chart3D;
-			// a surface's series are rows in depth, whatever Cluster says
-			m_nDepth = bSides && bCluster || (m_dwTypeProp & GalleryProp.MultiCluster) != 0 ? nClusters : 1;
+			// a surface's series are rows in depth, whatever Cluster says (a pyramid's, without axes,
+			// stand in cells of their own)
+			m_nDepth = bSides && bCluster || (m_dwTypeProp & (GalleryProp.MultiCluster | GalleryProp.HasAxes)) == (GalleryProp.MultiCluster | GalleryProp.HasAxes) ? nClusters : 1;
 			m_nSideBySide = bSides && !bCluster ? nClusters : 1;
 
 			// 3D: the depth the series take; seen at 45 degrees it shifts the back of the plot

@@ -578,9 +578,9 @@ namespace SysaVo.ChartFX
 	{
 		None = 0,
 		Solid = None,
-		Hatch = 2,
 		WhiteOut = 3,
 		Pattern = 4,
+		Hatch = Pattern,
 		Bilinear = 5,
 		OpenPattern = 6,
 		ClosedPattern = 7,

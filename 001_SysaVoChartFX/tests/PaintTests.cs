@@ -472,6 +472,59 @@ namespace SysaVo.ChartFX.Tests
 				Assert.Equal(0, n);
 			}
 		}
+
+		[Fact]
+		public void EachSeriesOfAPyramidChartGetsItsPyramid()
+		{
+			using (Chart chart = ChartOf(Gallery.Pyramid, false, new double[] { 10, 20 }, new double[] { 30, 40 }))
+			{
+				Bitmap bmp = (Bitmap)chart.GetExportedImage(null);
+				int first = chart.acd.SeriesColor(0).ToArgb();
+				Assert.True(Count(bmp, new Rectangle(0, 0, 200, 300), c => c == first) > 100);
+				Assert.True(Count(bmp, new Rectangle(200, 0, 200, 300), c => c == first) > 100);
+			}
+		}
+
+		[Fact]
+		public void ASurfaceRunsFromTheFirstPointsLabelToTheLasts()
+		{
+			using (Chart chart = ChartOf(Gallery.Surface, false, new double[] { 4, 8, 6, 2, 5 }, new double[] { 5, 7, 6, 3, 4 }))
+			{
+				Bitmap bmp = (Bitmap)chart.GetExportedImage(null);
+				Rectangle plot = (Rectangle)chart.acx.m_rcChart;
+				// five slots: the points stand in their middles, at 1/10 … 9/10 of the plot
+				Func<int, int> inked = tenth => Count(bmp, new Rectangle(plot.Left + plot.Width * tenth / 20, plot.Top, 1, plot.Height - 2), c => c != White);
+				Assert.Equal(0, inked(1));
+				Assert.True(inked(17) > 0);
+			}
+		}
+
+		[Fact]
+		public void ARadarsGridlinesDrawItsSpokes()
+		{
+			using (Chart chart = ChartOf(Gallery.Radar, false, new double[] { 4, 8, 6, 2, 5 }))
+			{
+				chart.AxisX.Gridlines = true;
+				Bitmap bmp = (Bitmap)chart.GetExportedImage(null);
+				int grid = chart.AxisX.GridInfo.Color.ToArgb();
+				Assert.True(Count(bmp, new Rectangle(Point.Empty, bmp.Size), c => c == grid) > 20);
+			}
+		}
+
+		[Fact]
+		public void AHatchedPointIsFilledWithItsHatch()
+		{
+			using (Chart chart = ChartOf(Gallery.Bar, false, new double[] { 8, 8 }))
+			{
+				chart.Point[0, 0].Scheme = Scheme.Hatch;
+				Bitmap bmp = (Bitmap)chart.GetExportedImage(null);
+				Rectangle plot = (Rectangle)chart.acx.m_rcChart;
+				Rectangle bar = Rectangle.FromLTRB(plot.Left + plot.Width / 8, chart.AxisY.ValueToPixel(6), plot.Left + plot.Width * 3 / 8, chart.AxisY.ValueToPixel(2));
+				int series = chart.acd.SeriesColor(0).ToArgb();
+				int n = Count(bmp, bar, c => c == series);
+				Assert.InRange(n, 10, bar.Width * bar.Height * 3 / 4);
+			}
+		}
 	}
 
 	public class MarkerTests

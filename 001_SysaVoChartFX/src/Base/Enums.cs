@@ -402,7 +402,7 @@ namespace SysaVo.ChartFX.Base
 		HasAxes = 1L << 12,
 		Cartesian = HasAxes,
 		HasZero = HasAxes,
-		bYAxis = HasAxes,
+		bYAxis = HasAxes | XMid,	// as Line's 5734 and Scatter's 5728: a surface's points stand in their slots' middles
 		No3D = 1L << 13,
 		No3DView = 1L << 14,
 		ExtraScrollAccounting = 1L << 15,

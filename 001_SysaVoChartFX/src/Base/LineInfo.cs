@@ -30,7 +30,7 @@ namespace SysaVo.ChartFX.Base
 
 		internal Pen CreatePen(Color color)
 		{
-			Pen pen = new Pen(color, Width);
+			Pen pen = new Pen(color.IsEmpty ? Color : color, Width);
 			pen.DashStyle = DashStyle;
 			pen.StartCap = StartCap;
 			pen.EndCap = EndCap;
