@@ -79,8 +79,8 @@ namespace SysaVo.ChartFX
 		internal Color BorderColor = Color.Black;
 		internal Color PointLabelColor = Color.Black;
 		internal Color m_backColor = Color.White;
-		internal Color aca = Color.White;
-		internal Color acb = Color.White;
+		internal Color aca { get { return m_backColor; } set { m_backColor = value; } }	// background (menus, dialog)
+		internal Color acb { get { return InsideColor; } set { InsideColor = value; } }	// plot area
 		internal Size m_exportSize;
 		internal bool ShowTips = true;
 		internal bool AllowDrag;

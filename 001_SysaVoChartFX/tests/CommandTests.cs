@@ -217,6 +217,20 @@ namespace SysaVo.ChartFX.Tests
 		}
 
 		[Fact]
+		public void TheBackgroundAndPlotColoursOfTheMenusArePainted()
+		{
+			using (Chart chart = CoreTests.NewChart()) {
+				chart.ExportSize = new Size(400, 300);
+				chart.ael.OnCommand(null, new CommandsEventArgs((int) CommandID.BackgroundFill, 1));
+				chart.ael.OnCommand(null, new CommandsEventArgs((int) CommandID.Plot, 2));
+				Bitmap bmp = (Bitmap) chart.GetExportedImage(null);
+				Rectangle plot = (Rectangle) chart.acx.m_rcChart;
+				Assert.Equal(chart.acd.Colors[1].ToArgb(), bmp.GetPixel(plot.Left / 2, plot.Top / 2).ToArgb());
+				Assert.Equal(chart.acd.Colors[2].ToArgb(), bmp.GetPixel(plot.Left + 5, plot.Top + 5).ToArgb());
+			}
+		}
+
+		[Fact]
 		public void APrintedChartHasItsLabelsOnThePage()
 		{
 			string file = Path.Combine(Path.GetTempPath(), "chart-print-test.ps");
