@@ -270,15 +270,15 @@ namespace SysaVo.ChartFX
 			if (!paint.m_bDetecting)
 			{
 				if (fHorizontal)
-					gx.DrawLine(pen, band.Left, nLine, band.Right, nLine);
+					DrawFrontLine(paint, pen, band.Left, nLine, band.Right, nLine);
 				else
-					gx.DrawLine(pen, nLine, band.Top, nLine, band.Bottom);
+					DrawFrontLine(paint, pen, nLine, band.Top, nLine, band.Bottom);
 			}
 
 			// Minor ticks first, half as long, only where no major tick falls.
 			if (MinorTickMarkKind != TickMark.None && MinorTickMarkKind != TickMark.NotSet && minorStep != stepBase)
 				foreach (double v in GetStepValues(false))
-					DrawTick(gx, pen, MinorTickMarkKind, ValueToPixel(ScaleToValue(v)), nLine, nDir, nTick / 2, fHorizontal);
+					DrawTick(paint, pen, MinorTickMarkKind, ValueToPixel(ScaleToValue(v)), nLine, nDir, nTick / 2, fHorizontal);
 
 			int lines;
 			LabelList list = GetLabelList(out lines);
@@ -301,7 +301,7 @@ namespace SysaVo.ChartFX
 				bool fGrid = false;
 				if (fSections)
 					sections.FindSectionForValue(paint, true, dValue, ref fontLabel, ref textLabel, ref fGrid, ref penTick, ref tick, ref tickColor);
-				DrawTick(gx, penTick, tick, xy, nLine, nDir, nTick, fHorizontal);
+				DrawTick(paint, penTick, tick, xy, nLine, nDir, nTick, fHorizontal);
 				if ((style & AxisStyle.HideText) != 0)
 					continue;
 				string text = GetLabelText(list, lines, dValue);
@@ -313,10 +313,11 @@ namespace SysaVo.ChartFX
 				if ((style & AxisStyle.Staggered) != 0 && (nRow++ & 1) != 0)
 					nOut += fHorizontal ? size.Height : size.Width;
 				Rectangle rect;
+				Point at = fHorizontal ? Front(paint, xy, nLine) : Front(paint, nLine, xy);
 				if (fHorizontal)
-					rect = new Rectangle(xy - size.Width / 2, fFar ? nLine - nOut - size.Height : nLine + nOut, size.Width, size.Height);
+					rect = new Rectangle(at.X - size.Width / 2, fFar ? at.Y - nOut - size.Height : at.Y + nOut, size.Width, size.Height);
 				else
-					rect = new Rectangle(fFar ? nLine + nOut + metrics.Right : nLine - nOut - size.Width, xy - size.Height / 2, size.Width, size.Height);
+					rect = new Rectangle(fFar ? at.X + nOut + metrics.Right : at.X - nOut - size.Width, at.Y - size.Height / 2, size.Width, size.Height);
 				if (paint.m_bDetecting)
 					gx.FillRectangle(Brushes.Black, rect);
 				else
@@ -337,7 +338,7 @@ namespace SysaVo.ChartFX
 			return nExtent;
 		}
 
-		private void DrawTick(IGraphicsEx gx, Pen pen, TickMark tick, int xy, int nLine, int nDir, int nLength, bool fHorizontal)
+		private void DrawTick(MarkerPaint paint, Pen pen, TickMark tick, int xy, int nLine, int nDir, int nLength, bool fHorizontal)
 		{
 			int nOut, nIn;
 			switch (tick)
@@ -360,9 +361,28 @@ namespace SysaVo.ChartFX
 			int a = nLine - nDir * nIn;
 			int b = nLine + nDir * nOut;
 			if (fHorizontal)
-				gx.DrawLine(pen, xy, a, xy, b);
+				DrawFrontLine(paint, pen, xy, a, xy, b);
 			else
-				gx.DrawLine(pen, a, xy, b, xy);
+				DrawFrontLine(paint, pen, a, xy, b, xy);
+		}
+
+		/// <summary>
+		/// A point of the plot's front side as the chart's 3D view shows it: turned with a rotated
+		/// view as the series and the grid are; flat and oblique charts keep it where it is.
+		/// </summary>
+		private Point Front(MarkerPaint paint, int x, int y)
+		{
+			Point3D p = new Point3D();
+			p.x = x;
+			p.y = y;
+			p.z = DisplayInfo.m_zSig > 0 ? 0 : DisplayInfo.m_zMax;
+			return paint.m_px3D.Proyect(ref p);
+		}
+
+		private void DrawFrontLine(MarkerPaint paint, Pen pen, int x1, int y1, int x2, int y2)
+		{
+			Point a = Front(paint, x1, y1), b = Front(paint, x2, y2);
+			paint.m_gx.DrawLine(pen, a.X, a.Y, b.X, b.Y);
 		}
 	}
 }

@@ -474,6 +474,24 @@ namespace SysaVo.ChartFX.Tests
 		}
 
 		[Fact]
+		public void TheAxesOfARotatedViewTurnWithIt()
+		{
+			using (Chart chart = ChartOf(Gallery.Bar, true, new double[] { 4, 8, 6, 2, 5 }))
+			{
+				chart.View3D = true;
+				chart.AngleX = 20;
+				chart.AngleY = 40;
+				Bitmap bmp = (Bitmap)chart.GetExportedImage(null);
+				// the last point's label hangs below the plot's front edge where the view shows it
+				Point3D p = new Point3D();
+				p.x = chart.AxisX.ValueToPixel(4);
+				p.y = chart.acx.m_rcChart.bottom;
+				Point at = chart.abz.Proyect(ref p);
+				Assert.True(Count(bmp, new Rectangle(at.X - 10, at.Y + 3, 20, 12), c => c != White) > 5);
+			}
+		}
+
+		[Fact]
 		public void EachSeriesOfAPyramidChartGetsItsPyramid()
 		{
 			using (Chart chart = ChartOf(Gallery.Pyramid, false, new double[] { 10, 20 }, new double[] { 30, 40 }))
