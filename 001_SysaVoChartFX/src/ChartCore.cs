@@ -153,10 +153,11 @@ namespace SysaVo.ChartFX
 		{
 			get
 			{
-				// the X axis gets its point labels when data first brings some
+				// the X axis gets its point labels when data first brings some; they are stored
+				// as the values are (a real-time buffer's ring)
 				if (adb.labels == null)
 				{
-					adb.labels = new LabelList(acx);
+					adb.labels = new LabelList(acx, true);
 					abp.PointLabels = adb.labels;
 				}
 				return adb.labels;

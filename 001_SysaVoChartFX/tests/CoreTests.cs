@@ -89,6 +89,25 @@ namespace SysaVo.ChartFX.Tests
 			}
 		}
 
+		[Fact]
+		public void ARealTimeBuffersLabelsStayWithTheirValues()
+		{
+			DataTable t = new DataTable();
+			t.Columns.Add("Name", typeof(string));
+			t.Columns.Add("A", typeof(double));
+			for (int i = 0; i < 6; i++)
+				t.Rows.Add("P" + i, (double) i);
+			using (Chart chart = NewChart())
+			{
+				chart.RealTimeSettings.BufferSize = 4;
+				chart.RealTimeSettings.Style = RealTimeStyle.Scroll;
+				chart.DataSource = t;
+				IDataArray y = chart.abp.Values;
+				for (int p = 0; p < 4; p++)
+					Assert.Equal("P" + y[0, p], chart.AxisX.labels[p]);
+			}
+		}
+
 		/// <summary>
 		/// The chart walks its rows by moving a binding manager's Position. A grid on the same form
 		/// bound to the same view, on a tab not yet shown, must not follow: Mono's DataGrid throws
