@@ -61,6 +61,25 @@ namespace SysaVo.ChartFX.Tests
 		}
 
 		[Fact]
+		public void ARealTimeBuffersLabelsStayWithTheirValues()
+		{
+			DataTable t = new DataTable();
+			t.Columns.Add("Name", typeof(string));
+			t.Columns.Add("A", typeof(double));
+			for (int i = 0; i < 6; i++)
+				t.Rows.Add("P" + i, (double) i);
+			using (Chart chart = NewChart())
+			{
+				chart.RealTimeSettings.BufferSize = 4;
+				chart.RealTimeSettings.Style = RealTimeStyle.Scroll;
+				chart.DataSource = t;
+				IDataArray y = chart.abp.Values;
+				for (int p = 0; p < 4; p++)
+					Assert.Equal("P" + y[0, p], chart.AxisX.labels[p]);
+			}
+		}
+
+		[Fact]
 		public void DataSourceTableFillsLabelsXValuesAndTwoSeries()
 		{
 			DataTable t = new DataTable();
@@ -86,25 +105,6 @@ namespace SysaVo.ChartFX.Tests
 				Assert.Equal(2.5, y[1, 2]);
 				Assert.Equal(d0.AddDays(2).ToOADate(), x[0, 2]);
 				Assert.Equal("P1", chart.AxisX.labels[1]);
-			}
-		}
-
-		[Fact]
-		public void ARealTimeBuffersLabelsStayWithTheirValues()
-		{
-			DataTable t = new DataTable();
-			t.Columns.Add("Name", typeof(string));
-			t.Columns.Add("A", typeof(double));
-			for (int i = 0; i < 6; i++)
-				t.Rows.Add("P" + i, (double) i);
-			using (Chart chart = NewChart())
-			{
-				chart.RealTimeSettings.BufferSize = 4;
-				chart.RealTimeSettings.Style = RealTimeStyle.Scroll;
-				chart.DataSource = t;
-				IDataArray y = chart.abp.Values;
-				for (int p = 0; p < 4; p++)
-					Assert.Equal("P" + y[0, p], chart.AxisX.labels[p]);
 			}
 		}
 
