@@ -61,6 +61,25 @@ namespace SysaVo.ChartFX.Tests
 		}
 
 		[Fact]
+		public void ARealTimeBuffersLabelsStayWithTheirValues()
+		{
+			DataTable t = new DataTable();
+			t.Columns.Add("Name", typeof(string));
+			t.Columns.Add("A", typeof(double));
+			for (int i = 0; i < 6; i++)
+				t.Rows.Add("P" + i, (double) i);
+			using (Chart chart = NewChart())
+			{
+				chart.RealTimeSettings.BufferSize = 4;
+				chart.RealTimeSettings.Style = RealTimeStyle.Scroll;
+				chart.DataSource = t;
+				IDataArray y = chart.abp.Values;
+				for (int p = 0; p < 4; p++)
+					Assert.Equal("P" + y[0, p], chart.AxisX.labels[p]);
+			}
+		}
+
+		[Fact]
 		public void DataSourceTableFillsLabelsXValuesAndTwoSeries()
 		{
 			DataTable t = new DataTable();
