@@ -27,10 +27,10 @@ Partial Public Class SLMRead
                 baudrate = cboBR.Text
                 ' Blocks the UI thread for half a second before the file is chosen.
                 System.Threading.Thread.Sleep(500)
-                ' The file name returned here is handed to the USB read, while the RS232 path
-                ' discards the return value of speichern.
+                ' The file name returned here is handed to the USB read; without one (cancelled,
+                ' message 340) the read-out stops, as in RS232lesen.
                 filename = speichern()
-                leseUSB(filename)
+                If filename IsNot Nothing Then leseUSB(filename)
             End If
 
         End If
@@ -41,7 +41,7 @@ Partial Public Class SLMRead
         port = cboPorts.Text
         ' The counter starts from zero on every RS232 read.
         zahl = 0
-        speichern()
+        If speichern() Is Nothing Then Exit Sub ' abgebrochen: Meldung 340, das Fenster ist zu
         lese()
 
     End Sub

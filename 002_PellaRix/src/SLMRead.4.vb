@@ -205,22 +205,18 @@ Partial Public Class SLMRead
 
             Threading.Thread.Sleep(500) 'pausieren
             filename = speichern() ' speichern Dateien
+            If filename Is Nothing Then Exit Sub ' abgebrochen: Meldung 340, das Fenster ist zu
 
             Try
-                ' Both branches start the same worker; flag only counts the first start.
+                ' Both branches run the same read-out on the form's thread (as starter does), so
+                ' leseUSB changes the controls there only; flag only counts the first start.
                 If flag = 0 Then
-                    Dim th As Thread = Nothing
-                    th = New Thread(AddressOf leseUSB)
-                    th.SetApartmentState(System.Threading.ApartmentState.MTA)
-                    th.Start(filename)
+                    leseUSB(filename)
                     flag = flag + 1
                 Else
 
 
-                    Dim th2 As Thread = Nothing
-                    th2 = New Thread(AddressOf leseUSB)
-                    th2.SetApartmentState(System.Threading.ApartmentState.MTA)
-                    th2.Start(filename)
+                    leseUSB(filename)
 
 
                 End If
@@ -257,8 +253,8 @@ Partial Public Class SLMRead
     End Sub
 
     ''' <summary>
-    ''' Runs on its own thread, so screen updates go through Me.Invoke with the delegates held in
-    ''' the fields.
+    ''' Runs on the form's thread (starter, USBlesen), as it changes the controls directly; the
+    ''' device is read meanwhile on leseThread.
     ''' </summary>
     Public Sub leseUSB(ByVal filename As String)
         Dim excep As String = res.Read_ResX(language, 342) ' USB was detected but it seems to be busy with an other software. Try to DISCONNECT and RECONNECT the cable to the PC. If no SLM is connected the USB cable will not be recognised")

@@ -49,6 +49,14 @@ Public Class GeraetTests
         GetType(SLMRead).GetMethod(handler, BindingFlags.NonPublic Or BindingFlags.Instance).Invoke(f, {f, EventArgs.Empty})
     End Sub
 
+    ''' <summary>Übertragungsart und Baudrate, wie im Fenster gewählt.</summary>
+    Private Shared Sub Waehlen(ByVal f As SLMRead, ByVal uebertragung As String)
+        f.cbübertragung.Items.Add(uebertragung)
+        f.cbübertragung.SelectedIndex = 0
+        f.cboBR.Items.Add(115200)
+        f.cboBR.SelectedIndex = 0
+    End Sub
+
     <Fact>
     Public Sub UsbAuslesenSchreibtDieWerteDesGeraets()
         Dim dir As String = Ordner()
@@ -84,6 +92,43 @@ Public Class GeraetTests
         Assert.Equal("Datum" & vbTab & CStr(New Date(2026, 1, 15)), kopf(8))
         Assert.Equal(240, werte.Count)
         Assert.Equal(werte, Messdaten(sld))
+    End Sub
+
+    ''' <summary>
+    ''' "Manuell auslesen" über USB: das Auslesen läuft auf dem Thread des Fensters (Monos Steuerelemente
+    ''' vertragen keinen anderen); wenn der Knopf zurückkehrt, hat das Hauptfenster die Datei.
+    ''' </summary>
+    <Fact>
+    Public Sub UsbVonHandAuslesenGibtDieDateiDemHauptfenster()
+        Dim sld As String = Path.Combine(Ordner(), "hand.sld")
+        Environment.SetEnvironmentVariable("PELLARIX_HID_READ_WAIT_MS", "20")
+        Dim f As SLMRead = Lesefenster()
+        Waehlen(f, "USB Kabel")
+        Using bediener As New Dialogbediener(sld, "Save")
+            Klicken(f, "Button1_Click")
+            Assert.Equal(sld, PellaRix.My.MyProject.Forms.frmPellaRix.strDateiname)
+            Aufraeumen()
+            Assert.Empty(bediener.Texte)
+        End Using
+        Assert.Equal(240, Messdaten(sld).Count)
+    End Sub
+
+    ''' <summary>
+    ''' Speichern abgebrochen: nach Meldung 340 hört das Auslesen auf (Auslesen starten über USB,
+    ''' von Hand über USB und über die serielle Schnittstelle), das Hauptfenster lädt nichts.
+    ''' </summary>
+    <Fact>
+    Public Sub AbgebrochenesSpeichernBeendetDasAuslesen()
+        For Each fall As String() In {({"ReadStart_Click", "USB Kabel"}), ({"Button1_Click", "USB Kabel"}), ({"Button1_Click", "serielle Schnittstelle(RS232)"})}
+            Dim f As SLMRead = Lesefenster()
+            Waehlen(f, fall(1))
+            Using bediener As New Dialogbediener("Cancel")
+                Klicken(f, fall(0))
+                Assert.False(PellaRix.My.MyProject.Forms.frmPellaRix.tmrStartLaden.Enabled, fall(0))
+                Aufraeumen()
+                Assert.Equal({res.Read_ResX(language, 340)}, bediener.Texte.ToArray())
+            End Using
+        Next
     End Sub
 
     <Fact>

@@ -224,7 +224,7 @@ End Class
 ''' <summary>
 ''' Bedient die modalen Fenster (MessageBox, Datei-Dialoge von Mono), die der Programmcode
 ''' während eines Tests öffnet: merkt sich die Texte der MessageBoxen und klickt der Reihe nach
-''' die Knöpfe mit den gegebenen Aufschriften.
+''' die Knöpfe mit den gegebenen Aufschriften; ein Pfad kommt in das Namensfeld des Datei-Dialogs.
 ''' </summary>
 Friend Class Dialogbediener
     Implements IDisposable
@@ -249,7 +249,13 @@ Friend Class Dialogbediener
                 f.Close()
                 Return
             End If
-            Dim knopf As Button = Suchen(f, knoepfe.Peek())
+            ' das einzige aufklappbare Feld mit Eingabe im Datei-Dialog von Mono: der Dateiname
+            Dim namensfeld As ComboBox = Suchen(Of ComboBox)(f, Function(k) k.DropDownStyle = ComboBoxStyle.DropDown)
+            If Path.IsPathRooted(knoepfe.Peek()) AndAlso namensfeld IsNot Nothing Then
+                namensfeld.Text = knoepfe.Dequeue()
+                Return
+            End If
+            Dim knopf As Button = Suchen(Of Button)(f, Function(k) k.Text.Replace("&", "") = knoepfe.Peek())
             If knopf Is Nothing Then Continue For
             knoepfe.Dequeue()
             If text IsNot Nothing Then Texte.Add(text)
@@ -258,10 +264,10 @@ Friend Class Dialogbediener
         Next
     End Sub
 
-    Private Shared Function Suchen(ByVal c As Control, ByVal aufschrift As String) As Button
+    Private Shared Function Suchen(Of T As Control)(ByVal c As Control, ByVal passt As Func(Of T, Boolean)) As T
         For Each k As Control In c.Controls
-            If TypeOf k Is Button AndAlso k.Text.Replace("&", "") = aufschrift Then Return DirectCast(k, Button)
-            Dim b As Button = Suchen(k, aufschrift)
+            If TypeOf k Is T AndAlso passt(DirectCast(k, T)) Then Return DirectCast(k, T)
+            Dim b As T = Suchen(k, passt)
             If b IsNot Nothing Then Return b
         Next
         Return Nothing
