@@ -166,7 +166,8 @@ Partial Public Class frmPellaRix
 
         Catch ex As Exception
             MessageBox.Show("Error occured at starting process! You use a " & OSversion & " of Microsoft Windows! Please check if PellaRix is installed in the same version!" & vbCr)
-            Application.Exit()
+            ' End, wie beim Schließen: Application.Exit im Load wirft unter Mono (NullReferenceException)
+            End
 
         End Try
 

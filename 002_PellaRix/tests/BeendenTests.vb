@@ -5,41 +5,48 @@ Imports Microsoft.Win32
 
 ''' <summary>
 ''' Das Beenden: FormClosed fragt bei eingelesenen Daten nach dem Speichern (Text 129), führt
-''' bei bestandener Zeitregistrierung Zeitsetzer2 aus und endet mit End. End beendet den ganzen
-''' Prozess, darum läuft das Hauptfenster in einem eigenen Prozess: ein kleines Programm, das die
-''' Tests hier anlegen, ruft <see cref="Kind"/> auf.
+''' bei bestandener Zeitregistrierung Zeitsetzer2 aus und endet mit End; ein Fehler beim Start
+''' endet nach seiner Meldung ebenso. End beendet den ganzen Prozess, darum läuft das
+''' Hauptfenster in einem eigenen Prozess: ein kleines Programm, das die Tests hier anlegen, ruft
+''' <see cref="Kind"/> bzw. <see cref="KindOhneSprache"/> auf.
 ''' </summary>
 Public Class BeendenTests
     Private Const Geraet As String = "120099"
 
-    <Fact>
-    Public Sub BeendenFragtNachDemSpeichernUndFuehrtDieUhrNach()
+    ''' <summary>Führt die Methode name dieser Klasse in einem eigenen Prozess aus; gibt seine Zeilen und seinen Exit-Code.</summary>
+    Private Shared Function ImKindprozess(ByVal name As String, ByRef exitCode As Integer) As String()
         Testumgebung.Starten()
         propfad = Path.GetDirectoryName(Application.ExecutablePath)
         Dim ordner As String = AppDomain.CurrentDomain.BaseDirectory
-        Dim name As String = "Beenden" & Guid.NewGuid().ToString("N")
-        Dim ab As AssemblyBuilder = AppDomain.CurrentDomain.DefineDynamicAssembly(New AssemblyName(name), AssemblyBuilderAccess.Save, ordner)
-        Dim mb As ModuleBuilder = ab.DefineDynamicModule(name, name & ".exe")
+        Dim programm As String = "Beenden" & Guid.NewGuid().ToString("N")
+        Dim ab As AssemblyBuilder = AppDomain.CurrentDomain.DefineDynamicAssembly(New AssemblyName(programm), AssemblyBuilderAccess.Save, ordner)
+        Dim mb As ModuleBuilder = ab.DefineDynamicModule(programm, programm & ".exe")
         Dim tb As TypeBuilder = mb.DefineType("Start", TypeAttributes.Public)
         Dim main As MethodBuilder = tb.DefineMethod("Main", MethodAttributes.Public Or MethodAttributes.Static, GetType(Void), Type.EmptyTypes)
-        main.GetILGenerator().Emit(OpCodes.Call, GetType(BeendenTests).GetMethod("Kind"))
+        main.GetILGenerator().Emit(OpCodes.Call, GetType(BeendenTests).GetMethod(name))
         main.GetILGenerator().Emit(OpCodes.Ret)
         tb.CreateType()
         ab.SetEntryPoint(main, PEFileKinds.ConsoleApplication)
-        ab.Save(name & ".exe")
-
-        Dim vorher As DateTime = DateTime.UtcNow
-        Dim zeilen() As String
+        ab.Save(programm & ".exe")
         Try
-            Dim psi As New ProcessStartInfo("mono", """" & Path.Combine(ordner, name & ".exe") & """") With {.UseShellExecute = False, .RedirectStandardOutput = True, .WorkingDirectory = ordner}
+            Dim psi As New ProcessStartInfo("mono", """" & Path.Combine(ordner, programm & ".exe") & """") With {.UseShellExecute = False, .RedirectStandardOutput = True, .WorkingDirectory = ordner}
             Using p As Process = Process.Start(psi)
-                zeilen = p.StandardOutput.ReadToEnd().Split({vbLf}, StringSplitOptions.RemoveEmptyEntries)
+                Dim zeilen() As String = p.StandardOutput.ReadToEnd().Split({vbLf}, StringSplitOptions.RemoveEmptyEntries)
                 Assert.True(p.WaitForExit(60000))
-                Assert.Equal(0, p.ExitCode)
+                exitCode = p.ExitCode
+                Return zeilen
             End Using
         Finally
-            File.Delete(Path.Combine(ordner, name & ".exe"))
+            File.Delete(Path.Combine(ordner, programm & ".exe"))
         End Try
+    End Function
+
+    <Fact>
+    Public Sub BeendenFragtNachDemSpeichernUndFuehrtDieUhrNach()
+        Dim vorher As DateTime = DateTime.UtcNow
+        Dim exitCode As Integer
+        Dim zeilen() As String = ImKindprozess("Kind", exitCode)
+        Assert.Equal(0, exitCode)
         ' Zeitregistrierung bestanden, Frage 129 mit Nein beantwortet, dann Zeitsetzer2: der
         ' Uhrensatz des Geräts steht auf der Zeit des Beendens (der Kindprozess hat ihn gelöscht).
         Assert.Equal({"zeitregOK True", res.Read_ResX("de", 129)}, zeilen)
@@ -50,6 +57,19 @@ Public Class BeendenTests
         Dim satz As Xml.XmlNode = werte.SelectSingleNode("/values/value[@name='Uhr_" & Geraet & "']")
         Assert.NotNull(satz)
         Assert.InRange(New DateTime(CLng(satz.InnerText), DateTimeKind.Utc), vorher, DateTime.UtcNow)
+    End Sub
+
+    ''' <summary>
+    ''' Eine Kultur ohne unterstützte Sprache (LANG=C): der Start scheitert mit seiner Meldung,
+    ''' nach OK endet das Programm still (Exit-Code 0, nichts weiter).
+    ''' </summary>
+    <Fact>
+    Public Sub StartfehlerEndetNachSeinerMeldungStill()
+        Dim exitCode As Integer
+        Dim zeilen() As String = ImKindprozess("KindOhneSprache", exitCode)
+        Assert.Single(zeilen)
+        Assert.StartsWith("Error occured at starting process!", zeilen(0))
+        Assert.Equal(0, exitCode)
     End Sub
 
     ''' <summary>
@@ -68,6 +88,22 @@ Public Class BeendenTests
         Console.Out.Write("zeitregOK " & f.zeitregOK & vbLf)
         GetType(frmPellaRix).GetField("MacNo", BindingFlags.NonPublic Or BindingFlags.Instance).SetValue(f, Geraet)
         f.einlesenOK = True
+        MeldungBeantworten(DialogResult.No)
+        f.Close()
+    End Sub
+
+    ''' <summary>Im eigenen Prozess: der Start unter der invarianten Kultur (wie LANG=C.UTF-8 unter Mono).</summary>
+    Public Shared Sub KindOhneSprache()
+        Testumgebung.Starten()
+        Threading.Thread.CurrentThread.CurrentCulture = Globalization.CultureInfo.InvariantCulture
+        Testumgebung.NachrichtenschlangeAnlegen()
+        MeldungBeantworten(DialogResult.OK)
+        PellaRix.My.MyProject.Forms.frmPellaRix.Show()
+        Console.Out.Write("weiter" & vbLf)
+    End Sub
+
+    ''' <summary>Gibt den Text der nächsten Meldung des Programms aus und beantwortet sie mit antwort.</summary>
+    Private Shared Sub MeldungBeantworten(ByVal antwort As DialogResult)
         Dim bediener As New Windows.Forms.Timer With {.Interval = 200}
         AddHandler bediener.Tick, Sub()
                                       For Each box As Form In Application.OpenForms.Cast(Of Form)().ToList()
@@ -75,10 +111,9 @@ Public Class BeendenTests
                                           Console.Out.Write(CStr(box.GetType().GetField("msgbox_text", BindingFlags.NonPublic Or BindingFlags.Instance).GetValue(box)) & vbLf)
                                           Console.Out.Flush()
                                           bediener.Stop()
-                                          box.DialogResult = DialogResult.No
+                                          box.DialogResult = antwort
                                       Next
                                   End Sub
         bediener.Start()
-        f.Close()
     End Sub
 End Class
