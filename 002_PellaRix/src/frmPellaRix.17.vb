@@ -196,6 +196,8 @@ Partial Public Class frmPellaRix
             ' Page settings must be set before Print, which raises the print events at once. bild
             ' must already hold the capture by then.
             PrintDocument2.DefaultPageSettings.Landscape = True
+            ' Monos Vorschau lässt ihren PreviewPrintController am Dokument: gedruckt wird mit dem Standard
+            PrintDocument2.PrintController = New System.Drawing.Printing.StandardPrintController
             PrintDocument2.Print()
 
             ' Wenn Drucken abgebrochen wird:

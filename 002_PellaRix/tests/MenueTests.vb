@@ -6,9 +6,9 @@ Imports System.Globalization
 Imports Microsoft.Win32
 
 ''' <summary>
-''' Die Menüs Extras und Optionen: Dateien anhängen, Startdatum ändern, Update suchen (gegen den
-''' FTP-Stand-in stubs/ftp/start.sh, den der Test selbst startet, wenn er nicht schon läuft) und
-''' die Registrierung eines Messgeräts.
+''' Die Menüs Extras, Optionen und Drucken: Dateien anhängen, Startdatum ändern, Update suchen
+''' (gegen den FTP-Stand-in stubs/ftp/start.sh, den der Test selbst startet, wenn er nicht schon
+''' läuft), die Registrierung eines Messgeräts und das Drucken.
 ''' </summary>
 Public Class MenueTests
     Private Const FtpPort As String = "2121"
@@ -177,6 +177,48 @@ Public Class MenueTests
         End Try
     End Sub
 
+    ''' <summary>
+    ''' Drucken öffnet die Vorschau; danach druckt Optionen → Printer settings, und ebenso der
+    ''' Druckknopf der Vorschau: jedes Mal erreicht ein Auftrag den Drucker (CUPS' PDF-Drucker, der
+    ''' ihn in ~/PDF ablegt).
+    ''' </summary>
+    <Fact>
+    Public Sub NachDerVorschauUndAusIhrWirdGedruckt()
+        Vorbereiten()
+        Dim haupt As frmPellaRix = PellaRix.My.MyProject.Forms.frmPellaRix
+        Using bediener As New Dialogbediener()
+            haupt.Show()
+            Testumgebung.StartbildschirmAbwarten()
+        End Using
+        Dim ablage As String = Path.Combine(Environment.GetFolderPath(Environment.SpecialFolder.UserProfile), "PDF")
+        Dim auftraege As Integer = Drucke(ablage)
+        Using bediener As New Dialogbediener()
+            haupt.MenuItem7.PerformClick()
+        End Using
+        Using bediener As New Dialogbediener("OK")
+            haupt.MenuItem11.PerformClick()
+        End Using
+        Assert.True(Gedruckt(ablage, auftraege + 1), "Printer settings nach der Vorschau")
+        Using bediener As New Dialogbediener("Print", "OK")
+            haupt.MenuItem7.PerformClick()
+        End Using
+        Assert.True(Gedruckt(ablage, auftraege + 2), "Druckknopf der Vorschau")
+    End Sub
+
+    Private Shared Function Drucke(ByVal ablage As String) As Integer
+        Return If(Directory.Exists(ablage), Directory.GetFiles(ablage, "*.pdf").Length, 0)
+    End Function
+
+    ''' <summary>Wartet höchstens 30 s, bis anzahl Drucke in ablage liegen.</summary>
+    Private Shared Function Gedruckt(ByVal ablage As String, ByVal anzahl As Integer) As Boolean
+        Dim bis As DateTime = DateTime.Now.AddSeconds(30)
+        While Drucke(ablage) < anzahl
+            If DateTime.Now > bis Then Return False
+            Threading.Thread.Sleep(200)
+        End While
+        Return True
+    End Function
+
     <Fact>
     Public Sub RegistrierungWeistEinenFalschenCodeAb()
         Vorbereiten()
@@ -222,14 +264,17 @@ Public Class MenueTests
 End Class
 
 ''' <summary>
-''' Bedient die modalen Fenster (MessageBox, Datei-Dialoge von Mono), die der Programmcode
-''' während eines Tests öffnet: merkt sich die Texte der MessageBoxen und klickt der Reihe nach
-''' die Knöpfe mit den gegebenen Aufschriften; ein Pfad kommt in das Namensfeld des Datei-Dialogs.
+''' Bedient die modalen Fenster (MessageBox, Datei- und Druckdialoge von Mono, die Druckvorschau),
+''' die der Programmcode während eines Tests öffnet: merkt sich die Texte der MessageBoxen und
+''' klickt der Reihe nach die Knöpfe mit den gegebenen Aufschriften; ein Pfad kommt in das
+''' Namensfeld des Datei-Dialogs, "Print" ist der Druckknopf der Vorschau. Nach einer Minute
+''' schließt er, was noch offen ist (der Test hängt nicht, er scheitert).
 ''' </summary>
 Friend Class Dialogbediener
     Implements IDisposable
     Private WithEvents uhr As New Windows.Forms.Timer With {.Interval = 200}
     Private ReadOnly knoepfe As Queue(Of String)
+    Private ReadOnly frist As DateTime = DateTime.Now.AddMinutes(1)
     Friend ReadOnly Texte As New List(Of String)
 
     Friend Sub New(ByVal ParamArray knoepfe() As String)
@@ -239,9 +284,10 @@ Friend Class Dialogbediener
     End Sub
 
     Private Sub uhr_Tick(ByVal sender As Object, ByVal e As EventArgs) Handles uhr.Tick
+        If DateTime.Now > frist Then knoepfe.Clear()
         For Each f As Form In Application.OpenForms.Cast(Of Form)().ToArray()
-            ' nur MessageBoxen und Datei-Dialoge (der Startbildschirm läuft in seinem eigenen Thread)
-            If Not f.Modal OrElse Not (f.GetType().FullName.StartsWith("System.Windows.Forms.MessageBox") OrElse f.GetType().FullName.StartsWith("System.Windows.Forms.CommonDialog")) Then Continue For
+            ' nur MessageBoxen, Datei- und Druckdialoge und die Vorschau (der Startbildschirm läuft in seinem eigenen Thread)
+            If Not f.Modal OrElse Not (f.GetType().FullName.StartsWith("System.Windows.Forms.MessageBox") OrElse f.GetType().FullName.StartsWith("System.Windows.Forms.CommonDialog") OrElse TypeOf f Is PrintPreviewDialog) Then Continue For
             Dim feld As FieldInfo = f.GetType().GetField("msgbox_text", BindingFlags.NonPublic Or BindingFlags.Instance)
             Dim text As String = If(feld Is Nothing, Nothing, CStr(feld.GetValue(f)))
             If knoepfe.Count = 0 Then
@@ -253,6 +299,13 @@ Friend Class Dialogbediener
             Dim namensfeld As ComboBox = Suchen(Of ComboBox)(f, Function(k) k.DropDownStyle = ComboBoxStyle.DropDown)
             If Path.IsPathRooted(knoepfe.Peek()) AndAlso namensfeld IsNot Nothing Then
                 namensfeld.Text = knoepfe.Dequeue()
+                Return
+            End If
+            If TypeOf f Is PrintPreviewDialog AndAlso knoepfe.Peek() = "Print" Then
+                ' Monos Vorschau: der erste Knopf ihrer ToolBar; nach diesem Tick, dessen Zeitgeber im Druckdialog sonst ruht
+                knoepfe.Dequeue()
+                Dim leiste As ToolBar = f.Controls.OfType(Of ToolBar)().First()
+                f.BeginInvoke(New MethodInvoker(Sub() GetType(ToolBar).GetMethod("OnButtonClick", BindingFlags.NonPublic Or BindingFlags.Instance).Invoke(leiste, {New ToolBarButtonClickEventArgs(leiste.Buttons(0))})))
                 Return
             End If
             Dim knopf As Button = Suchen(Of Button)(f, Function(k) k.Text.Replace("&", "") = knoepfe.Peek())
