@@ -29,6 +29,15 @@ Public Class DatenbankTests
         GetType(frmPellaRix).GetMethod(name, BindingFlags.NonPublic Or BindingFlags.Instance).Invoke(f, New Object() {f, EventArgs.Empty})
     End Sub
 
+    ''' <summary>Doppelklick auf den ersten Treffer der Modulsuche.</summary>
+    Private Shared Sub ErstesModulWaehlen(ByVal f As frmPellaRix)
+        f.dgvdb.DataSource = dtmodul
+        f.dgvdb.BindingContext = New BindingContext()
+        f.dgvdb.CreateControl()
+        f.dgvdb.CurrentCell = f.dgvdb.Rows(0).Cells(0)
+        GetType(DataGridView).GetMethod("OnCellDoubleClick", BindingFlags.NonPublic Or BindingFlags.Instance).Invoke(f.dgvdb, New Object() {New DataGridViewCellEventArgs(0, 0)})
+    End Sub
+
     <Fact>
     Public Sub ModulsuchenFindenDieAusgeliefertenModule()
         Hauptfenster()
@@ -71,12 +80,7 @@ Public Class DatenbankTests
         Dim f As frmPellaRix = Hauptfenster()
         f.Cbartsuche.SelectedItem = "HIT"
         Assert.Equal(New String() {"AS 240H"}, Namen(dtmodul))
-
-        f.dgvdb.DataSource = dtmodul
-        f.dgvdb.BindingContext = New BindingContext()
-        f.dgvdb.CreateControl()
-        f.dgvdb.CurrentCell = f.dgvdb.Rows(0).Cells(0)
-        GetType(DataGridView).GetMethod("OnCellDoubleClick", BindingFlags.NonPublic Or BindingFlags.Instance).Invoke(f.dgvdb, New Object() {New DataGridViewCellEventArgs(0, 0)})
+        ErstesModulWaehlen(f)
 
         Assert.Equal(New String() {"AS 240H"}, Namen(dtauswahl))
         Assert.True(boolSolarmodulgewählt)
@@ -86,6 +90,47 @@ Public Class DatenbankTests
         Assert.Equal(5.85, dblmodulisc)
         Assert.Equal(240.0, dblmodulPmpp)
     End Sub
+
+    ''' <summary>
+    ''' Modulkennlinie und Anordnung (eta_frm) und das Fenster des Messgeräts (SLMRead, auf 1200×635
+    ''' gesetzt) behalten ihre entworfene Größe: sie passen auf einen 1280×1024-Schirm, ihre Knöpfe
+    ''' liegen in ihnen (Monos Schrift für Microsoft Sans Serif, README: Fonts).
+    ''' </summary>
+    <Fact>
+    Public Sub ModulanordnungUndGeraetefensterPassenAufDenSchirm()
+        Dim f As frmPellaRix = Hauptfenster()
+        f.Cbartsuche.SelectedItem = "HIT"
+        ErstesModulWaehlen(f)
+        PellaRix.My.MyProject.Forms.eta_frm.language = language
+        Handler(f, "btnModulanzerweitert_Click")
+        Handler(f, "btnMeltevo_auslesen_Click")
+        Dim eta As eta_frm = PellaRix.My.MyProject.Forms.eta_frm
+        Dim geraet As SLMRead = PellaRix.My.MyProject.Forms.SLMRead
+        Try
+            Assert.InRange(eta.Width, 0, 1280)
+            Assert.InRange(geraet.Width, 0, 1280)
+            For Each c As Control In {eta.btnCloseEta, eta.btnCancelEta}
+                Assert.True(Innen(eta, c), c.Name)
+            Next
+            For Each c As Control In {geraet.btnbeenden, geraet.rb1h, geraet.rbamorph, geraet.rbdatenlogger}
+                Assert.True(Innen(geraet, c), c.Name)
+            Next
+        Finally
+            eta.Close()
+            geraet.Close()
+        End Try
+    End Sub
+
+    ''' <summary>Liegt c ganz im Fenster f (seine Lage über die Rahmen, in denen es steht)?</summary>
+    Private Shared Function Innen(ByVal f As Form, ByVal c As Control) As Boolean
+        Dim lage As Drawing.Rectangle = c.Bounds
+        Dim rahmen As Control = c.Parent
+        While rahmen IsNot f
+            lage.Offset(rahmen.Location)
+            rahmen = rahmen.Parent
+        End While
+        Return f.ClientRectangle.Contains(lage)
+    End Function
 
     ''' <summary>
     ''' Ein neues Modul (Zellart DSC) und ein neuer Wechselrichter werden gespeichert und von einer
