@@ -178,15 +178,8 @@ Partial Public Class frmPellaRix
         If parameter(0) = "" Then
             Exit Sub
         End If
-        berechnetOK = False
         buttonKickOff()
-        dayCounter = 0
-        pageCounter = 0
-        smaltable.Clear()
-        table.Rows.Clear()
-        resultAllTable.Clear()
-        resultPartTable.Clear()
-        intervall = 0
+        DatenZuruecksetzen()
         menAnzWoche.Enabled = True
         menAnzMonat.Enabled = True
         menAnzgesZeit.Enabled = True
@@ -195,6 +188,21 @@ Partial Public Class frmPellaRix
 
         lblStatus_Anzeige.Text = res.Read_ResX(language, 164)
         lblStatus_Anzeige.ForeColor = Color.Red
+    End Sub
+
+    ''' <summary>
+    ''' Frühere Daten weg, wie btnMesswerte_einlesen_Click vor dem Laden: Projekt öffnen,
+    ''' Dateien zusammenfügen und Startdatum ändern laden danach über tmrStartLaden.
+    ''' </summary>
+    Friend Sub DatenZuruecksetzen()
+        berechnetOK = False
+        dayCounter = 0
+        pageCounter = 0
+        smaltable.Clear()
+        table.Rows.Clear()
+        resultAllTable.Clear()
+        resultPartTable.Clear()
+        intervall = 0
     End Sub
 
     Private Sub menProjOff_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles menProjOff.Click

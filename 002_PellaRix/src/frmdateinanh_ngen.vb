@@ -227,15 +227,7 @@ Public Class frmdateinanhängen
         Dim lade As DialogResult = MessageBox.Show("Möchten Sie die erstellte Datei in PellaRix laden?", "Laden?", MessageBoxButtons.YesNo, MessageBoxIcon.Question)
         If lade = Windows.Forms.DialogResult.Yes Then
             With frmPellaRix
-                ' Frühere Daten weg, wie btnMesswerte_einlesen_Click vor dem Laden.
-                .berechnetOK = False
-                .dayCounter = 0
-                .pageCounter = 0
-                .smaltable.Clear()
-                .table.Rows.Clear()
-                .resultAllTable.Clear()
-                .resultPartTable.Clear()
-                .intervall = 0
+                .DatenZuruecksetzen()
                 .strDateiname = dateiname & ".sld"
                 .tmrStartLaden.Enabled = True
                 .lblStatus_Anzeige.Text = res.Read_ResX(language, 164)

@@ -67,15 +67,7 @@ Public Class frmstartdatum
                                 Me.Close()
 
                                 With frmPellaRix
-                                    ' Frühere Daten weg, wie btnMesswerte_einlesen_Click vor dem Laden.
-                                    .berechnetOK = False
-                                    .dayCounter = 0
-                                    .pageCounter = 0
-                                    .smaltable.Clear()
-                                    .table.Rows.Clear()
-                                    .resultAllTable.Clear()
-                                    .resultPartTable.Clear()
-                                    .intervall = 0
+                                    .DatenZuruecksetzen()
                                     .strDateiname = dateiname
                                     .tmrStartLaden.Enabled = True
                                     .lblStatus_Anzeige.Text = res.Read_ResX(language, 164)
