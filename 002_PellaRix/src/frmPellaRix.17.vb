@@ -273,8 +273,13 @@ Partial Public Class frmPellaRix
 
 
     Private Sub PictureBox1_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles PictureBox1.Click
-        ' Process.Start with a web address opens it in the default browser.
-        System.Diagnostics.Process.Start("http://www.pv-anbieter.example")
+        ' Process.Start with a web address opens it in the default browser; Mono 6.8 does not run
+        ' the desktop's opener for it, so under Linux xdg-open is started with the address.
+        If Environment.OSVersion.Platform = PlatformID.Unix Then
+            System.Diagnostics.Process.Start("xdg-open", "http://www.pv-anbieter.example")
+        Else
+            System.Diagnostics.Process.Start("http://www.pv-anbieter.example")
+        End If
     End Sub
 
     Private Sub cbVergleich1Ptot_CheckedChanged(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles cbVergleich1Ptot.CheckedChanged

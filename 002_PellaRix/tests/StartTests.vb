@@ -130,4 +130,33 @@ Public Class StartTests
             Module1.language = vorher
         End Try
     End Sub
+
+    ''' <summary>
+    ''' Die Logo-Leiste oben öffnet die Adresse des Herstellers im Öffner des Desktops, xdg-open: hier
+    ''' eines vorn im PATH, das die Adresse, die es bekommt, in eine Datei schreibt.
+    ''' </summary>
+    <Fact>
+    Public Sub LogoLeisteOeffnetDieAdresseImOeffnerDesDesktops()
+        Testumgebung.Starten()
+        Dim ordner As String = Path.Combine(Path.GetTempPath(), "pellarix-link-" & Guid.NewGuid().ToString("N"))
+        Directory.CreateDirectory(ordner)
+        Dim adresse As String = Path.Combine(ordner, "adresse")
+        File.WriteAllText(Path.Combine(ordner, "xdg-open"), "#!/bin/sh" & vbLf & "echo ""$1"" > " & adresse & vbLf)
+        Process.Start("chmod", "+x " & Path.Combine(ordner, "xdg-open")).WaitForExit()
+        Dim pfad As String = Environment.GetEnvironmentVariable("PATH")
+        Environment.SetEnvironmentVariable("PATH", ordner & ":" & pfad)
+        Dim f As New frmPellaRix()
+        Try
+            GetType(Control).GetMethod("OnClick", Reflection.BindingFlags.Instance Or Reflection.BindingFlags.NonPublic).Invoke(f.PictureBox1, {EventArgs.Empty})
+            Dim bis As DateTime = DateTime.Now.AddSeconds(10)
+            While Not File.Exists(adresse) AndAlso DateTime.Now < bis
+                Thread.Sleep(100)
+            End While
+            Thread.Sleep(200)
+        Finally
+            Environment.SetEnvironmentVariable("PATH", pfad)
+            f.Dispose()
+        End Try
+        Assert.Equal("http://www.pv-anbieter.example", File.ReadAllText(adresse).Trim())
+    End Sub
 End Class
