@@ -225,7 +225,7 @@ namespace SysaVo.ChartFX
 	[Flags]
 	public enum ClearDataFlag
 	{
-		All = 0x1,
+		All = Values | XValues | IniValues,
 		Values = 0x2,
 		XValues = 0x4,
 		IniValues = 0x8,

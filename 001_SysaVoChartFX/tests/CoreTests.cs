@@ -60,8 +60,12 @@ namespace SysaVo.ChartFX.Tests
 			}
 		}
 
+		/// <summary>
+		/// A bind clears all data first (ClearDataFlag.All), the real-time buffer with it: the rows
+		/// stand in their order, each under its own label, not wrapped into the buffer's ring.
+		/// </summary>
 		[Fact]
-		public void ARealTimeBuffersLabelsStayWithTheirValues()
+		public void RowsBoundIntoARealTimeChartStandInOrderUnderTheirLabels()
 		{
 			DataTable t = new DataTable();
 			t.Columns.Add("Name", typeof(string));
@@ -74,8 +78,12 @@ namespace SysaVo.ChartFX.Tests
 				chart.RealTimeSettings.Style = RealTimeStyle.Scroll;
 				chart.DataSource = t;
 				IDataArray y = chart.abp.Values;
-				for (int p = 0; p < 4; p++)
-					Assert.Equal("P" + y[0, p], chart.AxisX.labels[p]);
+				Assert.Equal(6, chart.NValues);
+				for (int p = 0; p < 6; p++)
+				{
+					Assert.Equal((double) p, y[0, p]);
+					Assert.Equal("P" + p, chart.AxisX.labels[p]);
+				}
 			}
 		}
 
