@@ -608,6 +608,20 @@ namespace SysaVo.ChartFX.Tests
 		}
 
 		[Fact]
+		public void ARadarsValueGridlinesDrawItsRings()
+		{
+			using (Chart chart = ChartOf(Gallery.Radar, false, new double[] { 4, 8, 6, 2, 5 }))
+			{
+				chart.AxisY.Gridlines = true;
+				Bitmap bmp = (Bitmap)chart.GetExportedImage(null);
+				int grid = chart.AxisY.GridInfo.Color.ToArgb();
+				Assert.True(Count(bmp, new Rectangle(Point.Empty, bmp.Size), c => c == grid) > 100);
+				// the other galleries keep their zero baseline
+				Assert.True((chart.AxisY.Style & AxisStyle.Fixed) != 0);
+			}
+		}
+
+		[Fact]
 		public void AHatchedPointIsFilledWithItsHatch()
 		{
 			using (Chart chart = ChartOf(Gallery.Bar, false, new double[] { 8, 8 }))
