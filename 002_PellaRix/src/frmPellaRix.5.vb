@@ -21,14 +21,7 @@ Partial Public Class frmPellaRix
         Fortschrittsleiste.Minimum = 0
         Fortschrittsleiste.Value = 1
 
-        berechnetOK = False
-        dayCounter = 0
-        pageCounter = 0
-        smaltable.Clear()
-        table.Rows.Clear()
-        resultAllTable.Clear()
-        resultPartTable.Clear()
-        intervall = 0
+        DatenZuruecksetzen()
 
         menAnzWoche.Enabled = True
         menAnzMonat.Enabled = True

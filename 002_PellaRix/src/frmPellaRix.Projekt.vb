@@ -191,8 +191,8 @@ Partial Public Class frmPellaRix
     End Sub
 
     ''' <summary>
-    ''' Frühere Daten weg, wie btnMesswerte_einlesen_Click vor dem Laden: Projekt öffnen,
-    ''' Dateien zusammenfügen und Startdatum ändern laden danach über tmrStartLaden.
+    ''' Frühere Daten weg vor dem Laden: btnMesswerte_einlesen_Click, Projekt öffnen,
+    ''' Dateien zusammenfügen und Startdatum ändern (diese laden danach über tmrStartLaden).
     ''' </summary>
     Friend Sub DatenZuruecksetzen()
         berechnetOK = False
