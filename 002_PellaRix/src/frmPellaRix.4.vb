@@ -166,7 +166,10 @@ Partial Public Class frmPellaRix
 
         Catch ex As Exception
             MessageBox.Show("Error occured at starting process! You use a " & OSversion & " of Microsoft Windows! Please check if PellaRix is installed in the same version!" & vbCr)
-            ' End, wie beim Schließen: Application.Exit im Load wirft unter Mono (NullReferenceException)
+            ' End, wie beim Schließen: Application.Exit im Load wirft unter Mono (NullReferenceException).
+            ' Vorher das Hauptfenster freigeben, das die Meldung besitzt: sonst löst Monos Finalizer sie
+            ' nach der X-Verbindung von ihm (ObjectDisposedException, Exit-Code 255).
+            Me.Dispose()
             End
 
         End Try

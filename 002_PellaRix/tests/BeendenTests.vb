@@ -67,8 +67,9 @@ Public Class BeendenTests
     Public Sub StartfehlerEndetNachSeinerMeldungStill()
         Dim exitCode As Integer
         Dim zeilen() As String = ImKindprozess("KindOhneSprache", exitCode)
-        Assert.Single(zeilen)
+        Assert.Equal(2, zeilen.Length)
         Assert.StartsWith("Error occured at starting process!", zeilen(0))
+        Assert.Equal("gebundene Fenster 0", zeilen(1))
         Assert.Equal(0, exitCode)
     End Sub
 
@@ -98,8 +99,11 @@ Public Class BeendenTests
         Threading.Thread.CurrentThread.CurrentCulture = Globalization.CultureInfo.InvariantCulture
         Testumgebung.NachrichtenschlangeAnlegen()
         MeldungBeantworten(DialogResult.OK)
-        PellaRix.My.MyProject.Forms.frmPellaRix.Show()
-        Console.Out.Write("weiter" & vbLf)
+        ' Hinge die Meldung beim Ende noch am Hauptfenster, löste Monos Finalizer sie nach der
+        ' X-Verbindung von ihm (ObjectDisposedException, Exit-Code 255, in jedem zweiten Lauf).
+        ' Der Start wie im Programm: nur dann gehört die Meldung dem Hauptfenster.
+        AddHandler AppDomain.CurrentDomain.ProcessExit, Sub() Console.Out.Write("gebundene Fenster " & Application.OpenForms.Cast(Of Form)().Sum(Function(f) f.OwnedForms.Length) & vbLf)
+        GetType(frmPellaRix).Assembly.EntryPoint.Invoke(Nothing, {New String() {}})
     End Sub
 
     ''' <summary>Gibt den Text der nächsten Meldung des Programms aus und beantwortet sie mit antwort.</summary>
