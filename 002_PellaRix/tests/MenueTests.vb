@@ -8,7 +8,7 @@ Imports Microsoft.Win32
 ''' <summary>
 ''' Die Menüs Extras, Optionen und Drucken: Dateien anhängen, Startdatum ändern, Update suchen
 ''' (gegen den FTP-Stand-in stubs/ftp/start.sh, den der Test selbst startet, wenn er nicht schon
-''' läuft), die Registrierung eines Messgeräts und das Drucken.
+''' läuft, und danach wieder anhält), die Registrierung eines Messgeräts und das Drucken.
 ''' </summary>
 Public Class MenueTests
     Private Const FtpPort As String = "2121"
@@ -154,7 +154,7 @@ Public Class MenueTests
     <Fact>
     Public Sub UpdateSucheLaedtDieNeuereVersion()
         Vorbereiten()
-        FtpStandInStarten()
+        Dim server As Integer = FtpStandInStarten()
         Dim haupt As New frmPellaRix()
         Dim geladen As String = Path.GetFullPath("PellaRix2x64.exe")
         If File.Exists(geladen) Then File.Delete(geladen)
@@ -169,13 +169,14 @@ Public Class MenueTests
             Assert.Equal("PellaRix2x64.exe (Stand-in des Update-Servers)" & vbLf, File.ReadAllText(geladen))
         Finally
             If File.Exists(geladen) Then File.Delete(geladen)
+            FtpStandInAnhalten(server)
         End Try
     End Sub
 
     <Fact>
     Public Sub UpdateSucheOhneNeuereVersionSagtEs()
         Vorbereiten()
-        FtpStandInStarten()
+        Dim server As Integer = FtpStandInStarten()
         Dim haupt As New frmPellaRix()
         Dim version As Date = MeineVersion
         MeineVersion = New DateTime(2020, 1, 1)
@@ -186,6 +187,7 @@ Public Class MenueTests
             End Using
         Finally
             MeineVersion = version
+            FtpStandInAnhalten(server)
         End Try
     End Sub
 
@@ -255,10 +257,11 @@ Public Class MenueTests
     End Function
 
     ''' <summary>
-    ''' Startet stubs/ftp/start.sh (es tut nichts, wenn der Stand-in schon läuft) und stellt die
-    ''' Einstellung FtpServer des Programms auf ihn.
+    ''' Startet stubs/ftp/start.sh (läuft der Stand-in schon, gibt es nur sein Zertifikat) und stellt
+    ''' die Einstellung FtpServer des Programms auf ihn; gibt die Nummer des Servers, den dieser
+    ''' Aufruf gestartet hat (0, wenn er schon lief), für FtpStandInAnhalten.
     ''' </summary>
-    Private Shared Sub FtpStandInStarten()
+    Private Shared Function FtpStandInStarten() As Integer
         Dim ordner As New DirectoryInfo(AppDomain.CurrentDomain.BaseDirectory)
         Do Until ordner Is Nothing OrElse File.Exists(Path.Combine(ordner.FullName, "stubs", "ftp", "start.sh"))
             ordner = ordner.Parent
@@ -266,12 +269,20 @@ Public Class MenueTests
         Assert.NotNull(ordner)
         Dim psi As New ProcessStartInfo("bash", """" & Path.Combine(ordner.FullName, "stubs", "ftp", "start.sh") & """")
         psi.UseShellExecute = False
+        psi.RedirectStandardOutput = True
         psi.EnvironmentVariables("PELLARIX_FTP_PORT") = FtpPort
         Using p As Process = Process.Start(psi)
+            Dim ausgabe As String = p.StandardOutput.ReadToEnd()
             p.WaitForExit()
             Assert.Equal(0, p.ExitCode)
+            PellaRix.My.MySettings.Default.FtpServer = "127.0.0.1:" & FtpPort
+            If ausgabe.Contains("already runs") Then Return 0
+            Return CInt(File.ReadAllText("/tmp/pellarix-ftp/vsftpd.pid").Trim())
         End Using
-        PellaRix.My.MySettings.Default.FtpServer = "127.0.0.1:" & FtpPort
+    End Function
+
+    Private Shared Sub FtpStandInAnhalten(ByVal server As Integer)
+        If server <> 0 Then Process.GetProcessById(server).Kill()
     End Sub
 End Class
 

@@ -20,21 +20,7 @@ version=${PELLARIX_FTP_VERSION:-01.03.2013}
 user='download@files.example'
 pass='<FTP_PASSWORD>'
 
-if [ -f "$dir/vsftpd.pid" ] && kill -0 "$(cat "$dir/vsftpd.pid")" 2>/dev/null; then
-	echo "ftp stand-in already runs (pid $(cat "$dir/vsftpd.pid"))"
-	exit 0
-fi
-
-mkdir -p "$dir/root" "$dir/empty"
-chmod 755 "$dir" "$dir/root"
-chmod 555 "$dir/empty"
-
-# What the update check fetches
-printf '%s\r\n' "$version" > "$dir/root/MVupdate.txt"
-printf 'PellaRix2x32.exe (Stand-in des Update-Servers)\n' > "$dir/root/PellaRix2x32.exe"
-printf 'PellaRix2x64.exe (Stand-in des Update-Servers)\n' > "$dir/root/PellaRix2x64.exe"
-chmod 644 "$dir/root/"*
-
+mkdir -p "$dir"
 # Self-signed certificate for 127.0.0.1
 if [ ! -f "$dir/cert.pem" ]; then
 	openssl req -x509 -newkey rsa:2048 -nodes -days 3650 -subj "/CN=127.0.0.1" \
@@ -48,6 +34,23 @@ fi
 trust="${HOME:-/root}/.config/.mono/new-certs/Trust"
 mkdir -p "$trust"
 cp "$dir/cert.pem" "$trust/$(openssl x509 -in "$dir/cert.pem" -noout -subject_hash).0"
+
+# Already running (its port answers; a stopped server can stay a zombie for a while): the caller
+# has the certificate now, nothing more to do
+if [ -f "$dir/vsftpd.pid" ] && (exec 3<>/dev/tcp/127.0.0.1/"$port") 2>/dev/null; then
+	echo "ftp stand-in already runs (pid $(cat "$dir/vsftpd.pid"))"
+	exit 0
+fi
+
+mkdir -p "$dir/root" "$dir/empty"
+chmod 755 "$dir" "$dir/root"
+chmod 555 "$dir/empty"
+
+# What the update check fetches
+printf '%s\r\n' "$version" > "$dir/root/MVupdate.txt"
+printf 'PellaRix2x32.exe (Stand-in des Update-Servers)\n' > "$dir/root/PellaRix2x32.exe"
+printf 'PellaRix2x64.exe (Stand-in des Update-Servers)\n' > "$dir/root/PellaRix2x64.exe"
+chmod 644 "$dir/root/"*
 
 # The one login, by PAM against a password file
 printf '%s:%s\n' "$user" "$(openssl passwd -1 "$pass")" > "$dir/passwd"

@@ -110,8 +110,9 @@ Partial Friend NotInheritable Class MySettings
     End Property
 
     ''' <summary>
-    ''' Server der Update-Suche (ftpdown); ein Lauf stellt ihn in PellaRix.exe.config oder zur
-    ''' Laufzeit auf seinen eigenen Rechner.
+    ''' Server der Update-Suche (ftpdown); ein Lauf stellt ihn in seiner user.config (unter Mono in
+    ''' ~/.local/share/PellaRix/PellaRix.exe_Url_..., siehe README) oder zur Laufzeit auf seinen
+    ''' eigenen Rechner.
     ''' </summary>
     <Global.System.Diagnostics.DebuggerNonUserCodeAttribute(), _
      Global.System.Configuration.UserScopedSettingAttribute(), _
