@@ -125,9 +125,10 @@ namespace SysaVo.ChartFX
 
 		/// <summary>
 		/// Shows only dMin..dMax, given in the axis's direction (the higher first on an inverted
-		/// axis); the next layout snaps the view to whole minor steps. An empty range zooms back
-		/// out to the whole range: equal limits, or a click in zoom mode, which ZoomToTrackRect
-		/// snaps inward to whole categories (2.3 gives 3 to 2).
+		/// axis), on a category axis the categories dMin to dMax out to their slots' edges; the
+		/// next layout snaps the view to whole minor steps. An empty range zooms back out to the
+		/// whole range: equal limits, or a click in zoom mode, which ZoomToTrackRect snaps inward
+		/// to whole categories (2.3 gives 3 to 2).
 		/// </summary>
 		public void Zoom(double dMin, double dMax)
 		{
@@ -142,8 +143,9 @@ namespace SysaVo.ChartFX
 			else
 			{
 				isScrolling = true;
-				visibleMin = ValueToScale(dMin);
-				visibleMax = ValueToScale(dMax);
+				double dHalf = IsDependent() && !DisplayInfo.m_bUseXData ? (fInverted ? -0.5 : 0.5) : 0;
+				visibleMin = ValueToScale(dMin) - dHalf;
+				visibleMax = ValueToScale(dMax) + dHalf;
 			}
 			RequestRepaint(true, true);
 		}

@@ -165,6 +165,9 @@ namespace SysaVo.ChartFX
 			{
 				if (scaleStrategy == null)
 					scaleStrategy = ScaleFactory.Create(this);
+				// a category walked over its X data stands on a point: the label is the point's X value
+				if (scaleStrategy.DataDriven)
+					dValue = ((IDataArray) DisplayInfo.OwnerChart.seriesData.XValues2)[0, (int) Math.Round(dValue - Math.Min(scaledMin, scaledMax) - 0.5)];
 				text = scaleStrategy.FormatValue(dValue / scaleUnit, labelsFormat);
 			}
 			return GetAxisLabelX(text);

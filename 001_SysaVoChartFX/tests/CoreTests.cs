@@ -135,6 +135,32 @@ namespace SysaVo.ChartFX.Tests
 		}
 
 		/// <summary>
+		/// A bar's label is its own X value: five weekly dates from a Monday get a label on each
+		/// week's bar up to the last Sunday in the data, each with the date of its bar.
+		/// </summary>
+		[Fact]
+		public void ABarChartOfWeeklyDatesLabelsEachBarWithItsOwnDate()
+		{
+			DataTable t = new DataTable();
+			t.Columns.Add("When", typeof(DateTime));
+			t.Columns.Add("A", typeof(double));
+			for (int i = 0; i < 5; i++)
+				t.Rows.Add(new DateTime(2025, 3, 3).AddDays(7 * i), 4.0 + i);
+			using (Chart chart = NewChart())
+			{
+				chart.Gallery = Gallery.Bar;
+				chart.DataSource = t;
+				chart.AxisX.LabelsFormat.Culture = System.Globalization.CultureInfo.InvariantCulture;
+				chart.AxisX.Notify = true;
+				System.Collections.Generic.List<string> drawn = new System.Collections.Generic.List<string>();
+				chart.GetAxisLabel += (s, e) => { if (e.Axis == chart.AxisX) drawn.Add(e.Label); };
+				chart.ExportSize = chart.Size;
+				chart.GetExportedImage(null);
+				Assert.Equal(new[] { "03/03/2025", "03/10/2025", "03/17/2025", "03/24/2025" }, drawn);
+			}
+		}
+
+		/// <summary>
 		/// The chart walks its rows by moving a binding manager's Position. A grid on the same form
 		/// bound to the same view, on a tab not yet shown, must not follow: Mono's DataGrid throws
 		/// "CurrentCell cannot be set at this time." when its manager moves before it has a handle.
@@ -512,6 +538,23 @@ namespace SysaVo.ChartFX.Tests
 				chart.ael.OnCommand(null, new CommandsEventArgs((int) CommandID.Palette, 0));
 				Assert.False(chart.abw);
 				Assert.Equal(0, chart.AxisX.ScrollSize);
+			}
+		}
+
+		[Fact]
+		public void AZoomRectangleOverTwoBarsShowsBothBars()
+		{
+			using (Form form = new Form())
+			{
+				Chart chart = ChartOnForm(form);
+				// from the left edge of the second bar to the right edge of the third
+				Point a = BarCenter(chart, 1, 8.0), b = BarCenter(chart, 2, 0.0);
+				chart.aek.ZoomToTrackRect(a.X - 20, a.Y, b.X + 20, b.Y);
+				PaintPanel(chart);
+				double min, max;
+				chart.AxisX.GetScrollView(out min, out max);
+				Assert.Equal(1.5, min, 6);
+				Assert.Equal(3.5, max, 6);
 			}
 		}
 
