@@ -1059,6 +1059,9 @@ namespace SysaVo.ChartFX
 			adg = (SeriesAttributesCollection) Keep(po.Serialize("Series", adg, null, ListFlags), adg);
 			adi = (ConstantLineCollection) Keep(po.Serialize("ConstantLines", adi, null, ListFlags), adi);
 			m_stripes = (StripeCollection) Keep(po.Serialize("Stripes", m_stripes, null, ListFlags), m_stripes);
+			adh = (PointAttributesCollection) Keep(po.Serialize("Points", adh, null, ListFlags), adh);
+			m_conditional = (ConditionalAttributesCollection) Keep(po.Serialize("ConditionalAttributes", m_conditional, null, ListFlags), m_conditional);
+			adk = (PaneCollection) Keep(po.Serialize("Panes", adk, null, ListFlags), adk);
 			abz = (I3DX) Keep(po.Serialize("View", abz, null, ObjFlags.None), abz);
 
 			Color clr = m_backColor;
@@ -1094,7 +1097,7 @@ namespace SysaVo.ChartFX
 				adc[0] = ada;
 				adc[1] = m_axisY2;
 				adc[2] = adb;
-				foreach (object part in new object[] { adb, ada, m_axisY2, adg, ias, adi, m_stripes, abp.SeriesLabels, adb.labels })
+				foreach (object part in new object[] { adb, ada, m_axisY2, adg, ias, adi, m_stripes, adh, m_conditional, adk, abp.SeriesLabels, adb.labels })
 					DrawingUtils.SetDisplayInfoRecursive(part, acx);
 				adg.EnsureSeriesCount(Math.Max(0, abp.SeriesCount - 1));
 				OnSetProp(SetPropFlag.General);

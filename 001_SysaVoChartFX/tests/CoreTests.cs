@@ -232,6 +232,34 @@ namespace SysaVo.ChartFX.Tests
 			}
 		}
 
+		[Theory]
+		[InlineData(FileFormat.XML)]
+		[InlineData(FileFormat.Binary)]
+		[InlineData(FileFormat.Auto)]
+		public void ExportImportKeepsPointAttributesConditionsAndPanes(FileFormat format)
+		{
+			using (Chart chart = NewChart())
+			{
+				PutData(chart, new[] { new[] { 1.0, 2.0, 3.0 } });
+				chart.Point[0, 2].Color = Color.Magenta;
+				chart.Panes[0].Proportion = 3;
+				using (Chart copy = Roundtrip(chart, format))
+				{
+					// the third bar is painted in the point's own colour
+					copy.ExportSize = new Size(400, 300);
+					Bitmap bmp = (Bitmap) copy.GetExportedImage(null);
+					Rectangle plot = (Rectangle) copy.acx.m_rcChart;
+					Assert.Equal(Color.Magenta.ToArgb(), bmp.GetPixel(plot.Left + plot.Width * 5 / 6, copy.AxisY.ValueToPixel(1.0)).ToArgb());
+					Assert.Equal(3, copy.Panes[0].Proportion);
+				}
+				// conditions set the points themselves, so they go to a file on their own
+				chart.ConditionalAttributes.Add(new ConditionalAttributes());
+				chart.ConditionalAttributes[0].Condition.To = 1.5;
+				using (Chart copy = Roundtrip(chart, format))
+					Assert.Equal(1.5, copy.ConditionalAttributes[0].Condition.To);
+			}
+		}
+
 		/// <summary>
 		/// XML leaves out what equals its default: that the X axis lies along the bottom, and the
 		/// side of an axis title. The loaded chart keeps them from its own axes.
@@ -480,6 +508,51 @@ namespace SysaVo.ChartFX.Tests
 				Assert.True(((IHighlightSource) chart.aek).IsHighlight(p, args));
 				chart.HighlightSettings.HighlightItem(chart.aek, args);
 				Assert.True(invalidated);
+				Bitmap bmp = PaintPanel(chart);
+				int series = chart.acd.SeriesColor(0).ToArgb() & 0xFFFFFF;
+				Assert.Equal(series, bmp.GetPixel(p.X, p.Y).ToArgb() & 0xFFFFFF);
+				Point other = BarCenter(chart, 2, 2.0);
+				Assert.NotEqual(series, bmp.GetPixel(other.X, other.Y).ToArgb() & 0xFFFFFF);
+			}
+		}
+
+		/// <summary>A caller's gallery: bars, under a command of their own.</summary>
+		sealed class BarsOfMine : IGalleryType
+		{
+			readonly IGalleryType m_bar = new SysaVo.ChartFX.GalleryObj.Bar();
+			public GalleryProp GetProperties(int n) { return m_bar.GetProperties((int) Gallery.Bar); }
+			public int GetNumSeries(int n) { return 1; }
+			public void Paint(int n, PaintMarkBase pm, out int maxSer, out int creaMarker) { m_bar.Paint((int) Gallery.Bar, pm, out maxSer, out creaMarker); }
+			public void Reset() { }
+			public object GetAttr(int n, GalleryAttribute attr, int index, PaintMarkBase pm)
+			{
+				switch (attr)
+				{
+					case GalleryAttribute.Picture: return new Bitmap(16, 16);
+					case GalleryAttribute.Name: return new[] { "Mine" };
+					case GalleryAttribute.Count: return 1;
+					case GalleryAttribute.PatchCount: return 1;
+				}
+				return m_bar.GetAttr((int) Gallery.Bar, attr, index, pm);
+			}
+		}
+
+		/// <summary>The highlight asks the gallery for its highlight attributes, not for PatchCount.</summary>
+		[Fact]
+		public void AGalleryExtensionPaintsItsHighlightedBar()
+		{
+			using (Form form = new Form())
+			{
+				Chart chart = ChartOnForm(form);
+				BarsOfMine mine = new BarsOfMine();
+				chart.Extensions.Add(mine);
+				int index;
+				chart.Gallery = (Gallery) chart.adr.FindGalleryIndex(mine, out index);
+				PaintPanel(chart);
+				Point p = BarCenter(chart, 1, 2.0);
+				HighlightEventArgs args = new HighlightEventArgs();
+				Assert.True(((IHighlightSource) chart.aek).IsHighlight(p, args));
+				chart.HighlightSettings.HighlightItem(chart.aek, args);
 				Bitmap bmp = PaintPanel(chart);
 				int series = chart.acd.SeriesColor(0).ToArgb() & 0xFFFFFF;
 				Assert.Equal(series, bmp.GetPixel(p.X, p.Y).ToArgb() & 0xFFFFFF);

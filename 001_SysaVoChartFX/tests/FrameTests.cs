@@ -5,6 +5,7 @@ using System.Windows.Forms;
 using SysaVo.ChartFX;
 using SysaVo.ChartFX.Base;
 using SysaVo.ChartFX.Borders;
+using SysaVo.ChartFX.Extensions;
 using Xunit;
 
 namespace SysaVo.ChartFX.Tests
@@ -253,19 +254,7 @@ namespace SysaVo.ChartFX.Tests
 		}
 	}
 
-	/// <summary>Values without the engine behind them (DataArray reports each write to the axes).</summary>
-	sealed class GridArray : IDataArrayEx
-	{
-		readonly System.Collections.Generic.Dictionary<int, double> m_values = new System.Collections.Generic.Dictionary<int, double>();
-		public double this[int s, int p] { get { return m_values[s * 1000 + p]; } set { m_values[s * 1000 + p] = value; } }
-		public double this[int i] { get { return m_values[i]; } set { m_values[i] = value; } }
-		public IData DataObj { get; set; }
-		public DataAccessMode Channel { get; set; }
-		public void ClearData() { m_values.Clear(); }
-		public bool HasData { get { return true; } }
-		public void ReOrder(int series, int points, bool allocHidden) { }
-	}
-
+	[Collection("Chart licence")]
 	public class DataEditorTests
 	{
 		static DataEditor Attach(ChartCore chart)
@@ -332,16 +321,30 @@ namespace SysaVo.ChartFX.Tests
 			}
 		}
 
-		[Fact]
-		public void AnEditedValueReachesTheChartValuesUnlessVetoed()
+		class DataWatch : IExtensionX, IDataX
 		{
-			using (ChartCore chart = new ChartCore())
+			internal int Changes;
+			public void Attach(IContainerX chart) { }
+			public void InitializeCommands(object commands) { }
+			public bool DataChanged(DataAccessMode channel) { Changes++; return false; }
+		}
+
+		/// <summary>An edit goes the way of OpenData/CloseData, so a caller's data extension hears of it.</summary>
+		[Fact]
+		public void AnEditedValueReachesTheChartValuesAndADataExtension()
+		{
+			using (Chart chart = CoreTests.NewChart())
 			{
-				DataEditor editor = Attach(chart);
-				chart.abp.Values = new GridArray();
-				Assert.True(editor.SetValue(1, 2, "7,25"));
+				chart.OpenData(DataAccessMode.Values, 2, 3);
+				chart.CloseData(DataAccessMode.Values);
+				DataWatch watch = new DataWatch();
+				chart.Extensions.Add(watch);
+				((ChartCore) chart).DataEditor = true;
+				chart.acr = new System.Globalization.CultureInfo("de-DE");
+				Assert.True(chart.adn.SetValue(1, 2, "7,25"));
 				Assert.Equal(7.25, ((IDataArray) chart.abp.Values)[1, 2]);
-				Assert.False(editor.SetValue(1, 2, "abc"));
+				Assert.Equal(1, watch.Changes);
+				Assert.False(chart.adn.SetValue(1, 2, "abc"));
 				Assert.Equal(7.25, ((IDataArray) chart.abp.Values)[1, 2]);
 			}
 		}

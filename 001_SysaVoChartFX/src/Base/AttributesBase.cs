@@ -37,7 +37,7 @@ namespace SysaVo.ChartFX.Base
 		internal Scheme m_nScheme;
 		internal ILink m_link;
 		internal Color m_clrLabel;
-		internal MultiFlag aut;
+		internal MultiFlag aut { get { return Global.MultiMask; } set { Global.MultiMask = value; } }
 		internal object m_source;
 		internal Color m_clrFore;
 		internal Color m_clrBack;

@@ -285,7 +285,9 @@ namespace SysaVo.ChartFX.Base
 			if (e.HandledFlag)
 				return false;
 
+			m_chart.OpenData(DataAccessMode.Values, (int) DataAccessMode.Unchanged, (int) DataAccessMode.Unchanged);
 			((IDataArray) m_chart.abp.Values)[nSeries, nPoint] = dValue;
+			m_chart.CloseData(DataAccessMode.Values);
 			m_chart.OnSetProp(SetPropFlag.Data);
 			Invalidate();
 			return true;

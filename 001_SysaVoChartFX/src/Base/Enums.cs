@@ -346,7 +346,7 @@ namespace SysaVo.ChartFX.Base
 		NumPies = 4,
 		ToolTipFormatEx = 5,
 		SubSeries = 6,
-		PatchCount = 7,
+		PatchCount = 13,
 		Cluster = 8,
 		Index = 9,
 		CreateObject = 10,
