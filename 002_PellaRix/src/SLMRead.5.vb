@@ -157,9 +157,11 @@ Partial Public Class SLMRead
                 ' still lets reading go on. Exit Sub skips the sw.Close and the threadläuft
                 ' assignment below.
                 If i >= 7 And Not boolweiter Then
-                    ReadResult.Font = New Drawing.Font("Arial", 10, FontStyle.Bold)
-                    ReadResult.Text = res.Read_ResX(language, 456)
-                    ReadResult.Font = New Drawing.Font("Arial", 10, FontStyle.Regular)
+                    Me.Invoke(New MethodInvoker(Sub()
+                        ReadResult.Font = New Drawing.Font("Arial", 10, FontStyle.Bold)
+                        ReadResult.Text = res.Read_ResX(language, 456)
+                        ReadResult.Font = New Drawing.Font("Arial", 10, FontStyle.Regular)
+                    End Sub))
                     Me.Invoke(verbzu)
                     Exit Sub
                 End If

@@ -341,7 +341,7 @@ Partial Public Class frmPellaRix
             csvstring = csvstring + res.Read_ResX(language, 206)
 
             csvstring = csvstring + vbNewLine & vbNewLine
-            csvstring = csvstring & "Nr." & ";" & res.Read_ResX(language, 252) & ";" & "Ptot [W/m2]" & ";" & "Tmes [C]" & ";" & "Tmod [C]" & ";" & "Umpp [V]" & ";" & "Impp [A]" & ";" & "Pmpp [W]" & ";" & "Pout [W]" & vbNewLine
+            csvstring = csvstring & "Nr." & ";" & res.Read_ResX(language, 252) & ";" & "Ptot [W/m2]" & ";" & "Tmes [C]" & vbNewLine
 
             sw.Write(csvstring)
 

@@ -13,6 +13,7 @@ Partial Public Class frmPellaRix
         Dim zpos, zpos1 As Integer
         Dim tagt, monatt, jahrt As String
         tageszaehler = 0
+        Tagesposition = 0
         TagesArray = New Integer(1000) {}
         dterstellen()
 

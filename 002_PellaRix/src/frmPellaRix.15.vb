@@ -225,6 +225,7 @@ Partial Public Class frmPellaRix
     End Sub
     Sub vergleich2Dateilesen(ByVal Dateiname As String, Optional ByVal Prjdatei As Boolean = False)
         tageszaehler2 = 0
+        Tagesposition2 = 0
         ' Day boundaries fit up to index 1000. Any more raise an IndexOutOfRangeException.
         ReDim TagesArray2(1000)
         '   reset necesary variables

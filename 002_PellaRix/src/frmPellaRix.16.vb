@@ -8,6 +8,7 @@ Partial Public Class frmPellaRix
     Public Sub Vergleich2prjladen(ByVal Dateiname As String)
         Dim aas As Short
         Dim strInvName, strDBNam As String
+        Dim strVerlust1, strVerlust2, strVerlust4, strVerlust5, strVerlust6 As String
 
         ' OpenOrCreate with read access creates an empty file if it is missing. ReadLine then
         ' gives no text and no field is parsed.
@@ -19,8 +20,10 @@ Partial Public Class frmPellaRix
         ' Die erste Zeile hat den Aufbau von Vergleich1prjladen; dieser Aufbau steht in der zweiten.
         strProjekt = SR01.ReadLine
 
-        ' Each field below is built one character at a time by appending. These targets must be
-        ' emptied first, or loading a second project would append to the first one's values.
+        ' Each field below is built one character at a time by appending. The losses are built in
+        ' strings of their own and set after the loop, Text and then Value as Projekt_erstellen
+        ' does (the handlers of losses 2 to 6 read Text): Mono shows an emptied box as "0,00", so
+        ' appending to its Text gave 0,002 for 2.
         tboVerlust1.Text = ""
         tboVerlust2.Text = ""
         tboVerlust4.Text = ""
@@ -56,21 +59,21 @@ Partial Public Class frmPellaRix
                 Case 4
                 Case 5
                 Case 6
-                    tboVerlust1.Text = tboVerlust1.Text & Mid(strProjekt, a05, 1)
+                    strVerlust1 &= Mid(strProjekt, a05, 1)
 
                 Case 7
-                    tboVerlust2.Text = tboVerlust2.Text & Mid(strProjekt, a05, 1)
+                    strVerlust2 &= Mid(strProjekt, a05, 1)
 
                 Case 8
 
                 Case 9
-                    tboVerlust4.Text = tboVerlust4.Text & Mid(strProjekt, a05, 1)
+                    strVerlust4 &= Mid(strProjekt, a05, 1)
 
                 Case 10
-                    tboVerlust5.Text = tboVerlust5.Text & Mid(strProjekt, a05, 1)
+                    strVerlust5 &= Mid(strProjekt, a05, 1)
 
                 Case 11
-                    tboVerlust6.Text = tboVerlust6.Text & Mid(strProjekt, a05, 1)
+                    strVerlust6 &= Mid(strProjekt, a05, 1)
 
                 Case 12
                     strInvName &= Mid(strProjekt, a05, 1)
@@ -98,6 +101,16 @@ Partial Public Class frmPellaRix
                     If CDbl(Mid(strProjekt, a05, 1)) = 2 Then frmwr.wrUsing = False
             End Select
         Next
+        tboVerlust1.Text = strVerlust1
+        tboVerlust2.Text = strVerlust2
+        tboVerlust4.Text = strVerlust4
+        tboVerlust5.Text = strVerlust5
+        tboVerlust6.Text = strVerlust6
+        tboVerlust1.Value = CDec(CDbl(strVerlust1))
+        tboVerlust2.Value = CDec(CDbl(strVerlust2))
+        tboVerlust4.Value = CDec(CDbl(strVerlust4))
+        tboVerlust5.Value = CDec(CDbl(strVerlust5))
+        tboVerlust6.Value = CDec(CDbl(strVerlust6))
 
         Dim vb As New datenbank    'Datenbank vorbereiten
         vb.NameSuchen(strDBNam)

@@ -336,7 +336,7 @@ Partial Public Class frmPellaRix
     End Sub
 
     Private Sub PictureBox1_DoubleClick(ByVal sender As Object, ByVal e As System.EventArgs) Handles PictureBox1.DoubleClick
-        System.Diagnostics.Process.Start("http://www.pv-anbieter.example")
+        PictureBox1_Click(sender, e)
     End Sub
 
 #End Region

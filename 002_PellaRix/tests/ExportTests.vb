@@ -159,6 +159,7 @@ Public Class ExportTests
             Dim csv() As String = File.ReadAllLines(Path.Combine(ordner, "lauf.csv"))
             Dim ab As Integer = Array.FindIndex(csv, Function(z) z.StartsWith("Nr.;"))
             Assert.True(ab > 0)
+            Assert.Equal("Nr.;Zeit;Ptot [W/m2];Tmes [C]", csv(ab))
             Assert.Equal(660, csv.Length - ab - 1)
             Dim zeile As DataRow = f.table.Rows(100)
             Assert.Equal(zeile("Nummer") & ";" & CStr(zeile("Zeit")) & ";" & zeile("Ptot") & ";" & zeile("Tmes") & ";", csv(ab + 1 + 100))

@@ -131,6 +131,25 @@ Public Class GeraetTests
         Next
     End Sub
 
+    ''' <summary>
+    ''' "Auslesen starten" ohne offene USB-Verbindung: das Fenster zeigt Meldung 456, Schrift und
+    ''' Text ändern sich auf seinem Thread (Monos Zeichnen verträgt keinen anderen).
+    ''' </summary>
+    <Fact>
+    Public Sub AuslesenOhneVerbindungMeldetAufDemThreadDesFensters()
+        Dim f As SLMRead = Lesefenster()
+        Waehlen(f, "USB Kabel")
+        Dim threads As New List(Of Integer)
+        AddHandler f.ReadResult.TextChanged, Sub() threads.Add(Threading.Thread.CurrentThread.ManagedThreadId)
+        AddHandler f.ReadResult.FontChanged, Sub() threads.Add(Threading.Thread.CurrentThread.ManagedThreadId)
+        Using bediener As New Dialogbediener(Path.Combine(Ordner(), "ohne.sld"), "Save")
+            Klicken(f, "ReadStart_Click")
+            Aufraeumen()
+        End Using
+        Assert.Contains(res.Read_ResX(language, 456), f.ReadResult.Text)
+        Assert.All(threads, Sub(t) Assert.Equal(Threading.Thread.CurrentThread.ManagedThreadId, t))
+    End Sub
+
     <Fact>
     Public Sub OhneGeraetMeldungUndKeineDatei()
         Dim sld As String = Path.Combine(Ordner(), "leer.sld")

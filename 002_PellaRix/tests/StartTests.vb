@@ -133,7 +133,8 @@ Public Class StartTests
 
     ''' <summary>
     ''' Die Logo-Leiste oben öffnet die Adresse des Herstellers im Öffner des Desktops, xdg-open: hier
-    ''' eines vorn im PATH, das die Adresse, die es bekommt, in eine Datei schreibt.
+    ''' eines vorn im PATH, das die Adresse, die es bekommt, in eine Datei schreibt. Ein Doppelklick
+    ''' ebenso.
     ''' </summary>
     <Fact>
     Public Sub LogoLeisteOeffnetDieAdresseImOeffnerDesDesktops()
@@ -147,16 +148,19 @@ Public Class StartTests
         Environment.SetEnvironmentVariable("PATH", ordner & ":" & pfad)
         Dim f As New frmPellaRix()
         Try
-            GetType(Control).GetMethod("OnClick", Reflection.BindingFlags.Instance Or Reflection.BindingFlags.NonPublic).Invoke(f.PictureBox1, {EventArgs.Empty})
-            Dim bis As DateTime = DateTime.Now.AddSeconds(10)
-            While Not File.Exists(adresse) AndAlso DateTime.Now < bis
-                Thread.Sleep(100)
-            End While
-            Thread.Sleep(200)
+            For Each ereignis As String In {"OnClick", "OnDoubleClick"}
+                File.Delete(adresse)
+                GetType(Control).GetMethod(ereignis, Reflection.BindingFlags.Instance Or Reflection.BindingFlags.NonPublic).Invoke(f.PictureBox1, {EventArgs.Empty})
+                Dim bis As DateTime = DateTime.Now.AddSeconds(10)
+                While Not File.Exists(adresse) AndAlso DateTime.Now < bis
+                    Thread.Sleep(100)
+                End While
+                Thread.Sleep(200)
+                Assert.Equal("http://www.pv-anbieter.example", File.ReadAllText(adresse).Trim())
+            Next
         Finally
             Environment.SetEnvironmentVariable("PATH", pfad)
             f.Dispose()
         End Try
-        Assert.Equal("http://www.pv-anbieter.example", File.ReadAllText(adresse).Trim())
     End Sub
 End Class

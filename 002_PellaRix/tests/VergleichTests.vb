@@ -63,6 +63,34 @@ Public Class VergleichTests
     End Sub
 
     ''' <summary>
+    ''' Nach dem Blättern neu geladen, öffnet jede Seite auf dem ersten Tag ihrer Datei.
+    ''' </summary>
+    <Fact>
+    Public Sub NachDemBlaetternGeladenOeffnetDenErstenTag()
+        Dim f As frmPellaRix = DialogBediener14.Hauptfenster()
+        Dim ordner As String = DialogBediener14.Arbeitsordner()
+        Dim datei1 As String = DialogBediener14.Messdatei("Vergleich1.sld", ordner)
+        Dim datei2 As String = DialogBediener14.Messdatei("Vergleich2.sld", ordner)
+        Using b As New DialogBediener14()
+            For Each blaettern As Boolean In {True, False}
+                b.Datei(f.OpenFileDialog1, datei1)
+                DialogBediener14.Klick(f, "btnvergleichDatei1_Click")
+                b.Datei(f.OpenFileDialog1, datei2)
+                DialogBediener14.Klick(f, "btnvergleichDatei2_Click")
+                If blaettern Then
+                    DialogBediener14.Klick(f, "btnvergleich1vor_Click")
+                    DialogBediener14.Klick(f, "btnvergleich2vor_Click")
+                End If
+            Next
+            For Each tabelle As DataTable In {dtvergleich1, dtvergleich2}
+                Assert.True(Gezeigt(tabelle).Count > 100)
+                Assert.True(Gezeigt(tabelle).TrueForAll(Function(z) z.Date = New Date(2025, 6, 15)))
+            Next
+            Assert.Empty(b.Meldungen)
+        End Using
+    End Sub
+
+    ''' <summary>
     ''' Ein Projekt als erster Vergleich: Pmpp, I und U sind berechnet, die Kästchen zeigen und
     ''' verbergen die Größen im Diagramm.
     ''' </summary>
@@ -105,6 +133,41 @@ Public Class VergleichTests
             Assert.Equal(DataType.NotUsed, f.chartVergleich1.DataType(3))
             Assert.Equal(DataType.Value, f.chartVergleich1.DataType(2))
             Assert.Empty(b.Meldungen)
+        End Using
+    End Sub
+
+    ''' <summary>
+    ''' Ein Projekt als zweiter Vergleich bringt seine Verluste in die Felder der Auswertung, und
+    ''' die Auswertung rechnet mit ihnen.
+    ''' </summary>
+    <Fact>
+    Public Sub ProjektImZweitenVergleichBringtSeineVerluste()
+        Dim f As frmPellaRix = DialogBediener14.Hauptfenster()
+        Dim ordner As String = DialogBediener14.Arbeitsordner()
+        Using b As New DialogBediener14()
+            f.strDateiname = DialogBediener14.Messdatei("Vergleich1.sld", ordner)
+            Dim db As New datenbank()
+            db.NameSuchen("SW 235P")
+            Dim inv As New inverterdb()
+            inv.invnamesuchen("IV 3000")
+            Dim felder As NumericUpDown() = {f.tboVerlust1, f.tboVerlust2, f.tboVerlust4, f.tboVerlust5, f.tboVerlust6}
+            Dim verluste As Decimal() = {2D, 3D, 0.5D, 1D, 1.25D}
+            For i As Integer = 0 To 4
+                felder(i).Value = verluste(i)
+            Next
+            f.dateiProjekt = Path.Combine(ordner, "anlage.prj")
+            f.ProjektSpeichern()
+            For Each feld As NumericUpDown In felder
+                feld.Value = 0D
+            Next
+
+            b.Datei(f.OpenFileDialog1, f.strDateiname)
+            DialogBediener14.Klick(f, "btnvergleichDatei1_Click")
+            b.Datei(f.OpenFileDialog1, f.dateiProjekt)
+            DialogBediener14.Klick(f, "btnvergleichDatei2_Click")
+            Assert.Empty(b.Meldungen)
+            Assert.Equal(verluste, felder.Select(Function(feld) feld.Value).ToArray())
+            Assert.Equal(100 - 7.75, f.WRVerl, 6)
         End Using
     End Sub
 End Class
