@@ -142,6 +142,11 @@ namespace SysaVo.ChartFX
 				if (!(advance > 0))
 					yield break;
 				value += advance;
+				// a data-driven step whose period runs over the data's end counts one past it:
+				// the period's last point is the data's last
+				double dLast = Math.Max(scaledMin, scaledMax) - 0.5;
+				if (scaleStrategy.DataDriven && value > dLast && value - advance < dLast)
+					value = dLast;
 			}
 		}
 

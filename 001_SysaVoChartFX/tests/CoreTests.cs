@@ -136,7 +136,7 @@ namespace SysaVo.ChartFX.Tests
 
 		/// <summary>
 		/// A bar's label is its own X value: five weekly dates from a Monday get a label on each
-		/// week's bar up to the last Sunday in the data, each with the date of its bar.
+		/// week's bar, the last week's too, each with the date of its bar.
 		/// </summary>
 		[Fact]
 		public void ABarChartOfWeeklyDatesLabelsEachBarWithItsOwnDate()
@@ -156,7 +156,7 @@ namespace SysaVo.ChartFX.Tests
 				chart.GetAxisLabel += (s, e) => { if (e.Axis == chart.AxisX) drawn.Add(e.Label); };
 				chart.ExportSize = chart.Size;
 				chart.GetExportedImage(null);
-				Assert.Equal(new[] { "03/03/2025", "03/10/2025", "03/17/2025", "03/24/2025" }, drawn);
+				Assert.Equal(new[] { "03/03/2025", "03/10/2025", "03/17/2025", "03/24/2025", "03/31/2025" }, drawn);
 			}
 		}
 
