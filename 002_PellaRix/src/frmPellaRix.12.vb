@@ -495,6 +495,7 @@ Partial Public Class frmPellaRix
 
         dtmodul.Rows.Clear()
         dtauswahl.Rows.Clear()
+        boolSolarmodulgewählt = False
 
     End Sub
 
@@ -545,6 +546,7 @@ Partial Public Class frmPellaRix
 
         dtinvauswahl.Rows.Clear()
         dtinverter.Rows.Clear()
+        boolInvertergewählt = False
     End Sub
 
     Private Sub dgvinverter_CellDoubleClick(ByVal sender As Object, ByVal e As System.Windows.Forms.DataGridViewCellEventArgs) Handles dgvinverter.CellDoubleClick

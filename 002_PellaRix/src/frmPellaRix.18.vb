@@ -293,8 +293,8 @@ Partial Public Class frmPellaRix
     End Sub
     Private Sub tboVerluste1_ValueChanged(sender As System.Object, e As System.EventArgs) Handles tboVerlust1.ValueChanged
         Try
-            ' Only this box reads Value; the others parse Text, so text that CDbl cannot convert
-            ' sets that loss to 0. Verluste runs after every change, including the fallback.
+            ' Each box reads Value: in ValueChanged its Text still shows the old value. Verluste
+            ' runs after every change, including the fallback.
             intVerlust1 = Convert.ToDouble(tboVerlust1.Value)
         Catch ex As Exception
             intVerlust1 = 0
@@ -307,7 +307,7 @@ Partial Public Class frmPellaRix
 
         Try
             ' On a failed conversion the loss becomes 0 and Verluste still recalculates with it.
-            intVerlust2 = CDbl(tboVerlust2.Text)
+            intVerlust2 = CDbl(tboVerlust2.Value)
         Catch ex As Exception
             intVerlust2 = 0
         End Try
@@ -316,7 +316,7 @@ Partial Public Class frmPellaRix
     Private Sub tboVerlust4_ValueChanged(sender As System.Object, e As System.EventArgs) Handles tboVerlust4.ValueChanged
 
         Try
-            intVerlust4 = CDbl(tboVerlust4.Text)
+            intVerlust4 = CDbl(tboVerlust4.Value)
         Catch ex As Exception
             intVerlust4 = 0
         End Try
@@ -325,7 +325,7 @@ Partial Public Class frmPellaRix
     Private Sub tboVerlust5_ValueChanged(sender As System.Object, e As System.EventArgs) Handles tboVerlust5.ValueChanged
 
         Try
-            intVerlust5 = CDbl(tboVerlust5.Text)
+            intVerlust5 = CDbl(tboVerlust5.Value)
         Catch ex As Exception
             intVerlust5 = 0
         End Try
@@ -334,7 +334,7 @@ Partial Public Class frmPellaRix
     Private Sub tboVerlust6_ValueChanged(sender As System.Object, e As System.EventArgs) Handles tboVerlust6.ValueChanged
 
         Try
-            intVerlust6 = CDbl(tboVerlust6.Text)
+            intVerlust6 = CDbl(tboVerlust6.Value)
         Catch ex As Exception
             intVerlust6 = 0
         End Try

@@ -168,10 +168,8 @@ Partial Public Class frmPellaRix
             dtInvmodul.Rows.Clear()
 
             'Create Sampledata for Calculation Managment Efficiencytable
-            If dbldyneta.Length <= 200 Then
-                ' ReDim(199) gives 200 elements, so Length stays at 200. The "<= 200" test
-                ' therefore still holds on later visits, and the table is rebuilt every time tab 3
-                ' is selected.
+            ' Only while no curve fills the table (its last step still 0): a chosen curve stays.
+            If dbldyneta(dbldyneta.Length - 1) = 0 Then
                 ReDim dbldyneta(199)
                 Dim DynVmax As Double = 0
                 Dim Dyneta As Double = 0

@@ -49,6 +49,7 @@ Public Class inverterdb
     ''' Puts the inverters found by the filter into dtinverter and shows it in dgvinverter.
     ''' </summary>
     Private Sub invertertabellefuellen(ByVal filter As String)
+        frmPellaRix.dgvinverter.DataSource = Nothing
         dtinverter.Rows.Clear()
         For Each inverter As DataRow In dsKennlinien.Tables("Inverter").Select(filter, "Name")
             dtinverter.Rows.Add(inverterzeile(inverter, dtinverter))

@@ -268,6 +268,18 @@ Public Class AuswertungTests
     End Sub
 
     ''' <summary>
+    ''' Jeder Verlust, mit dem Pfeil um eine Stufe (0,01 %) erhöht, gilt sofort.
+    ''' </summary>
+    <Fact>
+    Public Sub VerlusteMitDenPfeilenGeltenSofort()
+        Dim f As frmPellaRix = Hauptfenster()
+        For Each feld As NumericUpDown In {f.tboVerlust1, f.tboVerlust2, f.tboVerlust4, f.tboVerlust5, f.tboVerlust6}
+            feld.UpButton()
+        Next
+        Assert.Equal(99.95, f.WRVerl, 6)
+    End Sub
+
+    ''' <summary>
     ''' Der Tag 11.06. ist eine Seite (Zeilen 181 bis 420); seine Zusammenfassung steht in
     ''' resultPartTable. Vorwärts blättern zeigt den 12.06.
     ''' </summary>

@@ -1,3 +1,4 @@
+Imports System.Linq
 Imports System.Reflection
 
 ''' <summary>
@@ -72,6 +73,28 @@ Public Class DatenbankTests
     End Sub
 
     ''' <summary>
+    ''' Die Suchfelder des Registers Wechselrichter nacheinander: die Liste zeigt jeden Treffer.
+    ''' </summary>
+    <Fact>
+    Public Sub WechselrichterlisteZeigtJedeSucheGanz()
+        Dim f As frmPellaRix = DialogBediener14.Hauptfenster()
+        f.Register.SelectedIndex = 3
+        f.cbinverterhersteller.SelectedItem = "Wandlerwerk"
+        f.cbinvLeistung.SelectedItem = "<5"
+        Assert.Equal(New String() {"HS-INV 3.6", "HS-INV 6.0", "IV 1700", "IV 3000", "IV 5000", "WW 2500", "WW 4200"}, Gezeigt(f.dgvinverter))
+        f.cbinvLeistung.SelectedItem = "10"
+        Assert.Equal(New String() {"IV 10000TL"}, Gezeigt(f.dgvinverter))
+    End Sub
+
+    Private Shared Function Gezeigt(ByVal g As DataGridView) As String()
+        Dim liste As New List(Of String)
+        For Each zeile As DataGridViewRow In g.Rows
+            If Not zeile.IsNewRow Then liste.Add(CStr(zeile.Cells("Name").Value))
+        Next
+        Return liste.ToArray()
+    End Function
+
+    ''' <summary>
     ''' Die Suche nach Zellart über ihr Auswahlfeld und der Doppelklick in der Trefferliste: das
     ''' Modul steht in der Auswahl und in den Werten, mit denen berechnet wird.
     ''' </summary>
@@ -89,6 +112,33 @@ Public Class DatenbankTests
         Assert.Equal(5.51, dblmodulImpp)
         Assert.Equal(5.85, dblmodulisc)
         Assert.Equal(240.0, dblmodulPmpp)
+    End Sub
+
+    ''' <summary>
+    ''' "Auswahl löschen" auf den Registern Moduldatenbank und Wechselrichter: danach meldet das
+    ''' Programm wie ohne Auswahl, dass kein Modul und kein Wechselrichter gewählt ist.
+    ''' </summary>
+    <Fact>
+    Public Sub NachAuswahlLoeschenWieOhneAuswahl()
+        Dim f As frmPellaRix = DialogBediener14.Hauptfenster()
+        Using b As New DialogBediener14()
+            f.Register.SelectedIndex = 2
+            f.Cbartsuche.SelectedItem = "HIT"
+            Doppelklick(f.dgvdb)
+            Handler(f, "btnModulClear_Click")
+            f.Register.SelectedIndex = 3
+            f.cbinverterhersteller.SelectedItem = "Wandlerwerk"
+            Doppelklick(f.dgvinverter)
+            Handler(f, "btninvClear_Click")
+            Handler(f, "btnModulanzerweitert_Click")
+            Handler(f, "btnBerechnung_Click_1")
+            Assert.Equal(New String() {res.Read_ResX(language, 574), res.Read_ResX(language, 544), res.Read_ResX(language, 546)}, b.Meldungen.Take(3))
+        End Using
+    End Sub
+
+    Private Shared Sub Doppelklick(ByVal g As DataGridView)
+        g.CurrentCell = g.Rows(0).Cells(0)
+        GetType(DataGridView).GetMethod("OnCellDoubleClick", BindingFlags.NonPublic Or BindingFlags.Instance).Invoke(g, New Object() {New DataGridViewCellEventArgs(0, 0)})
     End Sub
 
     ''' <summary>

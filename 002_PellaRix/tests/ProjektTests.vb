@@ -1,4 +1,5 @@
 Imports System.IO
+Imports System.Reflection
 
 <Collection("PellaRix-Hauptfenster")>
 Public Class ProjektTests
@@ -42,8 +43,8 @@ Public Class ProjektTests
         intmodulanzahl = 1
         f.radAuf3cmneu.Checked = True
         f.intAufstellung = 0
-        ' Wie nach einem Neustart: die Kennlinie hat ihre 2 Anfangsstufen.
-        ReDim dbldyneta(1)
+        ' Wie nach einem Neustart: die Kennlinie hat ihre 200 leeren Stufen.
+        ReDim dbldyneta(199)
         f.table.Rows.Clear()
         f.strDateiname = ""
         f.einlesenOK = False
@@ -57,8 +58,8 @@ Public Class ProjektTests
             Dim sld As String = DialogBediener14.Messdatei("Vergleich1.sld", ordner)
             b.Einlesen(f, sld)
             Einstellen(f)
-            ' Wie ein Benutzer: Register Wechselrichter (200 Stufen der Kennlinie), "Übernehmen" in
-            ' eta_frm (Kennlinie und Anordnung), berechnen.
+            ' Wie ein Benutzer: Register Wechselrichter, "Übernehmen" in eta_frm (Kennlinie und
+            ' Anordnung), berechnen.
             f.Register.SelectedIndex = 3
             Dim eta As New eta_frm()
             eta.Show()
@@ -102,6 +103,35 @@ Public Class ProjektTests
             DialogBediener14.Klick(f, "btnBerechnung_Click_1")
             Assert.Equal(pmpp, CDbl(f.table.Rows(75)("Pmpp")), 6)
             Assert.Empty(b.Meldungen)
+        End Using
+    End Sub
+
+    ''' <summary>
+    ''' Die in "Modulkennlinie und Anordnung" übernommene Kennlinie "hoch" rechnet in allen Stufen,
+    ''' auch nachdem das Register Wechselrichter gezeigt wurde.
+    ''' </summary>
+    <Fact>
+    Public Sub UebernommeneKennlinieWirdGerechnet()
+        Dim f As frmPellaRix = DialogBediener14.Hauptfenster()
+        Dim ordner As String = DialogBediener14.Arbeitsordner()
+        Using b As New DialogBediener14()
+            b.Einlesen(f, DialogBediener14.Messdatei("Vergleich1.sld", ordner))
+            f.Register.SelectedIndex = 2
+            f.cbhersteller.SelectedItem = "Sonnwerk"
+            f.dgvdb.CurrentCell = f.dgvdb.Rows(0).Cells(0)
+            GetType(DataGridView).GetMethod("OnCellDoubleClick", BindingFlags.NonPublic Or BindingFlags.Instance).Invoke(f.dgvdb, New Object() {New DataGridViewCellEventArgs(0, 0)})
+            DialogBediener14.Klick(f, "btnModulanzerweitert_Click")
+            Dim eta As eta_frm = PellaRix.My.MyProject.Forms.eta_frm
+            Dim kennlinie As DataTable = CType(eta.dgEtak.DataSource, DataView).Table
+            eta.TabControl1.SelectedIndex = 1
+            eta.TabControl2.SelectedIndex = 0
+            eta.RB_high.Checked = True
+            eta.btnCloseEta.PerformClick()
+            f.Register.SelectedIndex = 3
+            DialogBediener14.Klick(f, "btnBerechnung_Click_1")
+            ' 15.06.2025 13:30 (Zeile 75): volle Sonne, Stufe (Ptot - 5) / 5 der Kennlinie.
+            Dim z As DataRow = f.table.Rows(75)
+            Assert.Equal(CDbl(kennlinie.Rows(CInt((z("Ptot") - 5) / 5))(0)) * 100 / dblmoduleta, CDbl(z("Eta")), 3)
         End Using
     End Sub
 

@@ -202,9 +202,9 @@ Module Module1
     Public intmodulanzahl As Integer
     Public strdyneta As String
     ''' <summary>
-    ''' VB array bounds are upper indices, so dbldyneta has 2 elements, 0 and 1.
+    ''' VB array bounds are upper indices, so dbldyneta has 200 elements, 0 to 199, one per 5 W/m².
     ''' </summary>
-    Public dbldyneta(1) As Double
+    Public dbldyneta(199) As Double
     Public dtconfig As DataTable
     ''' <summary>
     ''' 21 entries, indices 0 to 20; TagesArray2 below has the same size.
