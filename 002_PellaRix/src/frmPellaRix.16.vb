@@ -21,9 +21,8 @@ Partial Public Class frmPellaRix
         strProjekt = SR01.ReadLine
 
         ' Each field below is built one character at a time by appending. The losses are built in
-        ' strings of their own and set after the loop, Text and then Value as Projekt_erstellen
-        ' does (the handlers of losses 2 to 6 read Text): Mono shows an emptied box as "0,00", so
-        ' appending to its Text gave 0,002 for 2.
+        ' strings of their own and their values set after the loop, as Vergleich1prjladen does:
+        ' Mono shows an emptied box as "0,00", so appending to its Text gave 0,002 for 2.
         tboVerlust1.Text = ""
         tboVerlust2.Text = ""
         tboVerlust4.Text = ""
@@ -101,11 +100,6 @@ Partial Public Class frmPellaRix
                     If CDbl(Mid(strProjekt, a05, 1)) = 2 Then frmwr.wrUsing = False
             End Select
         Next
-        tboVerlust1.Text = strVerlust1
-        tboVerlust2.Text = strVerlust2
-        tboVerlust4.Text = strVerlust4
-        tboVerlust5.Text = strVerlust5
-        tboVerlust6.Text = strVerlust6
         tboVerlust1.Value = CDec(CDbl(strVerlust1))
         tboVerlust2.Value = CDec(CDbl(strVerlust2))
         tboVerlust4.Value = CDec(CDbl(strVerlust4))
