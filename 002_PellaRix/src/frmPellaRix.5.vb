@@ -160,6 +160,60 @@ Partial Public Class frmPellaRix
 
 
     End Sub
+    ''' <summary>
+    ''' Füllt dbldyneta mit der Beispielkennlinie (200 Stufen zu 5 W/m²), mit der gerechnet wird,
+    ''' solange keine Kennlinie gewählt ist.
+    ''' </summary>
+    Sub Beispielkennlinie()
+        ReDim dbldyneta(199)
+        Dim DynVmax As Double = 0
+        Dim Dyneta As Double = 0
+        Dim dynCounter As Integer
+
+
+        ' The first pass only finds the largest Dyneta over 1 to 1000. The second pass
+        ' needs it as the divisor for normalising.
+        For dynCounter = 1 To 1000 ' Umpp wird durchgezählt , dynCounter entspricht Umpp
+            Dim Intenszitaet As Double
+            Dim Isc As Double
+            Dim VocT As Double
+            Dim Vmpp0 As Double
+            'Sample Daten für ein Z250 Panel aus dem Juli 2013 Sonnenhöchststand  ca 80° im Sommer
+            Intenszitaet = 34842
+            Isc = 0.0071
+            VocT = 126.9
+            Vmpp0 = 3803.8
+            Dyneta = dynCounter * Math.Log(Intenszitaet * dynCounter) / (Isc * dynCounter ^ 2 + dynCounter * VocT + Vmpp0)
+
+            If DynVmax < Dyneta Then
+                DynVmax = Dyneta
+            End If
+        Next
+        Dim h As Integer = 0
+        ' With the extra +4 in the body and the +1 from Next, this loop steps by 5: 5, 10,
+        ' …, 1000. That is 200 values for h = 0 to 199, which exactly fills
+        ' dbldyneta(199).
+        For dynCounter = 5 To 1000 ' Umpp wird durchgezählt , dynCounter entspricht Umpp
+            Dim Intenszitaet As Double
+            Dim Isc As Double
+            Dim VocT As Double
+            Dim Vmpp0 As Double
+            'Sample Daten für ein Z250 Panel aus dem Juli 2013 Sonnenhöchststand  ca 80° im Sommer
+            Intenszitaet = 34842
+            Isc = 0.0071
+            VocT = 126.9
+            Vmpp0 = 3803.8
+            Dyneta = dynCounter * Math.Log(Intenszitaet * dynCounter) / (Isc * dynCounter ^ 2 + dynCounter * VocT + Vmpp0)
+
+
+            ' Each entry is a percentage of the maximum found in the first loop, so values
+            ' are at most 100. The entry for counter 5 lands in h = 0 and the one for 1000
+            ' in h = 199.
+            dbldyneta(h) = 100 * (Dyneta / DynVmax)
+            h = h + 1
+            dynCounter = dynCounter + 4
+        Next
+    End Sub
     Private Sub Register_SelectedIndexChanged(sender As Object, e As EventArgs) Handles Register.SelectedIndexChanged
         ' SelectedIndex is zero-based, so 3 is the fourth tab and 10 is the eleventh.
         ausgewähltesTab = Register.SelectedIndex.ToString
@@ -169,56 +223,7 @@ Partial Public Class frmPellaRix
 
             'Create Sampledata for Calculation Managment Efficiencytable
             ' Only while no curve fills the table (its last step still 0): a chosen curve stays.
-            If dbldyneta(dbldyneta.Length - 1) = 0 Then
-                ReDim dbldyneta(199)
-                Dim DynVmax As Double = 0
-                Dim Dyneta As Double = 0
-                Dim dynCounter As Integer
-
-
-                ' The first pass only finds the largest Dyneta over 1 to 1000. The second pass
-                ' needs it as the divisor for normalising.
-                For dynCounter = 1 To 1000 ' Umpp wird durchgezählt , dynCounter entspricht Umpp
-                    Dim Intenszitaet As Double
-                    Dim Isc As Double
-                    Dim VocT As Double
-                    Dim Vmpp0 As Double
-                    'Sample Daten für ein Z250 Panel aus dem Juli 2013 Sonnenhöchststand  ca 80° im Sommer
-                    Intenszitaet = 34842
-                    Isc = 0.0071
-                    VocT = 126.9
-                    Vmpp0 = 3803.8
-                    Dyneta = dynCounter * Math.Log(Intenszitaet * dynCounter) / (Isc * dynCounter ^ 2 + dynCounter * VocT + Vmpp0)
-
-                    If DynVmax < Dyneta Then
-                        DynVmax = Dyneta
-                    End If
-                Next
-                Dim h As Integer = 0
-                ' With the extra +4 in the body and the +1 from Next, this loop steps by 5: 5, 10,
-                ' …, 1000. That is 200 values for h = 0 to 199, which exactly fills
-                ' dbldyneta(199).
-                For dynCounter = 5 To 1000 ' Umpp wird durchgezählt , dynCounter entspricht Umpp
-                    Dim Intenszitaet As Double
-                    Dim Isc As Double
-                    Dim VocT As Double
-                    Dim Vmpp0 As Double
-                    'Sample Daten für ein Z250 Panel aus dem Juli 2013 Sonnenhöchststand  ca 80° im Sommer
-                    Intenszitaet = 34842
-                    Isc = 0.0071
-                    VocT = 126.9
-                    Vmpp0 = 3803.8
-                    Dyneta = dynCounter * Math.Log(Intenszitaet * dynCounter) / (Isc * dynCounter ^ 2 + dynCounter * VocT + Vmpp0)
-
-
-                    ' Each entry is a percentage of the maximum found in the first loop, so values
-                    ' are at most 100. The entry for counter 5 lands in h = 0 and the one for 1000
-                    ' in h = 199.
-                    dbldyneta(h) = 100 * (Dyneta / DynVmax)
-                    h = h + 1
-                    dynCounter = dynCounter + 4
-                Next
-            End If
+            If dbldyneta(dbldyneta.Length - 1) = 0 Then Beispielkennlinie()
 
 
             Dim invrowin As DataRow

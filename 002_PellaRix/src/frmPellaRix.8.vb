@@ -72,6 +72,10 @@ Partial Public Class frmPellaRix
       Exit Function
     End If
 
+    ' Ohne gewählte Kennlinie rechnet die Beispielkennlinie, auch wenn das Register
+    ' Wechselrichter, das sie sonst anlegt, nicht gezeigt wurde.
+    If dbldyneta(dbldyneta.Length - 1) = 0 Then Beispielkennlinie()
+
     Dim row As DataRow
     row = table.NewRow
     Dim index As Integer

@@ -107,19 +107,26 @@ Public Class ProjektTests
     End Sub
 
     ''' <summary>
-    ''' Die in "Modulkennlinie und Anordnung" übernommene Kennlinie "hoch" rechnet in allen Stufen,
-    ''' auch nachdem das Register Wechselrichter gezeigt wurde.
+    ''' Nach einem Neustart, ein Modul nur per Doppelklick gewählt und gleich berechnet (ohne das
+    ''' Register Wechselrichter): es rechnet die Beispielkennlinie. Die dann in "Modulkennlinie und
+    ''' Anordnung" übernommene Kennlinie "hoch" rechnet in allen Stufen, auch nachdem das Register
+    ''' Wechselrichter gezeigt wurde.
     ''' </summary>
     <Fact>
     Public Sub UebernommeneKennlinieWirdGerechnet()
         Dim f As frmPellaRix = DialogBediener14.Hauptfenster()
         Dim ordner As String = DialogBediener14.Arbeitsordner()
+        ReDim dbldyneta(199)
         Using b As New DialogBediener14()
             b.Einlesen(f, DialogBediener14.Messdatei("Vergleich1.sld", ordner))
             f.Register.SelectedIndex = 2
             f.cbhersteller.SelectedItem = "Sonnwerk"
             f.dgvdb.CurrentCell = f.dgvdb.Rows(0).Cells(0)
             GetType(DataGridView).GetMethod("OnCellDoubleClick", BindingFlags.NonPublic Or BindingFlags.Instance).Invoke(f.dgvdb, New Object() {New DataGridViewCellEventArgs(0, 0)})
+            DialogBediener14.Klick(f, "btnBerechnung_Click_1")
+            Dim z As DataRow = f.table.Rows(75)
+            Assert.NotEqual(0, CDbl(z("Eta")))
+            Assert.Equal(dbldyneta(CInt((z("Ptot") - 5) / 5)), CDbl(z("Eta")), 3)
             DialogBediener14.Klick(f, "btnModulanzerweitert_Click")
             Dim eta As eta_frm = PellaRix.My.MyProject.Forms.eta_frm
             Dim kennlinie As DataTable = CType(eta.dgEtak.DataSource, DataView).Table
@@ -130,7 +137,7 @@ Public Class ProjektTests
             f.Register.SelectedIndex = 3
             DialogBediener14.Klick(f, "btnBerechnung_Click_1")
             ' 15.06.2025 13:30 (Zeile 75): volle Sonne, Stufe (Ptot - 5) / 5 der Kennlinie.
-            Dim z As DataRow = f.table.Rows(75)
+            z = f.table.Rows(75)
             Assert.Equal(CDbl(kennlinie.Rows(CInt((z("Ptot") - 5) / 5))(0)) * 100 / dblmoduleta, CDbl(z("Eta")), 3)
         End Using
     End Sub
