@@ -495,7 +495,13 @@ Partial Public Class frmPellaRix
 
         dtmodul.Rows.Clear()
         dtauswahl.Rows.Clear()
+        ' Wie ohne Auswahl: die Werte des gelöschten Moduls rechnen nicht weiter.
         boolSolarmodulgewählt = False
+        dblmodulUmpp = 0
+        dblmodulImpp = 0
+        dblmodulUoc = 0
+        dblmodulisc = 0
+        dblmodulPmpp = 0
 
     End Sub
 

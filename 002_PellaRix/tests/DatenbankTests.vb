@@ -116,12 +116,14 @@ Public Class DatenbankTests
 
     ''' <summary>
     ''' "Auswahl löschen" auf den Registern Moduldatenbank und Wechselrichter: danach meldet das
-    ''' Programm wie ohne Auswahl, dass kein Modul und kein Wechselrichter gewählt ist.
+    ''' Programm wie ohne Auswahl, dass kein Modul und kein Wechselrichter gewählt ist, und rechnet
+    ''' nach "weiter" nicht mit dem gelöschten Modul.
     ''' </summary>
     <Fact>
     Public Sub NachAuswahlLoeschenWieOhneAuswahl()
         Dim f As frmPellaRix = DialogBediener14.Hauptfenster()
         Using b As New DialogBediener14()
+            b.Einlesen(f, DialogBediener14.Messdatei("Vergleich1.sld", DialogBediener14.Arbeitsordner()))
             f.Register.SelectedIndex = 2
             f.Cbartsuche.SelectedItem = "HIT"
             Doppelklick(f.dgvdb)
@@ -133,6 +135,8 @@ Public Class DatenbankTests
             Handler(f, "btnModulanzerweitert_Click")
             Handler(f, "btnBerechnung_Click_1")
             Assert.Equal(New String() {res.Read_ResX(language, 574), res.Read_ResX(language, 544), res.Read_ResX(language, 546)}, b.Meldungen.Take(3))
+            ' 15.06.2025 13:30 (Zeile 75): volle Sonne, ohne Modul keine Leistung
+            Assert.Equal(0, CDbl(f.table.Rows(75)("Pmpp")))
         End Using
     End Sub
 
