@@ -133,6 +133,7 @@ namespace SysaVo.ChartFX
 			bool bLabelGrid = false;
 			double value = lo + scaleStrategy.ComputeStep(fMajor, lo, Math.Min(scaledMin, scaledMax), 0, ref bLabelGrid);
 			double lastValue = value;
+			double dLast = Math.Max(scaledMin, scaledMax) - 0.5;
 			// The guard stops a walk that a strategy would not end (a step far below a pixel).
 			for (int n = 0; value <= hi + tolerance && n < 2000; n++)
 			{
@@ -144,7 +145,6 @@ namespace SysaVo.ChartFX
 				value += advance;
 				// a data-driven step whose period runs over the data's end counts one past it:
 				// the period's last point is the data's last
-				double dLast = Math.Max(scaledMin, scaledMax) - 0.5;
 				if (scaleStrategy.DataDriven && value > dLast && value - advance < dLast)
 					value = dLast;
 			}

@@ -165,6 +165,8 @@ Partial Public Class frmPellaRix
     ''' solange keine Kennlinie gewählt ist.
     ''' </summary>
     Sub Beispielkennlinie()
+        ' Only while no curve fills the table (its last step still 0): a chosen curve stays.
+        If dbldyneta(dbldyneta.Length - 1) <> 0 Then Exit Sub
         ReDim dbldyneta(199)
         Dim DynVmax As Double = 0
         Dim Dyneta As Double = 0
@@ -222,8 +224,7 @@ Partial Public Class frmPellaRix
             dtInvmodul.Rows.Clear()
 
             'Create Sampledata for Calculation Managment Efficiencytable
-            ' Only while no curve fills the table (its last step still 0): a chosen curve stays.
-            If dbldyneta(dbldyneta.Length - 1) = 0 Then Beispielkennlinie()
+            Call Beispielkennlinie()
 
 
             Dim invrowin As DataRow

@@ -74,7 +74,7 @@ Partial Public Class frmPellaRix
 
     ' Ohne gewählte Kennlinie rechnet die Beispielkennlinie, auch wenn das Register
     ' Wechselrichter, das sie sonst anlegt, nicht gezeigt wurde.
-    If dbldyneta(dbldyneta.Length - 1) = 0 Then Beispielkennlinie()
+    Call Beispielkennlinie()
 
     Dim row As DataRow
     row = table.NewRow
