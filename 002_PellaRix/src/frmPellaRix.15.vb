@@ -226,6 +226,9 @@ Partial Public Class frmPellaRix
     Sub vergleich2Dateilesen(ByVal Dateiname As String, Optional ByVal Prjdatei As Boolean = False)
         tageszaehler2 = 0
         Tagesposition2 = 0
+        ' Die Datei ersetzt die zuletzt in den Datensatz 2 geladene, wie dterstellen es für Satz 1 tut.
+        dtvergleich2.Rows.Clear()
+        dtVergleich2Berechnung.Rows.Clear()
         ' Day boundaries fit up to index 1000. Any more raise an IndexOutOfRangeException.
         ReDim TagesArray2(1000)
         '   reset necesary variables

@@ -169,6 +169,14 @@ Partial Public Class frmPellaRix
             ' End, wie beim Schließen: Application.Exit im Load wirft unter Mono (NullReferenceException).
             ' Vorher das Hauptfenster freigeben, das die Meldung besitzt: sonst löst Monos Finalizer sie
             ' nach der X-Verbindung von ihm (ObjectDisposedException, Exit-Code 255).
+            ' Auch den Startbildschirm schließen und seinen Thread enden lassen: mit i über 1500 endet
+            ' sein Fortschritt, und er schließt sich wie sonst selbst (Join wartet höchstens so lange
+            ' wie er auf Thread1). Lief er bei End noch, endete Mono manchmal erst nach Sekunden oder
+            ' stürzte beim Freigeben seiner Grafik ab.
+            For Each f As Form In Application.OpenForms
+                If TypeOf f Is splashscreen Then CType(f, splashscreen).i = 1501
+            Next
+            Thread1.Join(5000)
             Me.Dispose()
             End
 

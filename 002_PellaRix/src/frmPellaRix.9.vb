@@ -103,10 +103,10 @@ Partial Public Class frmPellaRix
 
         variable = pageCounter + 7
         If variable > dayCounter Then       ' Wenn Zähler am Ende der Datumsbedingung angekommen
-            ' Clamps to the last seven days. This needs dayCounter of at least 7, otherwise the
-            ' index below is negative.
-            pageCounter = dayCounter - 7                            ' ansonsten letztes Datum als Startwert nehmen
-            StartCount = tagesbedingung(pageCounter)    ' Startwert = letzter Datumswert
+            ' Clamps to the last seven days, from the first row of day pageCounter on. This needs
+            ' dayCounter of at least 7, otherwise the index below is negative.
+            pageCounter = dayCounter - 6                            ' ansonsten letztes Datum als Startwert nehmen
+            StartCount = tagesbedingung(pageCounter - 1) - 1    ' Startwert = letzter Datumswert
             EndCount = table.Rows.Count         ' Endwert auf die Letzte Zeile der Tagestabelle setzen
             smalAnalyse()                           ' Aktuelle Sonnenangaben checken
             smaltable.DefaultView.RowFilter = "Nummer > " & StartCount & "And Nummer < " & EndCount        ' Ausgabetabelle auf neue filtern
@@ -250,7 +250,7 @@ Partial Public Class frmPellaRix
             pageCounter = 0
             datumseinstellung()
             DatenQuelle1()
-            StartCount = tagesbedingung(startjahr)
+            StartCount = 0
             EndCount = tagesbedingung(endjahr)
             smalAnalyse()
 
@@ -262,7 +262,7 @@ Partial Public Class frmPellaRix
             ' startjahr ends up equal to pageCounter, and the inclusive loop covers 31 days.
             endjahr = pageCounter + 30                      ' Zeiger um 30 erhöhen
             startjahr = endjahr - 30                    ' um 30 
-            StartCount = tagesbedingung(startjahr)      ' Startwert holen
+            StartCount = tagesbedingung(startjahr - 1) - 1      ' Startwert holen (Ende des Vortags)
             EndCount = tagesbedingung(endjahr)          ' Endwert holen
             smalAnalyse()                               ' Sonnenanalyse bringen
             smaltable.DefaultView.RowFilter = "Nummer=0"
@@ -409,9 +409,11 @@ Partial Public Class frmPellaRix
 
         ' Hides row 0 and any placeholder rows with Nummer 0.
         smaltable.DefaultView.RowFilter = "Nummer > 0"
-        ' The range for the overview is the whole table.
-        StartCount = 1
+        ' The range for the overview is the whole table (both bounds exclusive, as on every page).
+        StartCount = 0
         EndCount = table.Rows.Count
+        pageCounter = 0
+        smalAnalyse()
         Wertefortschritt.Visible = False
 
         datumseinstellung()

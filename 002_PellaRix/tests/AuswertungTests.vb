@@ -318,6 +318,51 @@ Public Class AuswertungTests
         Assert.Equal(New DateTime(2026, 6, 12, 0, 0, 0), f.smaltable.DefaultView(0)("Zeit"))
     End Sub
 
+    ''' <summary>
+    ''' Woche, Monat und gesamter Zeitraum zeigen und summieren dieselben Tage, die ihr Titel nennt:
+    ''' 40 Tage ab 01.05.2026 00:00, am Tag d (ab 0) überall Ptot = 10 * (d + 1), also 240 * (d + 1)
+    ''' Wh/m².
+    ''' </summary>
+    <Fact>
+    Public Sub SeitenNachZeitraumNennenZeigenUndSummierenDieselbenTage()
+        Dim datei As String = Path.Combine(Path.GetTempPath(), "40tage_" & Guid.NewGuid().ToString("N") & ".sld")
+        Dim zeilen As New List(Of String)(File.ReadAllLines(Messdatei()).Take(24))
+        zeilen(8) = "Datum" & vbTab & "01.05.2026"
+        zeilen(9) = "Zeit" & vbTab & "00:00"
+        zeilen(12) = "Datum" & vbTab & "09.06.2026"
+        zeilen(13) = "Zeit" & vbTab & "23:54"
+        For d As Integer = 0 To 39
+            zeilen.AddRange(Enumerable.Repeat(vbTab & (10 * (d + 1)) & vbTab & "20", 240))
+        Next
+        File.WriteAllLines(datei, zeilen)
+        Try
+            Dim f As frmPellaRix = Hauptfenster()
+            f.leseDatei(datei)
+            Assert.Equal(39L, f.dayCounter)
+            Dim seite = Sub(ansicht As MenuItem, blaettern As String, seitenzaehler As Integer, titel As String, erster As Integer, letzter As Integer)
+                            For Each m As MenuItem In {f.menAnzTag, f.menAnzWoche, f.menAnzMonat, f.menAnzgesZeit}
+                                m.Checked = m Is ansicht
+                            Next
+                            f.pageCounter = seitenzaehler
+                            If blaettern = "Blaetternall" Then Aufruf(f, blaettern, 100) Else Aufruf(f, blaettern)
+                            Assert.StartsWith(titel, f.dgSmaltable2.CaptionText.Trim())
+                            Dim sicht As DataView = f.smaltable.DefaultView
+                            Assert.Equal(New Date(2026, 5, 1).AddDays(erster), CDate(sicht(0)("Zeit")).Date)
+                            Assert.Equal(New Date(2026, 5, 1).AddDays(letzter), CDate(sicht(sicht.Count - 1)("Zeit")).Date)
+                            Assert.Equal(Format(240 * Enumerable.Range(erster + 1, letzter - erster + 1).Sum(), "n"), f.resultPartTable.Rows(0)("Gesamt"))
+                        End Sub
+            ' Die letzte Woche (vorwärts über das Ende hinaus).
+            seite(f.menAnzWoche, "Blaettern7", 35, "03.06.2026 - 09.06.2026", 33, 39)
+            ' Der erste Monat und der letzte ganze (09.05. bis 08.06.).
+            seite(f.menAnzMonat, "Blaettern31", 0, "01.05.2026 - 31.05.2026", 0, 30)
+            seite(f.menAnzMonat, "Blaettern31", 20, "09.05.2026 - 08.06.2026", 8, 38)
+            ' Danach der gesamte Zeitraum.
+            seite(f.menAnzgesZeit, "Blaetternall", 8, "01.05.2026 -", 0, 39)
+        Finally
+            File.Delete(datei)
+        End Try
+    End Sub
+
     <Fact>
     Public Sub ErsteZweiAngekreuzteGroessenAufDieAchsen()
         Dim f As New frmPellaRix()

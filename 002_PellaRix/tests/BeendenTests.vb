@@ -61,7 +61,7 @@ Public Class BeendenTests
 
     ''' <summary>
     ''' Eine Kultur ohne unterstützte Sprache (LANG=C): der Start scheitert mit seiner Meldung,
-    ''' nach OK endet das Programm still (Exit-Code 0).
+    ''' nach OK endet das Programm still (Exit-Code 0), der Startbildschirm ist dann zu.
     ''' </summary>
     <Fact>
     Public Sub StartfehlerEndetNachSeinerMeldungStill()
@@ -70,7 +70,7 @@ Public Class BeendenTests
         ' Unter Last schreibt Mono manchmal einen abgefangenen Malfehler dazwischen (Region.Exclude
         ' in WmPaint); das Programm läuft dabei weiter.
         Assert.StartsWith("Error occured at starting process!", zeilen(0))
-        Assert.Equal("gebundene Fenster 0", zeilen.Last())
+        Assert.Equal("gebundene Fenster 0, Startbildschirm False", zeilen.Last())
         Assert.Equal(0, exitCode)
     End Sub
 
@@ -103,7 +103,7 @@ Public Class BeendenTests
         ' Hinge die Meldung beim Ende noch am Hauptfenster, löste Monos Finalizer sie nach der
         ' X-Verbindung von ihm (ObjectDisposedException, Exit-Code 255, in jedem zweiten Lauf).
         ' Der Start wie im Programm: nur dann gehört die Meldung dem Hauptfenster.
-        AddHandler AppDomain.CurrentDomain.ProcessExit, Sub() Console.Out.Write("gebundene Fenster " & Application.OpenForms.Cast(Of Form)().Sum(Function(f) f.OwnedForms.Length) & vbLf)
+        AddHandler AppDomain.CurrentDomain.ProcessExit, Sub() Console.Out.Write("gebundene Fenster " & Application.OpenForms.Cast(Of Form)().Sum(Function(f) f.OwnedForms.Length) & ", Startbildschirm " & Thread1.IsAlive & vbLf)
         GetType(frmPellaRix).Assembly.EntryPoint.Invoke(Nothing, {New String() {}})
     End Sub
 

@@ -63,7 +63,8 @@ Public Class VergleichTests
     End Sub
 
     ''' <summary>
-    ''' Nach dem Blättern neu geladen, öffnet jede Seite auf dem ersten Tag ihrer Datei.
+    ''' Nach dem Blättern neu geladen, öffnet jede Seite auf dem ersten Tag ihrer Datei, und nur
+    ''' mit ihr.
     ''' </summary>
     <Fact>
     Public Sub NachDemBlaetternGeladenOeffnetDenErstenTag()
@@ -82,6 +83,13 @@ Public Class VergleichTests
                     DialogBediener14.Klick(f, "btnvergleich2vor_Click")
                 End If
             Next
+            ' Eine Datei nur in den zweiten Vergleich geladen ersetzt die dort gezeigte.
+            Dim zeilen2 As Integer = dtvergleich2.Rows.Count
+            DialogBediener14.Klick(f, "btnvergleich2vor_Click")
+            b.Datei(f.OpenFileDialog1, datei2)
+            DialogBediener14.Klick(f, "btnvergleichDatei2_Click")
+            Assert.Equal(zeilen2, dtvergleich2.Rows.Count)
+            Assert.Equal(New Object() {"15.6.2025", "16.6.2025", "17.6.2025"}, f.cbvergleich2.Items.Cast(Of Object)().ToArray())
             For Each tabelle As DataTable In {dtvergleich1, dtvergleich2}
                 Assert.True(Gezeigt(tabelle).Count > 100)
                 Assert.True(Gezeigt(tabelle).TrueForAll(Function(z) z.Date = New Date(2025, 6, 15)))
