@@ -125,10 +125,9 @@ namespace SysaVo.ChartFX
 
 		/// <summary>
 		/// Shows only dMin..dMax, given in the axis's direction (the higher first on an inverted
-		/// axis), on a category axis the categories dMin to dMax out to their slots' edges; the
-		/// next layout snaps the view to whole minor steps. An empty range zooms back out to the
-		/// whole range: equal limits, or a click in zoom mode, which ZoomToTrackRect snaps inward
-		/// to whole categories (2.3 gives 3 to 2).
+		/// axis); the next layout snaps the view to whole minor steps. An empty range zooms back
+		/// out to the whole range: equal or reversed limits, as ZoomToTrackRect gives for a click
+		/// in zoom mode.
 		/// </summary>
 		public void Zoom(double dMin, double dMax)
 		{
@@ -143,9 +142,8 @@ namespace SysaVo.ChartFX
 			else
 			{
 				isScrolling = true;
-				double dHalf = IsDependent() && !DisplayInfo.m_bUseXData ? (fInverted ? -0.5 : 0.5) : 0;
-				visibleMin = ValueToScale(dMin) - dHalf;
-				visibleMax = ValueToScale(dMax) + dHalf;
+				visibleMin = ValueToScale(dMin);
+				visibleMax = ValueToScale(dMax);
 			}
 			RequestRepaint(true, true);
 		}
@@ -195,7 +193,7 @@ namespace SysaVo.ChartFX
 				if (value == Inverted)
 					return;
 				SetStyle(AxisStyle.Inverted, value, false);
-				if (minValue != double.MaxValue && (minValue < maxValue) == value)
+				if (minValue != double.MaxValue && maxValue != -double.MaxValue && (minValue < maxValue) == value)
 					NormalizeRanges();
 				if (DisplayInfo != null)
 				{

@@ -43,7 +43,7 @@ namespace SysaVo.ChartFX
 			}
 
 			int nSeries = chart.abp.SeriesCount;
-			m_nNumMark = chart.abp.PointCount;
+			m_nNumMark = MarksInView(chart.adb);
 			m_nVisibleSeries = 0;
 			for (int i = 0; i < nSeries; i++)
 				if (chart.F2(i, MultiFlag.NoHidden).Visible)
@@ -83,6 +83,17 @@ namespace SysaVo.ChartFX
 		}
 
 		/// <summary>
+		/// The points in view: all of them, or zoomed those in the view as the scale pass snaps it
+		/// (both ends down to whole categories), so the layout before that pass counts them too.
+		/// </summary>
+		int MarksInView(Axis x)
+		{
+			if (!x.isScrolling || m_bUseXData)
+				return OwnerChart.abp.PointCount;
+			return (int) (DrawingUtils.FloorWithTolerance(Math.Abs(x.visibleMax - x.scaledMin)) - DrawingUtils.FloorWithTolerance(Math.Abs(x.visibleMin - x.scaledMin)));
+		}
+
+		/// <summary>
 		/// The axes' scale pass over the plot rectangle, then what the painters read from it: the
 		/// width of a point's slot and the order in which series and points are drawn.
 		/// </summary>
@@ -102,6 +113,7 @@ namespace SysaVo.ChartFX
 				chart.m_inPaint--;
 			}
 			Axis x = chart.adb;
+			m_nNumMark = MarksInView(x);
 			double dist = m_bUseXData ? (double) (m_bHorizontal ? m_rcChart.Height : m_rcChart.Width) / Math.Max(1, m_nNumMark) : Math.Abs(x.pixelFactor);
 			m_xyDist = Math.Max(1, (int) dist);
 			m_nRemainder = dist - Math.Floor(dist) > 1e-9 ? 1 : 0;

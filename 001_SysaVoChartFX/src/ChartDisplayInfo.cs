@@ -75,8 +75,9 @@ namespace SysaVo.ChartFX
 				// range runs from 0.5 to 10.5.
 				x.scaledMin -= 0.5 ;
 				x.scaledMax = x.scaledMin + OwnerChart.abp.PointCount ;
-				// With WaveProc set, min and max are swapped, so the axis runs in reverse.
-				if( (x.style & AxisStyle.WaveProc) != AxisStyle.None )
+				// With WaveProc or InvertAxis set, min and max are swapped, so the axis runs in
+				// reverse.
+				if( (x.style & (AxisStyle.WaveProc | AxisStyle.InvertAxis)) != AxisStyle.None )
 				{
 					double dbTmp = x.scaledMin ;
 					x.scaledMin = x.scaledMax ;
@@ -347,9 +348,9 @@ namespace SysaVo.ChartFX
 				m_nLastSer = nSerEnd ;
 			}
 
-			// WaveProc reverses the X axis, so the value walk is flipped to keep the drawing order
-			// back-to-front.
-			if( (OwnerChart.adb.style & AxisStyle.WaveProc) != AxisStyle.None )
+			// WaveProc or InvertAxis reverses the X axis, so the value walk is flipped to keep the
+			// drawing order back-to-front.
+			if( (OwnerChart.adb.style & (AxisStyle.WaveProc | AxisStyle.InvertAxis)) != AxisStyle.None )
 				m_xyIncre = (short) (-m_xyIncre) ;
 
 			if( m_xyIncre < 0 )

@@ -1330,13 +1330,14 @@ namespace SysaVo.ChartFX
                     {
                         a = axis.PixelToValue(l);
                         cs = axis.PixelToValue(r);
-                        // Category axes without X data snap inward to whole categories. For
-                        // example, 2.3 to 7.8 zooms to 3 to 7.
+                        // Category axes without X data snap inward to whole categories, shown
+                        // out to their slots' edges. For example, 2.3 to 7.8 zooms to 3 to 7,
+                        // 2.5 to 7.5; a click (2.3 to 2.3) stays an empty range and zooms out.
                         if (!ChartData.m_bUseXData && 
-                            ((axis.style & AxisStyle.ZoomDiscrete)==0))
+                            ((axis.style & AxisStyle.ZoomDiscrete)==0) && a != cs)
                         {
-                            a = Math.Ceiling(a);
-                            cs = Math.Floor(cs);
+                            a = Math.Ceiling(a) - 0.5;
+                            cs = Math.Floor(cs) + 0.5;
                         }
                     }
                     axis.Zoom(a, cs);

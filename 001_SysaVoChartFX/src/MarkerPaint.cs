@@ -1209,7 +1209,9 @@ namespace SysaVo.ChartFX
 			}
 			else 
 			{
-				if ((axisX.style & AxisStyle.ReverseStack) != 0)
+				// an inverted axis runs from scaledMin, its highest category, down to scaledMax: a
+				// point's slot starts (on the left) at its higher edge
+				if ((axisX.style & (AxisStyle.ReverseStack | AxisStyle.Inverted)) != 0)
 				{
 					dataValue = axisX.scaledMax + point + 1;
 					if ((m_dwTypeProp & GalleryProp.XMid) != 0)

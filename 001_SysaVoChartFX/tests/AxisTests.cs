@@ -5,6 +5,7 @@ using System.Drawing;
 using System.Drawing.Drawing2D;
 using System.Globalization;
 using System.Runtime.Serialization;
+using System.Windows.Forms;
 using SysaVo.ChartFX;
 using SysaVo.ChartFX.Base;
 using Xunit;
@@ -315,6 +316,73 @@ namespace SysaVo.ChartFX.Tests
 			// A press beside the thumb moves it there first.
 			bar.BeginTrack(2, 4);
 			Assert.Equal(0, bar.Position);
+		}
+	}
+
+	/// <summary>The X axis of a chart of seven bars 1..7 (P1..P7) on a form: zoom, scroll, inversion.</summary>
+	[Collection("Chart licence")]
+	public class CategoryAxisTests
+	{
+		static Chart SevenBars(Form form)
+		{
+			return CoreTests.ChartOnForm(form, 1, 2, 3, 4, 5, 6, 7);
+		}
+
+		static double[] View(Chart chart)
+		{
+			double min, max;
+			CoreTests.PaintPanel(chart);
+			chart.AxisX.GetScrollView(out min, out max);
+			return new[] { min, max };
+		}
+
+		[Fact]
+		public void ZoomingToTheReportedViewKeepsIt()
+		{
+			using (Form form = new Form())
+			{
+				Chart chart = SevenBars(form);
+				chart.AxisX.Zoom(2.2, 4.8);
+				double[] view = View(chart);
+				chart.AxisX.Zoom(view[0], view[1]);
+				Assert.Equal(view, View(chart));
+			}
+		}
+
+		[Fact]
+		public void PageDownFromAZoomedViewShowsTheNextPointsInView()
+		{
+			using (Form form = new Form())
+			{
+				Chart chart = SevenBars(form);
+				chart.AxisX.Zoom(0.5, 3.5);
+				Assert.Equal(new[] { 0.5, 3.5 }, View(chart));
+				typeof(Chart).GetMethod("OnKeyDown", System.Reflection.BindingFlags.Instance | System.Reflection.BindingFlags.NonPublic)
+					.Invoke(chart, new object[] { new KeyEventArgs(Keys.PageDown) });
+				Assert.Equal(new[] { 3.5, 6.5 }, View(chart));
+			}
+		}
+
+		/// <summary>Only P7 reaches 6.5: the bar there shows in which of the seven slots P7 stands.</summary>
+		static bool P7InSlot(Chart chart, int slot)
+		{
+			Bitmap bmp = CoreTests.PaintPanel(chart);
+			Rectangle plot = (Rectangle) chart.acx.m_rcChart;
+			Color c = bmp.GetPixel(plot.Left + plot.Width * (2 * slot + 1) / 14, chart.AxisY.ValueToPixel(6.5));
+			return (c.ToArgb() & 0xFFFFFF) == (chart.acd.SeriesColor(0).ToArgb() & 0xFFFFFF);
+		}
+
+		[Fact]
+		public void AnInvertedCategoryAxisShowsTheCategoriesFromRightToLeftAndTurnsBack()
+		{
+			using (Form form = new Form())
+			{
+				Chart chart = SevenBars(form);
+				chart.AxisX.Inverted = true;
+				Assert.True(P7InSlot(chart, 0));
+				chart.AxisX.Inverted = false;
+				Assert.True(P7InSlot(chart, 6));
+			}
 		}
 	}
 

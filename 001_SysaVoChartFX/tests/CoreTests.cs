@@ -437,11 +437,11 @@ namespace SysaVo.ChartFX.Tests
 			}
 		}
 
-		/// <summary>A chart of four bars (4, 8, 6, 2) on a shown form, laid out and painted once.</summary>
-		static Chart ChartOnForm(Form form)
+		/// <summary>A chart of bars (4, 8, 6, 2 unless given) on a shown form, laid out and painted once.</summary>
+		internal static Chart ChartOnForm(Form form, params double[] values)
 		{
 			Chart chart = NewChart();
-			PutData(chart, new[] { new[] { 4.0, 8.0, 6.0, 2.0 } });
+			PutData(chart, new[] { values.Length != 0 ? values : new[] { 4.0, 8.0, 6.0, 2.0 } });
 			chart.Gallery = Gallery.Bar;
 			chart.Dock = DockStyle.Fill;
 			form.ClientSize = new Size(400, 300);
@@ -453,7 +453,7 @@ namespace SysaVo.ChartFX.Tests
 		}
 
 		/// <summary>The paint surface drawn into a bitmap through its own OnPaint.</summary>
-		static Bitmap PaintPanel(Chart chart)
+		internal static Bitmap PaintPanel(Chart chart)
 		{
 			ChartPanel panel = chart.aek;
 			Bitmap bmp = new Bitmap(panel.Width, panel.Height);
