@@ -144,8 +144,8 @@ namespace SysaVo.ChartFX
 					yield break;
 				value += advance;
 				// a data-driven step whose period runs over the data's end counts one past it:
-				// the period's last point is the data's last
-				if (scaleStrategy.DataDriven && value > dLast && value - advance < dLast)
+				// the period's last point is the data's last, where its label has the room
+				if (scaleStrategy.DataDriven && value > dLast && value - advance < dLast && (dLast - value + advance) * Math.Abs(pixelFactor) >= labelRoom)
 					value = dLast;
 			}
 		}

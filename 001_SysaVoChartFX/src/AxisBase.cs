@@ -27,6 +27,8 @@ namespace SysaVo.ChartFX
   internal Line axisLine;
   internal AxisPosition position;
   internal int separation;
+  // the room along the axis a label takes, as the step was computed for (CalculateStep)
+  internal int labelRoom;
   internal bool isPositionSet, isScrolling;
   internal B.SetPropFlag pendingChanges;
   internal double visibleMin, visibleMax, pixelFactor;
@@ -683,6 +685,7 @@ namespace SysaVo.ChartFX
        else
         DrawingUtils.GetRotatedSize (ref sizeText, labelAngle);
       fYAc = IsHorizontal ();
+      labelRoom = fYAc ? sizeText.Width : sizeText.Height;
       if ((style & AxisStyle.Staggered) != 0)
       {
        // Staggered labels alternate across two rows, so twice the length is available; in 3D only

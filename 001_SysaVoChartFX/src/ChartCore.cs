@@ -610,7 +610,8 @@ namespace SysaVo.ChartFX
 				acx.m_dwFlags |= ScaleFlags.CalcScale;
 			if ((flags & (SetPropFlag.Gallery | SetPropFlag.AxisProp)) != 0)
 				acx.UpdateHorizontalFlag();
-			if ((flags & (SetPropFlag.Legend | SetPropFlag.Series | SetPropFlag.Labels | SetPropFlag.DataProp | SetPropFlag.Gallery)) != 0)
+			// a series' colour (al) shows in the legend's swatch too
+			if ((flags & (SetPropFlag.Legend | SetPropFlag.Series | SetPropFlag.al | SetPropFlag.Labels | SetPropFlag.DataProp | SetPropFlag.Gallery)) != 0)
 				RefreshLegendContents();
 			NotifyUI(flags);
 			if ((acj & ChartPaintFlags.DoingDataBinding) != 0)
@@ -1100,6 +1101,12 @@ namespace SysaVo.ChartFX
 				foreach (object part in new object[] { adb, ada, m_axisY2, adg, ias, adi, m_stripes, adh, m_conditional, adk, abp.SeriesLabels, adb.labels })
 					DrawingUtils.SetDisplayInfoRecursive(part, acx);
 				adg.EnsureSeriesCount(Math.Max(0, abp.SeriesCount - 1));
+				// data read in goes the way of OpenData/CloseData, as a bind's, so a data extension hears of it
+				if (bData)
+				{
+					OpenData(DataAccessMode.Values, (int) DataAccessMode.Unchanged, (int) DataAccessMode.Unchanged);
+					CloseData(DataAccessMode.Values);
+				}
 				OnSetProp(SetPropFlag.General);
 			}
 		}
@@ -1276,8 +1283,11 @@ namespace SysaVo.ChartFX
 					XmlPersistReader xr = new XmlPersistReader(stream, this, CultureInfo.InvariantCulture);
 					if (!xr.Start(this, FileSignature, PersFlags.File | PersFlags.XmlFormat, new EventHandler(OnCreateSerializedObject)))
 						throw new FormatException("Not a chart file");
-					// into the chart's own parts, which keep what the file leaves out as their default
+					// into the chart's own parts, which keep what the file leaves out as their default;
+					// an axis is left out as visible, so each starts shown (a new chart's AxisY2 is hidden)
 					xr.Flags |= PersFlags.Named | PersFlags.ProtectDefaultValues;
+					foreach (Axis axis in new Axis[] { adb, ada, m_axisY2 })
+						axis.style &= ~AxisStyle.Hide;
 					PersistChart(false, xr, true);
 					xr.End();
 					break;

@@ -346,8 +346,6 @@ namespace SysaVo.ChartFX {
               continue;
             }
             object obj = obj2;
-            // save prev length
-            int itemStart = pending.Length;
             // start the element
             pending.Append('\t', indent++);
             Type type = obj2.GetType();
@@ -395,14 +393,11 @@ namespace SysaVo.ChartFX {
               }
             }
             indent--;
-            // As with the container, an item whose contents were not written is removed from
-            // pending rather than emitted empty.
-            if (pending.Length == 0) {
-              WriteIndented("</ITEM>", new object[0]);
-            }
-            else {
-              pending.Length = itemStart; // restore old
-            }
+            // An item whose contents were not written is emitted empty all the same: the reader
+            // makes the list anew from its items, so each keeps its place (a default pane too).
+            writer.Write(pending);
+            pending.Length = 0;
+            WriteIndented("</ITEM>", new object[0]);
             index++;
           }
         }

@@ -141,11 +141,17 @@ namespace SysaVo.ChartFX.Tests
 		[Fact]
 		public void ABarChartOfWeeklyDatesLabelsEachBarWithItsOwnDate()
 		{
+			Assert.Equal(new[] { "03/03/2025", "03/10/2025", "03/17/2025", "03/24/2025", "03/31/2025" }, DrawnDateLabels(5, i => new DateTime(2025, 3, 3).AddDays(7 * i)));
+		}
+
+		/// <summary>The X axis labels drawn for a 400 x 300 bar chart of n dates.</summary>
+		static System.Collections.Generic.List<string> DrawnDateLabels(int n, Func<int, DateTime> date)
+		{
 			DataTable t = new DataTable();
 			t.Columns.Add("When", typeof(DateTime));
 			t.Columns.Add("A", typeof(double));
-			for (int i = 0; i < 5; i++)
-				t.Rows.Add(new DateTime(2025, 3, 3).AddDays(7 * i), 4.0 + i);
+			for (int i = 0; i < n; i++)
+				t.Rows.Add(date(i), 4.0 + i);
 			using (Chart chart = NewChart())
 			{
 				chart.Gallery = Gallery.Bar;
@@ -156,7 +162,7 @@ namespace SysaVo.ChartFX.Tests
 				chart.GetAxisLabel += (s, e) => { if (e.Axis == chart.AxisX) drawn.Add(e.Label); };
 				chart.ExportSize = chart.Size;
 				chart.GetExportedImage(null);
-				Assert.Equal(new[] { "03/03/2025", "03/10/2025", "03/17/2025", "03/24/2025", "03/31/2025" }, drawn);
+				return drawn;
 			}
 		}
 
@@ -283,7 +289,26 @@ namespace SysaVo.ChartFX.Tests
 				chart.ConditionalAttributes[0].Condition.To = 1.5;
 				using (Chart copy = Roundtrip(chart, format))
 					Assert.Equal(1.5, copy.ConditionalAttributes[0].Condition.To);
+				// two panes at their defaults, the second with a series on the shown secondary Y axis
+				PutData(chart, new[] { new[] { 1.0, 2.0, 3.0 }, new[] { 100.0, 300.0, 200.0 } });
+				chart.Panes[0].Proportion = chart.Panes[1].Proportion = 1;
+				chart.Series[1].YAxis = YAxis.Secondary;
+				chart.AxisY2.Pane = 1;
+				chart.AxisY2.Visible = true;
+				using (Chart copy = Roundtrip(chart, format))
+					Assert.Equal(Picture(chart), Picture(copy));
 			}
+		}
+
+		/// <summary>The chart's picture at 400 x 300, pixel by pixel.</summary>
+		static int[] Picture(Chart chart)
+		{
+			chart.ExportSize = new Size(400, 300);
+			Bitmap bmp = (Bitmap) chart.GetExportedImage(null);
+			int[] argb = new int[bmp.Width * bmp.Height];
+			for (int i = 0; i < argb.Length; i++)
+				argb[i] = bmp.GetPixel(i % bmp.Width, i / bmp.Width).ToArgb();
+			return argb;
 		}
 
 		/// <summary>
@@ -660,6 +685,51 @@ namespace SysaVo.ChartFX.Tests
 					if (bmp.GetPixel(x, y).GetBrightness() < 0.5f)
 						n++;
 			return n;
+		}
+
+		/// <summary>A chart file that replaces the data tells a data extension, as a bind or an edit does.</summary>
+		[Theory]
+		[InlineData(FileFormat.XML)]
+		[InlineData(FileFormat.Binary)]
+		[InlineData(FileFormat.Auto)]
+		public void AChartFileReadInTellsADataExtension(FileFormat format)
+		{
+			using (Chart chart = NewChart())
+			{
+				PutData(chart, new[] { new[] { 1.0, 2.0 } });
+				MemoryStream ms = new MemoryStream();
+				chart.Export(format, ms);
+				DataEditorTests.DataWatch watch = new DataEditorTests.DataWatch();
+				chart.Extensions.Add(watch);
+				chart.Import(format, new MemoryStream(ms.ToArray()));
+				Assert.Equal(1, watch.Changes);
+			}
+		}
+
+		/// <summary>
+		/// Monthly labels need two bars' room: the data's last month, one bar after the 05/01
+		/// label, gets none rather than one drawn over it.
+		/// </summary>
+		[Fact]
+		public void ADateLabelWithoutRoomAtTheDataEndIsLeftOut()
+		{
+			Assert.Equal(new[] { "01/01/2026", "03/01/2026", "05/01/2026" }, DrawnDateLabels(6, i => new DateTime(2026, 1, 1).AddMonths(i)));
+		}
+
+		/// <summary>A new series colour (as from the bar's menu) repaints the legend's swatch.</summary>
+		[Fact]
+		public void ASeriesColourChangeRepaintsTheLegend()
+		{
+			using (Form form = new Form())
+			{
+				Chart chart = ChartOnForm(form);
+				chart.SerLegBox = true;
+				Application.DoEvents();
+				bool invalidated = false;
+				((Control) chart.SerLegBoxObj.BarHost.Control).Invalidated += (s, e) => invalidated = true;
+				chart.Series[0].Color = Color.Red;
+				Assert.True(invalidated);
+			}
 		}
 	}
 }

@@ -321,7 +321,7 @@ namespace SysaVo.ChartFX.Tests
 			}
 		}
 
-		class DataWatch : IExtensionX, IDataX
+		internal class DataWatch : IExtensionX, IDataX
 		{
 			internal int Changes;
 			public void Attach(IContainerX chart) { }
