@@ -25,6 +25,8 @@ Public Class splashscreen
         ' i also grows inside the loop, so the bar shows 1, 3, ... 1501 over 751 steps of at least
         ' 5 ms each; i must stay at or below ProgressBar1.Maximum (1801).
         For i = 0 To 1500
+            ' Nach einem Startfehler endet der Fortschritt gleich, und der Dialog schließt sich.
+            If StartbildschirmSchliessen Then Exit For
 
             i += 1
             ' Invoke runs updateProbar on the UI thread and waits, so the bar reads i before it

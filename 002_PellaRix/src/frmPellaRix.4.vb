@@ -165,18 +165,16 @@ Partial Public Class frmPellaRix
             FirstQuestion()
 
         Catch ex As Exception
+            ' Erst den Startbildschirm schließen und seinen Thread enden lassen (Join wartet höchstens so
+            ' lange wie er auf Thread1): malte er noch, während die Meldung gezeigt und geschlossen
+            ' wurde, oder lief er bei End noch, stürzte Mono manchmal ab (eine Region doppelt
+            ' freigegeben) oder endete erst nach Sekunden.
+            StartbildschirmSchliessen = True
+            Thread1.Join(5000)
             MessageBox.Show("Error occured at starting process! You use a " & OSversion & " of Microsoft Windows! Please check if PellaRix is installed in the same version!" & vbCr)
             ' End, wie beim Schließen: Application.Exit im Load wirft unter Mono (NullReferenceException).
             ' Vorher das Hauptfenster freigeben, das die Meldung besitzt: sonst löst Monos Finalizer sie
             ' nach der X-Verbindung von ihm (ObjectDisposedException, Exit-Code 255).
-            ' Auch den Startbildschirm schließen und seinen Thread enden lassen: mit i über 1500 endet
-            ' sein Fortschritt, und er schließt sich wie sonst selbst (Join wartet höchstens so lange
-            ' wie er auf Thread1). Lief er bei End noch, endete Mono manchmal erst nach Sekunden oder
-            ' stürzte beim Freigeben seiner Grafik ab.
-            For Each f As Form In Application.OpenForms
-                If TypeOf f Is splashscreen Then CType(f, splashscreen).i = 1501
-            Next
-            Thread1.Join(5000)
             Me.Dispose()
             End
 

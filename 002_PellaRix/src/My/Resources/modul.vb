@@ -142,6 +142,8 @@ End Module
 End Namespace
 Module Module1
     Public Thread1 As Thread
+    ' Gesetzt, wenn der Start scheitert: der Startbildschirm auf Thread1 schließt sich dann gleich.
+    Public StartbildschirmSchliessen As Boolean
     ''' <summary>
     ''' This Boolean is separate from the user setting My.Settings.eins of the same name.
     ''' </summary>
