@@ -98,6 +98,15 @@ Public Class VergleichTests
         End Using
     End Sub
 
+    ''' <summary>Die Messdatei Vergleich1.sld, das Modul SW 235P und der Wechselrichter IV 3000, wie für ein Projekt gewählt.</summary>
+    Private Shared Sub AnlageWaehlen(ByVal f As frmPellaRix, ByVal ordner As String)
+        f.strDateiname = DialogBediener14.Messdatei("Vergleich1.sld", ordner)
+        Dim db As New datenbank()
+        db.NameSuchen("SW 235P")
+        Dim inv As New inverterdb()
+        inv.invnamesuchen("IV 3000")
+    End Sub
+
     ''' <summary>
     ''' Ein Projekt als erster Vergleich: Pmpp, I und U sind berechnet, die Kästchen zeigen und
     ''' verbergen die Größen im Diagramm.
@@ -107,11 +116,7 @@ Public Class VergleichTests
         Dim f As frmPellaRix = DialogBediener14.Hauptfenster()
         Dim ordner As String = DialogBediener14.Arbeitsordner()
         Using b As New DialogBediener14()
-            f.strDateiname = DialogBediener14.Messdatei("Vergleich1.sld", ordner)
-            Dim db As New datenbank()
-            db.NameSuchen("SW 235P")
-            Dim inv As New inverterdb()
-            inv.invnamesuchen("IV 3000")
+            AnlageWaehlen(f, ordner)
             ' Wie die Wahl eines Moduls in dgvdb: ein Modul in einem String.
             intmodulanzahl = 1
             intAnzModulString = 1
@@ -153,11 +158,7 @@ Public Class VergleichTests
         Dim f As frmPellaRix = DialogBediener14.Hauptfenster()
         Dim ordner As String = DialogBediener14.Arbeitsordner()
         Using b As New DialogBediener14()
-            f.strDateiname = DialogBediener14.Messdatei("Vergleich1.sld", ordner)
-            Dim db As New datenbank()
-            db.NameSuchen("SW 235P")
-            Dim inv As New inverterdb()
-            inv.invnamesuchen("IV 3000")
+            AnlageWaehlen(f, ordner)
             Dim felder As NumericUpDown() = {f.tboVerlust1, f.tboVerlust2, f.tboVerlust4, f.tboVerlust5, f.tboVerlust6}
             Dim verluste As Decimal() = {2D, 3D, 0.5D, 1D, 1.25D}
             For i As Integer = 0 To 4
