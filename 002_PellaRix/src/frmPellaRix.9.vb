@@ -102,7 +102,7 @@ Partial Public Class frmPellaRix
         Dim variable As Long
 
         variable = pageCounter + 7
-        If variable > dayCounter Then       ' Wenn Zähler am Ende der Datumsbedingung angekommen
+        If variable >= dayCounter Then       ' Wenn Zähler am Ende der Datumsbedingung angekommen
             ' Clamps to the last seven days, from the first row of day pageCounter on. This needs
             ' dayCounter of at least 7, otherwise the index below is negative.
             pageCounter = dayCounter - 6                            ' ansonsten letztes Datum als Startwert nehmen
@@ -163,7 +163,7 @@ Partial Public Class frmPellaRix
         ' This If is separate from the If/Else below, so after clamping one of those branches also
         ' runs and rebuilds smaltable again.
         If pageCounter + 31 >= dayCounter Then
-            pageCounter = dayCounter - 31
+            pageCounter = dayCounter - 30
             startjahr = pageCounter
             endjahr = dayCounter
             StartCount = tagesbedingung(startjahr)
@@ -264,6 +264,7 @@ Partial Public Class frmPellaRix
             startjahr = endjahr - 30                    ' um 30 
             StartCount = tagesbedingung(startjahr - 1) - 1      ' Startwert holen (Ende des Vortags)
             EndCount = tagesbedingung(endjahr)          ' Endwert holen
+            If endjahr = dayCounter Then EndCount = table.Rows.Count ' der letzte Tag reicht bis zur letzten Zeile
             smalAnalyse()                               ' Sonnenanalyse bringen
             smaltable.DefaultView.RowFilter = "Nummer=0"
             smaltable.Clear()                           ' reinigen

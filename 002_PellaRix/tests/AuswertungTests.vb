@@ -344,18 +344,28 @@ Public Class AuswertungTests
                                 m.Checked = m Is ansicht
                             Next
                             f.pageCounter = seitenzaehler
-                            If blaettern = "Blaetternall" Then Aufruf(f, blaettern, 100) Else Aufruf(f, blaettern)
+                            If blaettern = "Blaetternall" Then
+                                Aufruf(f, blaettern, 100)
+                            ElseIf blaettern.StartsWith("btn") Then
+                                Aufruf(f, blaettern, f, EventArgs.Empty)
+                            Else
+                                Aufruf(f, blaettern)
+                            End If
                             Assert.StartsWith(titel, f.dgSmaltable2.CaptionText.Trim())
                             Dim sicht As DataView = f.smaltable.DefaultView
                             Assert.Equal(New Date(2026, 5, 1).AddDays(erster), CDate(sicht(0)("Zeit")).Date)
                             Assert.Equal(New Date(2026, 5, 1).AddDays(letzter), CDate(sicht(sicht.Count - 1)("Zeit")).Date)
                             Assert.Equal(Format(240 * Enumerable.Range(erster + 1, letzter - erster + 1).Sum(), "n"), f.resultPartTable.Rows(0)("Gesamt"))
                         End Sub
-            ' Die letzte Woche (vorwärts über das Ende hinaus).
-            seite(f.menAnzWoche, "Blaettern7", 35, "03.06.2026 - 09.06.2026", 33, 39)
-            ' Der erste Monat und der letzte ganze (09.05. bis 08.06.).
+            ' Vorwärts bis zum Ende: die Seite mit der Meldung hält den letzten Tag, die Woche ab
+            ' 26.05. (+7) die letzten sieben Tage, der Monat ab 01.05. (+30) die letzten 31.
+            Using meldungen As New Meldungsfaenger
+                seite(f.menAnzWoche, "btnFfwd_Click_1", 25, "03.06.2026 - 09.06.2026", 33, 39)
+                seite(f.menAnzMonat, "btnFfwd_Click_1", 0, "10.05.2026 - 09.06.2026", 9, 39)
+                Assert.Equal({res.Read_ResX(language, 178), res.Read_ResX(language, 178)}, meldungen.Texte.ToArray())
+            End Using
+            ' Der erste Monat.
             seite(f.menAnzMonat, "Blaettern31", 0, "01.05.2026 - 31.05.2026", 0, 30)
-            seite(f.menAnzMonat, "Blaettern31", 20, "09.05.2026 - 08.06.2026", 8, 38)
             ' Danach der gesamte Zeitraum.
             seite(f.menAnzgesZeit, "Blaetternall", 8, "01.05.2026 -", 0, 39)
         Finally
