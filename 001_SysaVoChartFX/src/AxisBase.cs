@@ -1774,6 +1774,7 @@ namespace SysaVo.ChartFX
   B.UITrackDirection B.IUIObjectTrack.BeginMouseTrack (int x, int y)
   {
    scrollBar.BeginTrack (x, y);
+   SetScrollOffset (scrollBar.Position);
    if (!IsHorizontal ())
     return B.UITrackDirection.Vertical;
    return B.UITrackDirection.Horizontal;

@@ -180,7 +180,7 @@ namespace SysaVo.ChartFX
 				Rectangle band = axis.GetBand(nExtent, offsets[side]);
 				offsets[side] += nExtent;
 				axis.paintBounds = band;
-				axis.isTracking = axis.scrollBar != null && axis.tickCount != 0 && axis.scrollBar.ContainsPoint(x, y);
+				axis.isTracking = axis.scrollBar != null && axis.tickCount != 0 && axis.scrollBar.ThumbBounds.Contains(x, y);
 				if (axis.isTracking || band.Contains(x, y))
 				{
 					objTag = axis.PixelToValue(fHorizontal ? x : y);

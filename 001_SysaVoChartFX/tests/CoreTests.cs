@@ -639,6 +639,31 @@ namespace SysaVo.ChartFX.Tests
 			}
 		}
 
+		/// <summary>
+		/// A press on a zoomed axis's scroll bar beside the thumb moves the thumb there and the
+		/// view with it, in zoom mode too (where it zoomed out).
+		/// </summary>
+		[Fact]
+		public void APressOnTheScrollBarBesideTheThumbScrollsThere()
+		{
+			using (Form form = new Form())
+			{
+				Chart chart = ChartOnForm(form);
+				// the toolbar's zoom button on, then one of the four bars in view
+				chart.ael.OnCommand(null, new CommandsEventArgs((int) CommandID.Palette, 0));
+				chart.AxisX.Zoom(0.5, 1.5);
+				PaintPanel(chart);
+				Rectangle bar = chart.AxisX.scrollBar.ThumbBounds;
+				MouseEventArgs e = new MouseEventArgs(MouseButtons.Left, 1, bar.Right - 3, bar.Top + bar.Height / 2, 0);
+				foreach (string name in new[] { "OnMouseDown", "OnMouseUp" })
+					typeof(ChartPanel).GetMethod(name, BindingFlags.Instance | BindingFlags.NonPublic, null, new[] { typeof(MouseEventArgs) }, null).Invoke(chart.aek, new object[] { e });
+				PaintPanel(chart);
+				double min, max;
+				chart.AxisX.GetScrollView(out min, out max);
+				Assert.Equal(new[] { 3.5, 4.5 }, new[] { min, max });
+			}
+		}
+
 		[Fact]
 		public void AZoomRectangleOverTwoBarsShowsBothBars()
 		{
