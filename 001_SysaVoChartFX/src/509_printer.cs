@@ -231,10 +231,15 @@ namespace SysaVo.ChartFX
 			m_saveType = m_chart.m_nChartType;
 			m_saveStyle = m_chart.m_ChartStyle;
 			m_uaSaveAxis = new int[(int)m_chart.awcAll.Count];
+			m_daSaveView = new double[2 * m_uaSaveAxis.Length];
 			int i = 0;
 			foreach (Axis a in m_chart.awcAll)
 				if (a != null)
+				{
+					m_daSaveView[2 * i] = a.visibleMin;
+					m_daSaveView[2 * i + 1] = a.visibleMax;
 					m_uaSaveAxis[i++] = a.firstLabelIndex;
+				}
 			// 	Prepare the chart for printing
 			// Compress chart style
 			if (m_bCompress)
@@ -263,9 +268,11 @@ namespace SysaVo.ChartFX
 			{
 				if (a != null)
 				{
+					// The view too: the pages' layout counted the offset in the page's steps, and
+					// a zoomed axis takes its offset from the view.
+					a.visibleMin = m_daSaveView[2 * i];
+					a.visibleMax = m_daSaveView[2 * i + 1];
 					a.firstLabelIndex = m_uaSaveAxis[i++];
-					// Reapplies the restored scroll offset to each axis.
-					a.ApplyScrollOffset();
 				}
 			}
 			// Re-create the graphic
@@ -326,8 +333,9 @@ namespace SysaVo.ChartFX
 			}
 			if (!m_bAllInside)
 			{
-				// Scrolls the X axis so the page starts at the first point for that page number.
-				m_chart.pcAxisX.firstLabelIndex = (int)((m_nPageNumber-1)*m_chart.pDisplayInfo.m_nNumMark/Math.Abs(m_chart.pcAxisX.minorStep));
+				// Scrolls the X axis so the page starts at the first point for that page number, at
+				// most as far as the axis scrolls: the last page ends at the last point.
+				m_chart.pcAxisX.firstLabelIndex = Math.Min((int)((m_nPageNumber-1)*m_chart.pDisplayInfo.m_nNumMark/Math.Abs(m_chart.pcAxisX.minorStep)), m_chart.pcAxisX.tickCount);
 				m_chart.pcAxisX.ApplyScrollOffset();
 			}
 			m_chart.pGraphStd.DrawPageFromRatio(printGraphics, ref r, paintBar, m_nSaveFrom);
@@ -408,6 +416,7 @@ namespace SysaVo.ChartFX
 		private ChartTypeEx m_saveType;
 		private ChartStyle m_saveStyle;
 		private int[] m_uaSaveAxis;
+		private double[] m_daSaveView;
 		private int m_nFromPage;
 		private int m_nToPage;
 		private PrintDocument m_printDocument;

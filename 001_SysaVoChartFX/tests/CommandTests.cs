@@ -299,6 +299,37 @@ namespace SysaVo.ChartFX.Tests
 			}
 		}
 
+		/// <summary>
+		/// Zoomed to three of seven bars (and on the values, as the toolbar's zoom does), each page
+		/// shows the bars of a view, the last page the last bars; the chart keeps its views, though
+		/// the page steps its values by another step than the screen.
+		/// </summary>
+		[Fact]
+		public void AZoomedChartPrintsAViewAPageAndKeepsItsViews()
+		{
+			PreviewPrintController preview = new PreviewPrintController();
+			using (Form form = new Form()) {
+				Chart chart = CoreTests.ChartOnForm(form, 1, 2, 3, 4, 5, 6, 7);
+				chart.AxisX.Zoom(0.5, 3.5);
+				chart.AxisY.Zoom(2, 5);
+				double[] views = Views(chart);
+				chart.Printer.Document.PrintController = preview;
+				chart.Printer.Print();
+				foreach (PreviewPageInfo page in preview.GetPreviewPageInfo())
+					Assert.True(JoinTests.SeriesPixels(chart, (Bitmap) page.Image, 0, new Rectangle(Point.Empty, page.Image.Size)) > 1000);
+				Assert.Equal(views, Views(chart));
+			}
+		}
+
+		static double[] Views(Chart chart)
+		{
+			double[] views = new double[4];
+			CoreTests.PaintPanel(chart);
+			chart.AxisX.GetScrollView(out views[0], out views[1]);
+			chart.AxisY.GetScrollView(out views[2], out views[3]);
+			return views;
+		}
+
 		[Fact]
 		public void AChartWithItsToolbarShownGoesToAChartFileAndBack()
 		{
