@@ -125,14 +125,17 @@ namespace SysaVo.ChartFX
 
 		/// <summary>
 		/// Shows only dMin..dMax, given in the axis's direction (the higher first on an inverted
-		/// axis); the next layout snaps the view to whole minor steps. An empty range zooms back
-		/// out to the whole range: equal or reversed limits, as ZoomToTrackRect gives for a click
-		/// in zoom mode.
+		/// axis); the next layout snaps the view to whole minor steps, on a category axis out to
+		/// the edges of the slots the limits reach (2 to 3 shows P2 and P3, as 1.5 to 3.5 does).
+		/// An empty range zooms back out to the whole range: equal or reversed limits, as
+		/// ZoomToTrackRect gives for a click in zoom mode. Before the first layout the zoom waits
+		/// for it; a category axis runs as its style says, as the layout will lay out its range.
 		/// </summary>
 		public void Zoom(double dMin, double dMax)
 		{
-			bool fInverted = IsInverted();
-			if (dMin == dMax || (dMin > dMax) != fInverted || scaledMin == double.MaxValue)
+			bool fCategory = IsDependent() && !DisplayInfo.m_bUseXData;
+			bool fInverted = fCategory ? (style & (AxisStyle.WaveProc | AxisStyle.InvertAxis)) != 0 : IsInverted();
+			if (dMin == dMax || (dMin > dMax) != fInverted)
 			{
 				isScrolling = false;
 				firstLabelIndex = tickCount = 0;
@@ -142,8 +145,11 @@ namespace SysaVo.ChartFX
 			else
 			{
 				isScrolling = true;
+				// the scale pass snaps the view's start outward but its end inward: a category
+				// axis's end goes out to its slot's edge here
+				double s = fInverted ? -1 : 1;
 				visibleMin = ValueToScale(dMin);
-				visibleMax = ValueToScale(dMax);
+				visibleMax = fCategory ? s * (DrawingUtils.CeilingWithTolerance(s * dMax - 0.5) + 0.5) : ValueToScale(dMax);
 			}
 			RequestRepaint(true, true);
 		}

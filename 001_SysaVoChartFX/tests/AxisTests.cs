@@ -349,6 +349,34 @@ namespace SysaVo.ChartFX.Tests
 			}
 		}
 
+		/// <summary>Whole limits name the categories shown whole (as ZoomToTrackRect hands them), others the slots they reach.</summary>
+		[Fact]
+		public void ZoomingToCategoriesShowsTheirWholeSlots()
+		{
+			using (Form form = new Form())
+			{
+				Chart chart = SevenBars(form);
+				chart.AxisX.Zoom(2, 3);
+				Assert.Equal(new[] { 1.5, 3.5 }, View(chart));
+				chart.AxisX.Zoom(2.2, 4.8);
+				Assert.Equal(new[] { 1.5, 5.5 }, View(chart));
+			}
+		}
+
+		[Fact]
+		public void AZoomBeforeTheFirstLayoutIsKept()
+		{
+			using (Chart chart = CoreTests.NewChart())
+			{
+				CoreTests.PutData(chart, new[] { new[] { 1.0, 2, 3, 4, 5, 6, 7 } });
+				chart.AxisX.Zoom(1.5, 3.5);
+				chart.Export(FileFormat.Bitmap, new System.IO.MemoryStream());
+				double min, max;
+				chart.AxisX.GetScrollView(out min, out max);
+				Assert.Equal(new[] { 1.5, 3.5 }, new[] { min, max });
+			}
+		}
+
 		[Fact]
 		public void PageDownFromAZoomedViewShowsTheNextPointsInView()
 		{

@@ -31,7 +31,7 @@ namespace SysaVo.ChartFX.Tests
 			}
 		}
 
-		static void PutData(Chart chart, double[][] values)
+		internal static void PutData(Chart chart, double[][] values)
 		{
 			chart.OpenData(DataAccessMode.Values, values.Length, values[0].Length);
 			IDataArray data = chart.ChartArea.DataArray;
