@@ -201,6 +201,9 @@ namespace SysaVo.ChartFX
 				SetStyle(AxisStyle.Inverted, value, false);
 				if (minValue != double.MaxValue && maxValue != -double.MaxValue && (minValue < maxValue) == value)
 					NormalizeRanges();
+				// the view, zoomed or not, turns with the range (a category axis's the next layout turns)
+				if ((visibleMin < visibleMax) == value)
+					DrawingUtils.SwapDoubles(ref visibleMin, ref visibleMax);
 				if (DisplayInfo != null)
 				{
 					MarkChanged(true);

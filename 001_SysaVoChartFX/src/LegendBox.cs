@@ -45,6 +45,10 @@ namespace SysaVo.ChartFX
 				// A series legend never scrolls, so it always reports position 0 even if the
 				// shared scroll position is non-zero.
 				if ( !ShowValues )	return 0;
+				// On an inverted X axis the scroll position counts back from the last point to the
+				// highest in view (as MarkerPaint reads it); the legend lists from the lowest.
+				if ( DisplayInfo.OwnerChart.adb.Inverted )
+					return DisplayInfo.OwnerChart.abp.PointCount - DisplayInfo.m_nNumMark + DisplayInfo.m_nScrollPos;
 				return DisplayInfo.m_nScrollPos;
 			}
 		}

@@ -391,12 +391,15 @@ namespace SysaVo.ChartFX.Tests
 			}
 		}
 
-		/// <summary>Only P7 reaches 6.5: the bar there shows in which of the seven slots P7 stands.</summary>
-		static bool P7InSlot(Chart chart, int slot)
+		/// <summary>
+		/// Only the highest bar in view reaches dValue (P7 6.5 of all seven): a bar there shows in
+		/// which of the nSlots slots it stands.
+		/// </summary>
+		static bool HighestInSlot(Chart chart, double dValue, int slot, int nSlots)
 		{
 			Bitmap bmp = CoreTests.PaintPanel(chart);
 			Rectangle plot = (Rectangle) chart.acx.m_rcChart;
-			Color c = bmp.GetPixel(plot.Left + plot.Width * (2 * slot + 1) / 14, chart.AxisY.ValueToPixel(6.5));
+			Color c = bmp.GetPixel(plot.Left + plot.Width * (2 * slot + 1) / (2 * nSlots), chart.AxisY.ValueToPixel(dValue));
 			return (c.ToArgb() & 0xFFFFFF) == (chart.acd.SeriesColor(0).ToArgb() & 0xFFFFFF);
 		}
 
@@ -407,9 +410,53 @@ namespace SysaVo.ChartFX.Tests
 			{
 				Chart chart = SevenBars(form);
 				chart.AxisX.Inverted = true;
-				Assert.True(P7InSlot(chart, 0));
+				Assert.True(HighestInSlot(chart, 6.5, 0, 7));
 				chart.AxisX.Inverted = false;
-				Assert.True(P7InSlot(chart, 6));
+				Assert.True(HighestInSlot(chart, 6.5, 6, 7));
+			}
+		}
+
+		/// <summary>Zoomed to P3..P5, the view turns with the axis: P5 on the left, then back on the right.</summary>
+		[Fact]
+		public void AZoomedViewTurnsWithTheAxis()
+		{
+			using (Form form = new Form())
+			{
+				Chart chart = SevenBars(form);
+				chart.AxisX.Zoom(2.5, 5.5);
+				chart.AxisX.Inverted = true;
+				Assert.True(HighestInSlot(chart, 4.5, 0, 3));
+				chart.AxisX.Inverted = false;
+				Assert.True(HighestInSlot(chart, 4.5, 2, 3));
+			}
+		}
+
+		/// <summary>An inverted axis's limits, given higher first right after Inverted is set, zoom in.</summary>
+		[Fact]
+		public void ZoomingRightAfterInvertingTheAxisZoomsIn()
+		{
+			using (Form form = new Form())
+			{
+				Chart chart = SevenBars(form);
+				chart.AxisX.Inverted = true;
+				chart.AxisX.Zoom(5.5, 2.5);
+				Assert.Equal(new[] { 2.5, 5.5 }, View(chart));
+			}
+		}
+
+		/// <summary>The values legend lists the points in view from P3 also on an inverted axis.</summary>
+		[Fact]
+		public void TheValuesLegendOfAnInvertedZoomedAxisListsThePointsInView()
+		{
+			using (Form form = new Form())
+			{
+				Chart chart = SevenBars(form);
+				chart.AxisX.Inverted = true;
+				CoreTests.PaintPanel(chart);
+				chart.AxisX.Zoom(5.5, 2.5);
+				chart.LegendBoxVisible = true;
+				CoreTests.PaintPanel(chart);
+				Assert.Equal(2, chart.LegendBoxObj.ScrollPos);
 			}
 		}
 	}
