@@ -82,7 +82,8 @@ namespace SysaVo.ChartFX
 		/// </summary>
 		internal void UpdateLayout(PaintMarkBase pm, int nLength)
 		{
-			if (!HasValidRange())
+			// a hidden axis is not drawn, but still places the points over the plot
+			if (scaledMin == double.MaxValue || scaledMax == -double.MaxValue)
 			{
 				tickCount = firstLabelIndex = 0;
 				return;

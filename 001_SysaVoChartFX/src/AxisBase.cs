@@ -639,7 +639,7 @@ namespace SysaVo.ChartFX
   internal void CalculateStep (B.PaintMarkBase pm, int nLengthInPixel)
   {
    scaleStrategy = ScaleFactory.Create (this);
-   if ((style & AxisStyle.Hide) == 0 && !(stepBase > 0) &&
+   if (!(stepBase > 0) &&
     scaledMin != double.MaxValue)
    {
     if (logBase != 0)

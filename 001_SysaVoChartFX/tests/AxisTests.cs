@@ -319,7 +319,7 @@ namespace SysaVo.ChartFX.Tests
 		}
 	}
 
-	/// <summary>The X axis of a chart of seven bars 1..7 (P1..P7) on a form: zoom, scroll, inversion.</summary>
+	/// <summary>The X axis of a chart of seven bars 1..7 (P1..P7) on a form: zoom, scroll, inversion, hiding.</summary>
 	[Collection("Chart licence")]
 	public class CategoryAxisTests
 	{
@@ -413,6 +413,21 @@ namespace SysaVo.ChartFX.Tests
 				Assert.True(HighestInSlot(chart, 6.5, 0, 7));
 				chart.AxisX.Inverted = false;
 				Assert.True(HighestInSlot(chart, 6.5, 6, 7));
+			}
+		}
+
+		[Fact]
+		public void AHiddenAxisStillPlacesThePointsOverThePlot()
+		{
+			using (Chart chart = CoreTests.NewChart())
+			{
+				CoreTests.PutData(chart, new[] { new[] { 1.0, 2, 3, 4, 5, 6, 7 } });
+				chart.Gallery = Gallery.Bar;
+				chart.AxisX.Visible = false;
+				Assert.True(HighestInSlot(chart, 6.5, 6, 7));
+				// and zoomed, though hidden from the start it has measured no labels
+				chart.AxisX.Zoom(2.5, 5.5);
+				Assert.Equal(new[] { 2.5, 5.5 }, View(chart));
 			}
 		}
 
