@@ -44,6 +44,8 @@ namespace SysaVo.ChartFX
 
 			int nSeries = chart.abp.SeriesCount;
 			m_nNumMark = MarksInView(chart.adb);
+			// the values legend, drawn before the scale pass in an export, lists from the view too
+			SetScrollPosition(chart.adb.isScrolling && !m_bUseXData ? (int) (chart.adb.visibleMin - chart.adb.scaledMin) : 0);
 			m_nVisibleSeries = 0;
 			for (int i = 0; i < nSeries; i++)
 				if (chart.F2(i, MultiFlag.NoHidden).Visible)

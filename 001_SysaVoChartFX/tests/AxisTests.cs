@@ -369,8 +369,13 @@ namespace SysaVo.ChartFX.Tests
 			using (Chart chart = CoreTests.NewChart())
 			{
 				CoreTests.PutData(chart, new[] { new[] { 1.0, 2, 3, 4, 5, 6, 7 } });
+				chart.LegendBoxVisible = true;
 				chart.AxisX.Zoom(1.5, 3.5);
-				chart.Export(FileFormat.Bitmap, new System.IO.MemoryStream());
+				// the first export, its values legend too (drawn before the scale pass), as the next
+				System.IO.MemoryStream first = new System.IO.MemoryStream(), next = new System.IO.MemoryStream();
+				chart.Export(FileFormat.Bitmap, first);
+				chart.Export(FileFormat.Bitmap, next);
+				Assert.Equal(next.ToArray(), first.ToArray());
 				double min, max;
 				chart.AxisX.GetScrollView(out min, out max);
 				Assert.Equal(new[] { 1.5, 3.5 }, new[] { min, max });
