@@ -376,9 +376,7 @@ namespace SysaVo.ChartFX.Tests
 				chart.Export(FileFormat.Bitmap, first);
 				chart.Export(FileFormat.Bitmap, next);
 				Assert.Equal(next.ToArray(), first.ToArray());
-				double min, max;
-				chart.AxisX.GetScrollView(out min, out max);
-				Assert.Equal(new[] { 1.5, 3.5 }, new[] { min, max });
+				Assert.Equal(new[] { 1.5, 3.5 }, View(chart));
 			}
 		}
 
