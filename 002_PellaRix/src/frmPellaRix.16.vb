@@ -530,9 +530,9 @@ Partial Public Class frmPellaRix
         If menAnzWoche.Checked = True Then
             pageCounter += 7
 
-            ' A week page ends once the following week would reach dayCounter. The month view
-            ' below uses a 31-day margin in the same way.
-            If pageCounter + 7 >= dayCounter Then
+            ' The week pages end with the page that holds the last day, as in Blaettern7. The
+            ' month view below uses a 31-day margin.
+            If pageCounter + 7 > dayCounter Then
                 Blaettern7()
                 pageViewMerker = pageCounter
                 MessageBox.Show(res.Read_ResX(language, 178)) 'End of file

@@ -249,10 +249,10 @@ Partial Public Class frmPellaRix
         End If
         If menAnzWoche.Checked = True Then
             pageCounter = pageCounter + 7
-            ' The week end check looks one page ahead: with dayCounter 20, stepping from 7 to 14
-            ' gives 14 + 7 = 21 >= 20, so page 14 is drawn and stored and then the end message
-            ' shows.
-            If pageCounter + 7 >= dayCounter Then
+            ' The end message comes with the page that holds the last day: with dayCounter 20,
+            ' stepping from 7 to 14 gives 14 + 7 = 21 > 20, so Blaettern7 draws the last seven days,
+            ' the page is stored and then the end message shows.
+            If pageCounter + 7 > dayCounter Then
                 Blaettern7()
                 pageViewMerker = pageCounter
                 MessageBox.Show(res.Read_ResX(language, 178))

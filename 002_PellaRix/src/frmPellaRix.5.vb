@@ -501,10 +501,9 @@ Partial Public Class frmPellaRix
         If menAnzWoche.Checked Then
 
             pageCounter = pageCounter + 1
-            ' The week window is 7 days, so the end is reported once the window would reach
-            ' dayCounter. For example, with dayCounter = 30 the end is reported from pageCounter
-            ' 23.
-            If pageCounter + 7 >= dayCounter Then
+            ' The week window is 7 days, so the end is reported once the window holds the last
+            ' day. For example, with dayCounter = 30 the end is reported from pageCounter 24.
+            If pageCounter + 7 > dayCounter Then
                 Blaettern7()
                 pageViewMerker = pageCounter
                 MessageBox.Show(res.Read_ResX(language, 178)) 'Ende der Datei erreicht!
@@ -556,7 +555,7 @@ Partial Public Class frmPellaRix
         If menAnzWoche.Checked Then
 
             pageCounter = pageCounter + 7
-            If pageCounter + 7 >= dayCounter Then
+            If pageCounter + 7 > dayCounter Then
                 Blaettern7() : pageViewMerker = pageCounter
                 MessageBox.Show(res.Read_ResX(language, 178)) 'Ende der Datei erreicht!
                 Exit Sub

@@ -102,7 +102,7 @@ Partial Public Class frmPellaRix
         Dim variable As Long
 
         variable = pageCounter + 7
-        If variable >= dayCounter Then       ' Wenn Zähler am Ende der Datumsbedingung angekommen
+        If variable > dayCounter Then       ' Wenn Zähler am Ende der Datumsbedingung angekommen
             ' Clamps to the last seven days, from the first row of day pageCounter on. This needs
             ' dayCounter of at least 7, otherwise the index below is negative.
             pageCounter = dayCounter - 6                            ' ansonsten letztes Datum als Startwert nehmen

@@ -358,9 +358,11 @@ Public Class AuswertungTests
                             Assert.Equal(Format(240 * Enumerable.Range(erster + 1, letzter - erster + 1).Sum(), "n"), f.resultPartTable.Rows(0)("Gesamt"))
                         End Sub
             ' Vorwärts bis zum Ende: die Seite mit der Meldung hält den letzten Tag, die Woche ab
-            ' 26.05. (+7) die letzten sieben Tage, der Monat ab 01.05. (+30) die letzten 31.
+            ' 26.05. (+7) erst 02.06. - 08.06. ohne Meldung, dann die letzten sieben Tage, der
+            ' Monat ab 01.05. (+30) die letzten 31.
             Using meldungen As New Meldungsfaenger
-                seite(f.menAnzWoche, "btnFfwd_Click_1", 25, "03.06.2026 - 09.06.2026", 33, 39)
+                seite(f.menAnzWoche, "btnFfwd_Click_1", 25, "02.06.2026 - 08.06.2026", 32, 38)
+                seite(f.menAnzWoche, "btnFfwd_Click_1", 32, "03.06.2026 - 09.06.2026", 33, 39)
                 seite(f.menAnzMonat, "btnFfwd_Click_1", 0, "10.05.2026 - 09.06.2026", 9, 39)
                 Assert.Equal({res.Read_ResX(language, 178), res.Read_ResX(language, 178)}, meldungen.Texte.ToArray())
             End Using
