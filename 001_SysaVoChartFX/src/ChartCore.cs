@@ -1053,6 +1053,18 @@ namespace SysaVo.ChartFX
 			po.Flags |= PersFlags.Properties;
 
 			ade = (GlobalAttributes) Keep(po.Serialize("Global", ade, null, ObjFlags.None), ade);
+			// the legend boxes (bars of the frame, which a deserialized chart lacks): a file makes
+			// and shows those its type mask shows, then each bar reads its own state, shown or not
+			if (aea != null)
+			{
+				if (!save)
+				{
+					ChartBarHelper.UpdateBarType(this, true, ade.IsType(ChartType.mLegendBox), adw, ChartType.mLegendBox);
+					ChartBarHelper.UpdateBarType(this, true, ade.IsType(ChartType.mDataLegendBox), adx, ChartType.mDataLegendBox);
+				}
+				ChartBarHelper.SerializeLegendBox(this, po, !save, "LegendBox", adw, ChartType.mLegendBox);
+				ChartBarHelper.SerializeLegendBox(this, po, !save, "SerLegBox", adx, ChartType.mDataLegendBox);
+			}
 			adb = (Axis) Keep(po.Serialize("AxisX", adb, null, ObjFlags.None), adb);
 			ada = (Axis) Keep(po.Serialize("AxisY", ada, null, ObjFlags.None), ada);
 			m_axisY2 = (Axis) Keep(po.Serialize("AxisY2", m_axisY2, null, ObjFlags.None), m_axisY2);

@@ -300,6 +300,30 @@ namespace SysaVo.ChartFX.Tests
 			}
 		}
 
+		/// <summary>
+		/// A chart file shows the legend boxes that were shown and hides the others, read into the
+		/// same shown chart or into a new one.
+		/// </summary>
+		[Theory]
+		[InlineData(FileFormat.XML)]
+		[InlineData(FileFormat.Binary)]
+		public void AChartFileBringsBackItsLegendBoxes(FileFormat format)
+		{
+			using (Form form = new Form())
+			{
+				Chart chart = ChartOnForm(form);
+				chart.LegendBoxVisible = true;
+				MemoryStream ms = new MemoryStream();
+				chart.Export(format, ms);
+				chart.LegendBoxVisible = false;
+				chart.SerLegBox = true;
+				chart.Import(format, new MemoryStream(ms.ToArray()));
+				Assert.Equal(new[] { true, false }, new[] { chart.LegendBoxVisible, chart.SerLegBox });
+				using (Chart copy = Roundtrip(chart, format))
+					Assert.Equal(new[] { true, false }, new[] { copy.LegendBoxVisible, copy.SerLegBox });
+			}
+		}
+
 		/// <summary>The chart's picture at 400 x 300, pixel by pixel.</summary>
 		static int[] Picture(Chart chart)
 		{
