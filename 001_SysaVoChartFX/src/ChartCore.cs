@@ -1233,7 +1233,11 @@ namespace SysaVo.ChartFX
 			Size sz = ExportSize.IsEmpty ? Size : ExportSize;
 			if (sz.Width <= 0 || sz.Height <= 0)
 				sz = new Size(Math.Max(1, sz.Width), Math.Max(1, sz.Height));
-			return aea.CreateBitmap(sz);
+			Image img = aea.CreateBitmap(sz);
+			// the chart is laid out into the bitmap now: its next paint lays it out for the screen
+			// again, where the mouse finds the scroll bars
+			Repaint();
+			return img;
 		}
 
 		Image GetMetafile(Stream stream)

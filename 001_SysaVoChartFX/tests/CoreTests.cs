@@ -688,6 +688,31 @@ namespace SysaVo.ChartFX.Tests
 			}
 		}
 
+		/// <summary>
+		/// An export lays the chart out into its bitmap; the chart on screen, above it its
+		/// toolbar, is laid out again, so a press on its scroll bar right after scrolls.
+		/// </summary>
+		[Fact]
+		public void APressOnTheScrollBarRightAfterAnExportScrolls()
+		{
+			using (Form form = new Form())
+			{
+				Chart chart = ChartOnForm(form);
+				chart.ToolBar = true;
+				chart.AxisX.Zoom(0.5, 1.5);
+				Application.DoEvents();
+				Rectangle bar = chart.AxisX.scrollBar.ThumbBounds;
+				chart.Export(FileFormat.Bitmap, new MemoryStream());
+				Application.DoEvents();
+				MouseEventArgs e = new MouseEventArgs(MouseButtons.Left, 1, bar.Right - 3, bar.Top + bar.Height / 2, 0);
+				foreach (string name in new[] { "OnMouseDown", "OnMouseUp" })
+					typeof(ChartPanel).GetMethod(name, BindingFlags.Instance | BindingFlags.NonPublic, null, new[] { typeof(MouseEventArgs) }, null).Invoke(chart.aek, new object[] { e });
+				double min, max;
+				chart.AxisX.GetScrollView(out min, out max);
+				Assert.Equal(new[] { 3.5, 4.5 }, new[] { min, max });
+			}
+		}
+
 		[Fact]
 		public void AZoomRectangleOverTwoBarsShowsBothBars()
 		{
