@@ -300,6 +300,30 @@ namespace SysaVo.ChartFX.Tests
 			}
 		}
 
+		/// <summary>
+		/// A chart file shows the legend boxes that were shown and hides the others, read into the
+		/// same shown chart or into a new one.
+		/// </summary>
+		[Theory]
+		[InlineData(FileFormat.XML)]
+		[InlineData(FileFormat.Binary)]
+		public void AChartFileBringsBackItsLegendBoxes(FileFormat format)
+		{
+			using (Form form = new Form())
+			{
+				Chart chart = ChartOnForm(form);
+				chart.LegendBoxVisible = true;
+				MemoryStream ms = new MemoryStream();
+				chart.Export(format, ms);
+				chart.LegendBoxVisible = false;
+				chart.SerLegBox = true;
+				chart.Import(format, new MemoryStream(ms.ToArray()));
+				Assert.Equal(new[] { true, false }, new[] { chart.LegendBoxVisible, chart.SerLegBox });
+				using (Chart copy = Roundtrip(chart, format))
+					Assert.Equal(new[] { true, false }, new[] { copy.LegendBoxVisible, copy.SerLegBox });
+			}
+		}
+
 		/// <summary>The chart's picture at 400 x 300, pixel by pixel.</summary>
 		static int[] Picture(Chart chart)
 		{
@@ -658,6 +682,31 @@ namespace SysaVo.ChartFX.Tests
 				foreach (string name in new[] { "OnMouseDown", "OnMouseUp" })
 					typeof(ChartPanel).GetMethod(name, BindingFlags.Instance | BindingFlags.NonPublic, null, new[] { typeof(MouseEventArgs) }, null).Invoke(chart.aek, new object[] { e });
 				PaintPanel(chart);
+				double min, max;
+				chart.AxisX.GetScrollView(out min, out max);
+				Assert.Equal(new[] { 3.5, 4.5 }, new[] { min, max });
+			}
+		}
+
+		/// <summary>
+		/// An export lays the chart out into its bitmap; the chart on screen, above it its
+		/// toolbar, is laid out again, so a press on its scroll bar right after scrolls.
+		/// </summary>
+		[Fact]
+		public void APressOnTheScrollBarRightAfterAnExportScrolls()
+		{
+			using (Form form = new Form())
+			{
+				Chart chart = ChartOnForm(form);
+				chart.ToolBar = true;
+				chart.AxisX.Zoom(0.5, 1.5);
+				Application.DoEvents();
+				Rectangle bar = chart.AxisX.scrollBar.ThumbBounds;
+				chart.Export(FileFormat.Bitmap, new MemoryStream());
+				Application.DoEvents();
+				MouseEventArgs e = new MouseEventArgs(MouseButtons.Left, 1, bar.Right - 3, bar.Top + bar.Height / 2, 0);
+				foreach (string name in new[] { "OnMouseDown", "OnMouseUp" })
+					typeof(ChartPanel).GetMethod(name, BindingFlags.Instance | BindingFlags.NonPublic, null, new[] { typeof(MouseEventArgs) }, null).Invoke(chart.aek, new object[] { e });
 				double min, max;
 				chart.AxisX.GetScrollView(out min, out max);
 				Assert.Equal(new[] { 3.5, 4.5 }, new[] { min, max });
