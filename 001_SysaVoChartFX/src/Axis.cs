@@ -201,11 +201,20 @@ namespace SysaVo.ChartFX
 				SetStyle(AxisStyle.Inverted, value, false);
 				if (minValue != double.MaxValue && maxValue != -double.MaxValue && (minValue < maxValue) == value)
 					NormalizeRanges();
-				// the view, zoomed or not, turns with the range (a category axis's the next layout turns)
+				// the view, zoomed or not, turns with the range, and with it the pixels and a category
+				// axis's range and scroll position, which a hit test reads before the next layout
 				if ((visibleMin < visibleMax) == value)
+				{
 					DrawingUtils.SwapDoubles(ref visibleMin, ref visibleMax);
+					pixelFactor = -pixelFactor;
+				}
 				if (DisplayInfo != null)
 				{
+					if (IsDependent() && isScrolling && !DisplayInfo.m_bUseXData)
+					{
+						DisplayInfo.ComputeAxisRange();
+						DisplayInfo.SetScrollPosition((int) (visibleMin - scaledMin));
+					}
 					MarkChanged(true);
 					Changed(pendingChanges | SetPropFlag.Scale | SetPropFlag.Repaint);
 				}

@@ -449,6 +449,28 @@ namespace SysaVo.ChartFX.Tests
 			}
 		}
 
+		/// <summary>Zoomed to P3..P5 and turned either way, the tip at the plot's right, before the next paint too, names P3, then P5.</summary>
+		[Fact]
+		public void TheTipRightAfterTurningAZoomedAxisNamesThePointThere()
+		{
+			using (Form form = new Form())
+			{
+				Chart chart = SevenBars(form);
+				chart.AxisX.Zoom(3, 5);
+				CoreTests.PaintPanel(chart);
+				Rectangle plot = (Rectangle) chart.acx.m_rcChart;
+				Point p = new Point(plot.Left + plot.Width * 5 / 6, chart.AxisY.ValueToPixel(0.7));
+				string tip = null;
+				chart.AxisX.Inverted = true;
+				Assert.True(((IHitTester) chart.aek).HitTest2(p, ref tip));
+				Assert.Equal("3.00", tip);
+				CoreTests.PaintPanel(chart);
+				chart.AxisX.Inverted = false;
+				Assert.True(((IHitTester) chart.aek).HitTest2(p, ref tip));
+				Assert.Equal("5.00", tip);
+			}
+		}
+
 		/// <summary>An inverted axis's limits, given higher first right after Inverted is set, zoom in.</summary>
 		[Fact]
 		public void ZoomingRightAfterInvertingTheAxisZoomsIn()
