@@ -145,8 +145,8 @@ namespace SysaVo.ChartFX
 			else
 			{
 				isScrolling = true;
-				// the scale pass snaps the view's start outward but its end inward: a category
-				// axis's end goes out to its slot's edge here
+				// a category axis's end goes out to its slot's edge, as the scale pass snaps the view
+				// out to whole steps
 				double s = fInverted ? -1 : 1;
 				visibleMin = ValueToScale(dMin);
 				visibleMax = fCategory ? s * (DrawingUtils.CeilingWithTolerance(s * dMax - 0.5) + 0.5) : ValueToScale(dMax);

@@ -1149,9 +1149,9 @@ namespace SysaVo.ChartFX
    if (isScrolling)
    {
     // While scrolling, the counts come from the distance of the visible limits from the full
-    // range, measured in steps.
+    // range, measured in the whole steps outside the view.
     firstLabelIndex = (int)DrawingUtils.FloorWithTolerance (Math.Abs ((visibleMin - ValueToScale (scaledMin)) / ValueToScale (dStep)));
-    tickCount = firstLabelIndex + (int)DrawingUtils.CeilingWithTolerance (Math.Abs (ValueToScale (scaledMax) - visibleMax) / ValueToScale (dStep));
+    tickCount = firstLabelIndex + (int)DrawingUtils.FloorWithTolerance (Math.Abs (ValueToScale (scaledMax) - visibleMax) / ValueToScale (dStep));
     // The 8 pixels subtracted match the scroll bar height.
     pixPerUnit = (nLength - 8) / Math.Abs (visibleMax - visibleMin);
    }

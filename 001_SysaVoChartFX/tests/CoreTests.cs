@@ -681,6 +681,38 @@ namespace SysaVo.ChartFX.Tests
 			}
 		}
 
+		/// <summary>
+		/// A date axis stepping a day, over three days of 6-minute values: a zoom within a day
+		/// (09:00 to 15:00) shows that day, one over a day's end (03:40 to 18:35 the next) both days.
+		/// </summary>
+		[Fact]
+		public void AZoomRectangleNarrowerThanAStepShowsTheStepsItTouches()
+		{
+			DataTable t = new DataTable();
+			t.Columns.Add("When", typeof(DateTime));
+			t.Columns.Add("A", typeof(double));
+			DateTime day = new DateTime(2025, 6, 3);
+			for (int i = 0; i < 720; i++)
+				t.Rows.Add(day.AddMinutes(6 * i), (double) (i % 240));
+			using (Chart chart = NewChart())
+			{
+				chart.Gallery = Gallery.Area;
+				chart.AxisX.LabelsFormat.Format = AxisFormat.Date;
+				chart.DataType[0] = DataType.X;
+				chart.DataSource = t;
+				PaintPanel(chart);
+				foreach (double[] hours in new[] { new[] { 33.0, 39.0 }, new[] { 27 + 40 / 60.0, 66 + 35 / 60.0 } })
+				{
+					double min = day.AddHours(hours[0]).ToOADate(), max = day.AddHours(hours[1]).ToOADate();
+					chart.AxisX.Zoom(min, max);
+					PaintPanel(chart);
+					double a, b;
+					chart.AxisX.GetScrollView(out a, out b);
+					Assert.True(a <= min && b >= max, DateTime.FromOADate(a) + " .. " + DateTime.FromOADate(b));
+				}
+			}
+		}
+
 		[Fact]
 		public void GetAxisLabelChangesTheLabelsDrawn()
 		{
