@@ -145,8 +145,8 @@ namespace SysaVo.ChartFX
 			else
 			{
 				isScrolling = true;
-				// the scale pass snaps the view's start outward but its end inward: a category
-				// axis's end goes out to its slot's edge here
+				// a category axis's end goes out to its slot's edge, as the scale pass snaps the view
+				// out to whole steps
 				double s = fInverted ? -1 : 1;
 				visibleMin = ValueToScale(dMin);
 				visibleMax = fCategory ? s * (DrawingUtils.CeilingWithTolerance(s * dMax - 0.5) + 0.5) : ValueToScale(dMax);
@@ -201,11 +201,20 @@ namespace SysaVo.ChartFX
 				SetStyle(AxisStyle.Inverted, value, false);
 				if (minValue != double.MaxValue && maxValue != -double.MaxValue && (minValue < maxValue) == value)
 					NormalizeRanges();
-				// the view, zoomed or not, turns with the range (a category axis's the next layout turns)
+				// the view, zoomed or not, turns with the range, and with it the pixels and a category
+				// axis's range and scroll position, which a hit test reads before the next layout
 				if ((visibleMin < visibleMax) == value)
+				{
 					DrawingUtils.SwapDoubles(ref visibleMin, ref visibleMax);
+					pixelFactor = -pixelFactor;
+				}
 				if (DisplayInfo != null)
 				{
+					if (IsDependent() && isScrolling && !DisplayInfo.m_bUseXData)
+					{
+						DisplayInfo.ComputeAxisRange();
+						DisplayInfo.SetScrollPosition((int) (visibleMin - scaledMin));
+					}
 					MarkChanged(true);
 					Changed(pendingChanges | SetPropFlag.Scale | SetPropFlag.Repaint);
 				}
