@@ -677,15 +677,20 @@ namespace SysaVo.ChartFX.Tests
 				chart.ael.OnCommand(null, new CommandsEventArgs((int) CommandID.Palette, 0));
 				chart.AxisX.Zoom(0.5, 1.5);
 				PaintPanel(chart);
-				Rectangle bar = chart.AxisX.scrollBar.ThumbBounds;
-				MouseEventArgs e = new MouseEventArgs(MouseButtons.Left, 1, bar.Right - 3, bar.Top + bar.Height / 2, 0);
-				foreach (string name in new[] { "OnMouseDown", "OnMouseUp" })
-					typeof(ChartPanel).GetMethod(name, BindingFlags.Instance | BindingFlags.NonPublic, null, new[] { typeof(MouseEventArgs) }, null).Invoke(chart.aek, new object[] { e });
+				PressBesideTheThumb(chart, chart.AxisX.scrollBar.ThumbBounds);
 				PaintPanel(chart);
 				double min, max;
 				chart.AxisX.GetScrollView(out min, out max);
 				Assert.Equal(new[] { 3.5, 4.5 }, new[] { min, max });
 			}
+		}
+
+		/// <summary>A press of the left button on the scroll bar near its right end, and its release.</summary>
+		static void PressBesideTheThumb(Chart chart, Rectangle bar)
+		{
+			MouseEventArgs e = new MouseEventArgs(MouseButtons.Left, 1, bar.Right - 3, bar.Top + bar.Height / 2, 0);
+			foreach (string name in new[] { "OnMouseDown", "OnMouseUp" })
+				typeof(ChartPanel).GetMethod(name, BindingFlags.Instance | BindingFlags.NonPublic, null, new[] { typeof(MouseEventArgs) }, null).Invoke(chart.aek, new object[] { e });
 		}
 
 		/// <summary>
@@ -704,9 +709,7 @@ namespace SysaVo.ChartFX.Tests
 				Rectangle bar = chart.AxisX.scrollBar.ThumbBounds;
 				chart.Export(FileFormat.Bitmap, new MemoryStream());
 				Application.DoEvents();
-				MouseEventArgs e = new MouseEventArgs(MouseButtons.Left, 1, bar.Right - 3, bar.Top + bar.Height / 2, 0);
-				foreach (string name in new[] { "OnMouseDown", "OnMouseUp" })
-					typeof(ChartPanel).GetMethod(name, BindingFlags.Instance | BindingFlags.NonPublic, null, new[] { typeof(MouseEventArgs) }, null).Invoke(chart.aek, new object[] { e });
+				PressBesideTheThumb(chart, bar);
 				double min, max;
 				chart.AxisX.GetScrollView(out min, out max);
 				Assert.Equal(new[] { 3.5, 4.5 }, new[] { min, max });
