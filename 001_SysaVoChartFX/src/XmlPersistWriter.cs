@@ -69,13 +69,13 @@ namespace SysaVo.ChartFX {
         if (name != null) { // otherwise, object is not container
           WriteIndented(String.Format(culture, 
             "<{2}{0}>{1}</{2}{0}>", 
-            name.ToUpper(culture), SecurityElement.Escape(value.ToString()), signature), 
+            name.ToUpper(culture), SecurityElement.Escape(Convert.ToString(value, culture)), signature), 
             new object[0]);
         }
         else {
           WriteIndented(String.Format(culture, 
             "{0}", 
-            SecurityElement.Escape(value.ToString())), 
+            SecurityElement.Escape(Convert.ToString(value, culture))), 
             new object[0]);
         }
         return true;

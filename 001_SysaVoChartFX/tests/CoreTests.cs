@@ -264,6 +264,46 @@ namespace SysaVo.ChartFX.Tests
 			}
 		}
 
+		/// <summary>An XML file keeps its decimals whichever culture writes it and whichever reads it.</summary>
+		[Theory]
+		[InlineData("de-DE", "de-DE")]
+		[InlineData("de-DE", "en-US")]
+		[InlineData("en-US", "de-DE")]
+		public void AnXmlFileKeepsItsDecimalsAcrossCultures(string writer, string reader)
+		{
+			System.Globalization.CultureInfo before = System.Threading.Thread.CurrentThread.CurrentCulture;
+			try
+			{
+				System.Threading.Thread.CurrentThread.CurrentCulture = new System.Globalization.CultureInfo(writer);
+				using (Chart chart = NewChart())
+				{
+					PutData(chart, new[] { new[] { 2.5, 4.0 } });
+					ConstantLine line = new ConstantLine();
+					line.Value = 4.5;
+					chart.ConstantLines.Add(line);
+					Stripe stripe = new Stripe();
+					stripe.From = 1.5;
+					stripe.To = 2.5;
+					chart.Stripes.Add(stripe);
+					MemoryStream ms = new MemoryStream();
+					chart.Export(FileFormat.XML, ms);
+					System.Threading.Thread.CurrentThread.CurrentCulture = new System.Globalization.CultureInfo(reader);
+					using (Chart copy = NewChart())
+					{
+						copy.Import(FileFormat.XML, new MemoryStream(ms.ToArray()));
+						Assert.Equal(new[] { 4.5, 1.5, 2.5, 2.5 }, new[] { copy.ConstantLines[0].Value, copy.Stripes[0].From, copy.Stripes[0].To, ((IDataArray) copy.abp.Values)[0, 0] });
+						// the labels follow the chart's own culture
+						copy.Culture = chart.Culture;
+						Assert.Equal(Picture(chart), Picture(copy));
+					}
+				}
+			}
+			finally
+			{
+				System.Threading.Thread.CurrentThread.CurrentCulture = before;
+			}
+		}
+
 		[Theory]
 		[InlineData(FileFormat.XML)]
 		[InlineData(FileFormat.Binary)]
