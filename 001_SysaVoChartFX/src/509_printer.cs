@@ -112,6 +112,16 @@ namespace SysaVo.ChartFX
 				if (m_printDocument != null)
 					m_printDocument.Dispose();
 				m_printDocument = value;
+				if (m_printDocument != null)
+				{
+					m_printDocument.BeginPrint -= new PrintEventHandler(OnBeginPrint);
+					m_printDocument.EndPrint -= new PrintEventHandler(OnEndPrint);
+					m_printDocument.PrintPage -= new PrintPageEventHandler(OnPrintPage);
+					m_printDocument.BeginPrint += new PrintEventHandler(OnBeginPrint);
+					m_printDocument.EndPrint += new PrintEventHandler(OnEndPrint);
+					m_printDocument.PrintPage += new PrintPageEventHandler(OnPrintPage);
+				}
+				m_bAllInside = false;
 			}
 		}
 		public void Print()
