@@ -251,7 +251,7 @@ namespace SysaVo.ChartFX
 
 				if (line != null)
 				{
-					pen = APply.CreateAxisPenHighlighted(line, ElementColor.Grid, -3, -3);
+					m_currentPenModified = pen = APply.CreateAxisPenHighlighted(line, ElementColor.Grid, -3, -3);
 				}
 
 				TickMark sectTickMark = bApply ? m_currentSection.MajorTickMark : m_currentSection.MinorTickMarkKind;
