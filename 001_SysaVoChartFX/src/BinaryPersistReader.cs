@@ -75,7 +75,10 @@ namespace SysaVo.ChartFX
         {
             int nSize = reader.ReadInt32();
             if (img != null)
+            {
                 img.Dispose();
+                img = null;
+            }
             if (nSize != 0)
             {
                 byte[] data = new byte[nSize];
