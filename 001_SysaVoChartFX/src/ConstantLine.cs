@@ -430,7 +430,7 @@ namespace SysaVo.ChartFX
 				Color clrText;
 				// Candle charts always use black label text.
 				if (paint.IsTypeEx(ChartTypeEx.Candle)) clrText = Color.Black;
-				else clrText = (cflags & ConstantFlag.ColorLine) == 0 ? TextColor : this.lineInfo.Color;
+				else clrText = (cflags & ConstantFlag.ColorLine) == 0 ? TextColor : this.Color;
 				if (paint.m_modeHighlight != HighlightModes.None)
 					clrText = paint.DimIfNotHighlighted(clrText, series, point, false);
 					
