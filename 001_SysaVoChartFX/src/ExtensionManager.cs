@@ -356,13 +356,14 @@ namespace SysaVo.ChartFX
 							int index;
 							int nNum = FindGalleryIndex( el as IGalleryType, out index );
 							// A gallery can take up PatchCount consecutive binding keys starting
-							// at nNum, so each key is moved to the new instance. This assumes each
-							// of those keys is present in the table.
+							// at nNum, so each key is moved to the new instance. This moves each
+							// of those keys that is present in the table.
 							int nCount = (int) gallery.GetAttr(0, GalleryAttribute.PatchCount, 0, null);
 							for( int j = 0; j < nCount; ++j ) 
 							{
 								GalleryBinding gal = (GalleryBinding)m_gallerys[nNum + j];
-								gal.gallery = gallery;
+								if( gal != null ) 
+									gal.gallery = gallery;
 							}
 							return nNum;
 						}
