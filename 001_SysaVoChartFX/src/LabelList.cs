@@ -93,7 +93,7 @@ namespace SysaVo.ChartFX
 			bool a = false;
 			ArrayList list = base.InnerList;
 			i = list.Count;
-			j = b < i ? this [b] : string.Empty;
+			j = b < i ? (string) list [b] : string.Empty;
 			f = j.Length;
 			g = f == 0;
 			h = d == null || d.Length == 0;
@@ -250,9 +250,9 @@ namespace SysaVo.ChartFX
 			{
 				if (gx != null) 
 				{
-					string i = this [WidestIndex];
+					string i = WidestIndex < Count ? (string) InnerList [WidestIndex] : string.Empty;
 					float f = (gx.MeasureString ( i, font ).Width);
-					i = this [TallestIndex];
+					i = TallestIndex < Count ? (string) InnerList [TallestIndex] : string.Empty;
 					float g = (gx.MeasureString ( i, font ).Height);
 					fresh = true;
 					a = new Size( (int) f, (int) g );
