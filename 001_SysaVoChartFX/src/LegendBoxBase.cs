@@ -158,7 +158,7 @@ namespace SysaVo.ChartFX
 					CreateGrid(bbs.gx,ref recAvail, bbs.bPrint);
 
 					int mg = ((SysaVo.ChartFX.Base.IDisplayInfo)DisplayInfo).XScrToPrn(cBorder);
-					if ((bbs.nDockPos & Docked.Floating)!=0 && (bbs.nCurrDockPos & Docked.Floating)!=0)
+					if ((bbs.nDockPos & Docked.Floating)!=0 && (bbs.nCurrDockPos & Docked.Floating)!=0 && ItemCount != 0)
 					{
 						// Floating bar: rows needed if the column count stays fixed, by ceiling
 						// division. With 7 items and 3 columns this gives 3 rows.
@@ -480,7 +480,7 @@ namespace SysaVo.ChartFX
 			bReversed = IsReversed(pmb);
 			if (bReversed)
 			{
-				nCurLeg += nEndPos - 1;
+				nCurLeg = nEndPos - 1;
 				nStep = -1;
 			}
 			else
@@ -637,10 +637,10 @@ namespace SysaVo.ChartFX
 		private void LegendItemSize(Rectangle rect, out int cx, out int cy)
 		{
 			cy = ItemHeight;
-			if (((((SysaVo.ChartFX.Base.IBarClient)BarHost).Docked & Docked.Left)!=0 || AlignmentMode==ToolAlignment.Floating))
+			if (RowCount > 0 && ((((SysaVo.ChartFX.Base.IBarClient)BarHost).Docked & Docked.Left)!=0 || AlignmentMode==ToolAlignment.Floating))
 				cy = System.Math.Max(cy, rect.Height/RowCount);
 			cx = ItemWidth;
-			if (((((SysaVo.ChartFX.Base.IBarClient)BarHost).Docked & Docked.Top)!=0 || AlignmentMode==ToolAlignment.Floating))
+			if (ColumnCount > 0 && ((((SysaVo.ChartFX.Base.IBarClient)BarHost).Docked & Docked.Top)!=0 || AlignmentMode==ToolAlignment.Floating))
 				cx = System.Math.Max(cx, rect.Width/ColumnCount);
 		}
 
@@ -713,11 +713,11 @@ namespace SysaVo.ChartFX
 
 			nOffset = GetItemOffset(out nItems);
 
-			// No items leaves ItemCount at zero. CalculateLegend then reports a 0x0 grid and
-			// painting stops early.
+			// No items leaves ItemCount at zero and a 0x0 grid, so painting stops early.
 			if (nItems == 0)
 			{
 				ItemCount = 0;
+				RowCount = ColumnCount = 0;
 				return;
 			}
 
