@@ -15,8 +15,8 @@ namespace SysaVo.ChartFX {
 		private double m_dValue;
 
 		/// <summary>
-		/// Hit data comes from the hit object only when there is one. With no object, Series, Point
-		/// and Value stay at their field defaults.
+		/// Hit data comes from the hit object only when there is one. With no object, Series and Point
+		/// are -1 and Value is the no-value marker.
 		/// </summary>
 		internal MouseEventArgsX(MouseEventArgs args, IUIObject obj, object objExtra)
 			: base(args.Button, args.Clicks, args.X, args.Y, args.Delta) {
@@ -25,6 +25,7 @@ namespace SysaVo.ChartFX {
 				DoExtra(objExtra);
 			} else {
 				m_HitType = HitType.None;
+				DoExtra(null);
 			}
 			m_oObject = obj;
 			HandledFlag = false;
