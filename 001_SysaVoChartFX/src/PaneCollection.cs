@@ -73,7 +73,7 @@ namespace SysaVo.ChartFX
 			}
 			nAvailable -= nSmallSpace;
 			// If titles and gaps use all the space, every pane collapses to zero insets.
-			if (nAvailable <= 0)
+			if (nAvailable <= 0 || nAllProps == 0)
 			{
 				foreach (Pane apane in this)
 				{
