@@ -308,7 +308,7 @@ namespace SysaVo.ChartFX
 			{
 				string s;
 				if (displayInfo.m_bUseXData)
-					s = String.Format(chart.acr, "{0},{1}", chart.adb.GetValueFormat(true).FormatNumber(dX), axis.GetValueFormat(true).FormatNumber(dY - yOffset));
+					s = String.Format(chart.acr, "{0},{1}", chart.adb.GetValueFormat(true).FormatNumber(dX), axis.GetValueFormat(true).FormatNumber(dY));
 				else
 					s = axis.GetValueFormat(true).FormatNumber(dY);
 				chart.EL (s);
