@@ -279,7 +279,8 @@ namespace SysaVo.ChartFX
 						// Moving off an axis releases this series' count on the previous axis
 						// before the new axis is counted.
 						oldAxis = GlobalAttributes.auv.adc.KB((short)yaxis);
-						oldAxis.labelCount--;
+						if (oldAxis != null)
+							oldAxis.labelCount--;
 					}
 					oldAxis = GlobalAttributes.auv.adc.KB((short)(int)value);
 					if (oldAxis != null)
@@ -298,8 +299,10 @@ namespace SysaVo.ChartFX
 		{
 			get
 			{
-				// The legend lives in the chart's shared list by series index, not in this entry's
-				// attribute table.
+				// Once attached, the legend lives in the chart's shared list by series index; while
+				// detached it is kept in this entry's attribute table.
+				if (GlobalAttributes == null)
+					return AttributeTable == null ? null : (string)AttributeTable[AttributeCode.eLegend];
 				return GlobalAttributes.auv.SerLeg[SeriesIndex];
 			}
 			set
