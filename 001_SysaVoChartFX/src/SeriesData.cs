@@ -407,9 +407,9 @@ namespace SysaVo.ChartFX
 						if (!bTrack)
 						{
 							// The tick count is the number of points beyond the marks, divided by
-							// the minor step. A minor step that truncates to 0 would divide by
-							// zero.
-							pAxisX.tickCount = (PointCount - Plot.m_nNumMark) / (int) Math.Abs(pAxisX.minorStep);
+							// the minor step. The division is done in floating point, so a
+							// fractional minor step is kept.
+							pAxisX.tickCount = (int) ((PointCount - Plot.m_nNumMark) / Math.Abs(pAxisX.minorStep));
 							pAxisX.ApplyScrollOffset();
 						}
 						if ((RealTimeMode & RealTimeStyle.Scroll) != 0)
