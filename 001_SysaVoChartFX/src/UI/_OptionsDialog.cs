@@ -127,6 +127,7 @@ namespace SysaVo.ChartFX.UI {
 		/// InitializeComponent happens before the handler is attached.
 		/// </summary>
 		protected override void OnLoad(EventArgs e) {
+			base.OnLoad(e);
 			OnSelectedPageChanged(null, null);
 		}
 
