@@ -408,7 +408,16 @@ namespace SysaVo.ChartFX
 		/// </summary>
 		public void Insert( int index, UserLegendBoxItem item )
 		{
+			// open a label slot at index so the shared label lists stay aligned with the items
+			if ( index < Owner.ItemLabels.Count )
+				Owner.ItemLabels.Insert( index, String.Empty );
+			if ( index < Owner.SecondaryLabels.Count )
+				Owner.SecondaryLabels.Insert( index, String.Empty );
 			this.List.Insert( index, item );
+			item.ItemIndex = index;
+			// renumber our elements after item
+			for ( int x = index + 1; x < Count; ++ x )
+				++((UserLegendBoxItem)List[x]).ItemIndex;
 		}
 
 		/// <summary>
@@ -444,7 +453,10 @@ namespace SysaVo.ChartFX
 		public void RemoveAt( int index )
 		{
 			// The label is removed first so the shared label list stays aligned with the items.
-			Owner.ItemLabels.RemoveAt( index );
+			if ( index < Owner.ItemLabels.Count )
+				Owner.ItemLabels.RemoveAt( index );
+			if ( index < Owner.SecondaryLabels.Count )
+				Owner.SecondaryLabels.RemoveAt( index );
 			
 			base.RemoveAt( index );
 		}
