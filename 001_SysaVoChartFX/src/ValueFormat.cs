@@ -56,6 +56,7 @@ namespace SysaVo.ChartFX
 				{
 					customFormatText = null;
 					m_nSemicolon = -1;
+					m_Flags &= ~ValueFormatFlags.UseCustomFormat;
 				}
 				pe.Serialize("CustomFormat", ref customFormatText, null);
 				if( !bWriting && customFormatText != null && customFormatText.Length != 0 )
