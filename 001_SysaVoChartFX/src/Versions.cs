@@ -892,7 +892,7 @@ namespace SysaVo.ChartFX
 				// 1-Dimensional array.
 				foreach (object item in arrayO)
 				{
-					identifyVariable(item, itemType, null, hasElement);
+					identifyVariable(item, itemType == typeof(object) ? null : itemType, null, hasElement);
 				}
 				break;
 			}
