@@ -830,6 +830,7 @@ namespace SysaVo.ChartFX {
 		private void OnSubCommand(Object sender,CommandsEventArgs e)
 		{
 			// Stores the picked ID, repaints, and then notifies listeners.
+			m_bPressed = false;
 			m_nPos = e.nID;
 			Refresh();
 			RaiseValueChanged(new EventArgs());
