@@ -364,6 +364,24 @@ namespace SysaVo.ChartFX.Tests
 			}
 		}
 
+		/// <summary>
+		/// A binary chart file without a picture takes the picture of all series away: the chart
+		/// hands out no picture, not the one the load disposed.
+		/// </summary>
+		[Fact]
+		public void ABinaryFileWithoutAPictureTakesTheSeriesPictureAway()
+		{
+			using (Chart plain = NewChart())
+			using (Chart chart = NewChart())
+			{
+				MemoryStream ms = new MemoryStream();
+				plain.Export(FileFormat.Binary, ms);
+				chart.ade.m_image = new Bitmap(8, 8);
+				chart.Import(FileFormat.Binary, new MemoryStream(ms.ToArray()));
+				Assert.Null(chart.Series[0].Picture);
+			}
+		}
+
 		/// <summary>The chart's picture at 400 x 300, pixel by pixel.</summary>
 		static int[] Picture(Chart chart)
 		{
