@@ -382,6 +382,26 @@ namespace SysaVo.ChartFX.Tests
 			}
 		}
 
+		/// <summary>
+		/// An axis with a custom format, read from a binary file without one, labels by the file's
+		/// Format and Decimals.
+		/// </summary>
+		[Fact]
+		public void ABinaryFileWithoutACustomFormatLabelsByItsDecimals()
+		{
+			using (Chart plain = NewChart())
+			using (Chart chart = NewChart())
+			{
+				plain.AxisY.LabelsFormat.Culture = System.Globalization.CultureInfo.InvariantCulture;
+				plain.AxisY.LabelsFormat.Decimals = 2;
+				MemoryStream ms = new MemoryStream();
+				plain.Export(FileFormat.Binary, ms);
+				chart.AxisY.LabelsFormat.CustomFormat = "0.0 'kW'";
+				chart.Import(FileFormat.Binary, new MemoryStream(ms.ToArray()));
+				Assert.Equal("1.50", chart.AxisY.LabelsFormat.FormatNumber(1.5));
+			}
+		}
+
 		/// <summary>The chart's picture at 400 x 300, pixel by pixel.</summary>
 		static int[] Picture(Chart chart)
 		{
