@@ -843,6 +843,27 @@ namespace SysaVo.ChartFX.Tests
 			}
 		}
 
+		/// <summary>
+		/// New data for a zoomed X axis whose minor step is half a point counts the hidden steps in
+		/// halves, as the scale pass does, and does not divide by the step cut down to 0.
+		/// </summary>
+		[Fact]
+		public void NewDataForAZoomedAxisWithAHalfMinorStepKeepsItsScroll()
+		{
+			using (Form form = new Form())
+			{
+				Chart chart = ChartOnForm(form, 4, 8, 6, 2, 5, 7, 3, 1);
+				Rectangle plot = (Rectangle) chart.acx.m_rcChart;
+				chart.aek.ZoomToTrackRect(plot.Left + plot.Width / 4, plot.Top, plot.Left + plot.Width * 3 / 4, plot.Bottom);
+				chart.AxisX.MinorStep = 0.5;
+				PaintPanel(chart);
+				int steps = chart.AxisX.ScrollSize;
+				chart.OpenData(DataAccessMode.Values, 1, 8);
+				chart.CloseData(DataAccessMode.Values | DataAccessMode.AdjustAxis);
+				Assert.Equal(new[] { 8, 8 }, new[] { steps, chart.AxisX.ScrollSize });
+			}
+		}
+
 		[Fact]
 		public void GetAxisLabelChangesTheLabelsDrawn()
 		{
