@@ -499,6 +499,35 @@ namespace SysaVo.ChartFX.Tests
 				Assert.Equal(2, chart.LegendBoxObj.ScrollPos);
 			}
 		}
+
+		/// <summary>
+		/// Zoomed to P3..P5, a values legend listed in reverse (ShowIndividual) starts at P5, the last
+		/// point in view; it started at P7, the scroll position counted twice.
+		/// </summary>
+		[Fact]
+		public void AReversedValuesLegendOfAZoomedAxisStartsAtTheLastPointInView()
+		{
+			using (Form form = new Form())
+			{
+				Chart chart = SevenBars(form);
+				chart.AxisX.Zoom(2.5, 5.5);
+				chart.LegendBoxVisible = true;
+				chart.LegendBoxObj.Flags |= LegendBoxFlag.ShowIndividual;
+				CoreTests.PaintPanel(chart);
+				Control bar = (Control) chart.LegendBoxObj.BarHost.Control;
+				using (Bitmap bmp = new Bitmap(bar.Width, bar.Height))
+				using (Graphics g = Graphics.FromImage(bmp))
+					typeof(Control).GetMethod("OnPaint", System.Reflection.BindingFlags.Instance | System.Reflection.BindingFlags.NonPublic)
+						.Invoke(bar, new object[] { new PaintEventArgs(g, bar.ClientRectangle) });
+				// the topmost entry names its point
+				Rectangle r = chart.LegendBoxObj.BarHost.PaintRectangle;
+				HighlightEventArgs e = new HighlightEventArgs();
+				int y = r.Top;
+				while (y < r.Bottom && !((IHighlightSource) chart.LegendBoxObj).IsHighlight(new Point(r.Left + r.Width / 2, y), e))
+					y++;
+				Assert.Equal(4, e.Point);
+			}
+		}
 	}
 
 	sealed class FixedMeasure : IGraphicsEx
