@@ -110,6 +110,23 @@ namespace SysaVo.ChartFX.Tests
 			Assert.Equal(0, collection.GetSeriesOrNull(0).SeriesIndex);
 			Assert.Equal(1, collection.GetSeriesOrNull(1).SeriesIndex);
 		}
+
+		/// <summary>
+		/// A series in a collection of no chart yet threw on reading its legend (ToString too, as a
+		/// collection editor lists it); it names itself by the legend it keeps until attached.
+		/// </summary>
+		[Fact]
+		public void ASeriesNotOnAChartYetNamesItselfByItsLegend()
+		{
+			SeriesAttributesCollection collection = new SeriesAttributesCollection();
+			SeriesAttributes series = new SeriesAttributes();
+			series.Legend = "North";
+			collection.Add(series);
+			collection.Add(new SeriesAttributes());
+
+			Assert.Equal("North", series.ToString());
+			Assert.Equal("Series #2", collection.GetSeriesOrNull(1).ToString());
+		}
 	}
 
 	public class AccumulationTests
