@@ -402,6 +402,25 @@ namespace SysaVo.ChartFX.Tests
 			}
 		}
 
+		/// <summary>
+		/// A floating values legend of a chart without points divided by its zero column count when
+		/// sized; it is laid out empty and the chart exported.
+		/// </summary>
+		[Fact]
+		public void AFloatingLegendOfAChartWithoutPointsIsLaidOutEmpty()
+		{
+			using (Chart chart = NewChart())
+			{
+				chart.OpenData(DataAccessMode.Values, 1, 0);
+				chart.CloseData(DataAccessMode.Values);
+				chart.LegendBoxVisible = true;
+				chart.LegendBoxObj.Docked = Docked.Floating;
+				chart.ExportSize = new Size(400, 300);
+				Assert.NotNull(chart.GetExportedImage(null));
+				Assert.Equal(new[] { 0, 0 }, new[] { chart.LegendBoxObj.RowCount, chart.LegendBoxObj.ColumnCount });
+			}
+		}
+
 		/// <summary>The chart's picture at 400 x 300, pixel by pixel.</summary>
 		static int[] Picture(Chart chart)
 		{
