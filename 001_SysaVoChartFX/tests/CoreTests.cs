@@ -421,6 +421,29 @@ namespace SysaVo.ChartFX.Tests
 			}
 		}
 
+		/// <summary>
+		/// An item inserted into a user legend took no label slot and left the later items their old
+		/// index, so removing an item removed another and the items showed their neighbours' (key)
+		/// labels; an item without a key label is removed too.
+		/// </summary>
+		[Fact]
+		public void UserLegendItemsKeepTheirLabelsWhenItemsAreInsertedAndRemoved()
+		{
+			using (Chart chart = NewChart())
+			{
+				UserLegendBox legend = chart.UserLegendBoxObj;
+				for (int i = 0; i < 4; i++)
+					legend.Item[i].Label = "L" + i;
+				legend.Item[1].KeyLabel = "K1";
+				legend.Item.RemoveAt(3);
+				UserLegendBoxItem added = new UserLegendBoxItem();
+				legend.Item.Insert(0, added);
+				legend.Item.Remove(legend.Item[1]);
+				Assert.Equal(0, legend.Item.IndexOf(added));
+				Assert.Equal(new[] { "L1", "K1", "L2", "" }, new[] { legend.Item[1].Label, legend.Item[1].KeyLabel, legend.Item[2].Label, legend.Item[2].KeyLabel });
+			}
+		}
+
 		/// <summary>The chart's picture at 400 x 300, pixel by pixel.</summary>
 		static int[] Picture(Chart chart)
 		{
