@@ -469,6 +469,24 @@ namespace SysaVo.ChartFX.Tests
 		}
 
 		[Fact]
+		public void AConstantLinesLabelInTheLinesColourIsDrawn()
+		{
+			using (Chart chart = ChartOf(Gallery.Bar, false, new double[] { 4, 8, 6 }))
+			{
+				ConstantLine line = new ConstantLine();
+				line.Value = 5;
+				line.Text = "Target";
+				line.Flags = ConstantFlag.ColorLine;
+				chart.ConstantLines.Add(line);
+				Bitmap bmp = (Bitmap)chart.GetExportedImage(null);
+				Rectangle plot = (Rectangle)chart.acx.m_rcChart;
+				// the label sits above the line's left end, over the white above the first bar
+				int y = chart.AxisY.ValueToPixel(5);
+				Assert.True(Count(bmp, new Rectangle(plot.Left + 2, y - 14, 50, 12), c => c != White) > 10);
+			}
+		}
+
+		[Fact]
 		public void AnAxisInTheSecondPaneHasTheLowerPartOfThePlot()
 		{
 			using (Chart chart = ChartOf(Gallery.Line, false, new double[] { 4, 8, 6 }, new double[] { 300, 500, 700 }))
