@@ -300,6 +300,27 @@ namespace SysaVo.ChartFX.Tests
 		}
 
 		/// <summary>
+		/// A PrintDocument of the caller's own, given through Printer.Document, prints the chart
+		/// too: its pages came out blank, as the printer's handlers were attached only to a
+		/// document of its own.
+		/// </summary>
+		[Fact]
+		public void AChartPrintedThroughTheCallersDocumentHasItsSeriesOnThePage()
+		{
+			PreviewPrintController preview = new PreviewPrintController();
+			using (Chart chart = CoreTests.NewChart()) {
+				CoreTests.PutData(chart, new double[][] { new double[] { 1, 2, 3 } });
+				chart.Gallery = Gallery.Bar;
+				PrintDocument document = new PrintDocument();
+				document.PrintController = preview;
+				chart.Printer.Document = document;
+				chart.Printer.Print();
+				Bitmap page = (Bitmap) preview.GetPreviewPageInfo()[0].Image;
+				Assert.True(JoinTests.SeriesPixels(chart, page, 0, new Rectangle(Point.Empty, page.Size)) > 1000);
+			}
+		}
+
+		/// <summary>
 		/// Zoomed to three of seven bars (and on the values, as the toolbar's zoom does), each page
 		/// shows the bars of a view, the last page the last bars; the chart keeps its views, though
 		/// the page steps its values by another step than the screen.
