@@ -670,6 +670,23 @@ namespace SysaVo.ChartFX.Tests
 		}
 
 		[Fact]
+		public void AMouseMoveOverNothingReportsNoSeriesAndNoPoint()
+		{
+			using (Form form = new Form())
+			{
+				Chart chart = ChartOnForm(form);
+				MouseEventArgsX got = null;
+				chart.MouseMove += (s, e) => got = e;
+				typeof(ChartPanel).GetMethod("OnMouseMove", BindingFlags.Instance | BindingFlags.NonPublic, null, new[] { typeof(MouseEventArgs) }, null)
+					.Invoke(chart.aek, new object[] { new MouseEventArgs(MouseButtons.None, 0, 5, 5, 0) });
+				Assert.NotNull(got);
+				Assert.Equal(HitType.None, got.HitType);
+				Assert.Equal(-1, got.Series);
+				Assert.Equal(-1, got.Point);
+			}
+		}
+
+		[Fact]
 		public void AMouseOverABarAsksGetTipForThatPoint()
 		{
 			using (Form form = new Form())
