@@ -749,6 +749,35 @@ namespace SysaVo.ChartFX.Tests
 			}
 		}
 
+		/// <summary>The same bars with no picture, so no command is bound to them.</summary>
+		sealed class PlainBarsOfMine : IGalleryType
+		{
+			readonly IGalleryType m_bars = new BarsOfMine();
+			public GalleryProp GetProperties(int n) { return m_bars.GetProperties(n); }
+			public int GetNumSeries(int n) { return 1; }
+			public void Paint(int n, PaintMarkBase pm, out int maxSer, out int creaMarker) { m_bars.Paint(n, pm, out maxSer, out creaMarker); }
+			public void Reset() { }
+			public object GetAttr(int n, GalleryAttribute attr, int index, PaintMarkBase pm)
+			{
+				return attr == GalleryAttribute.Picture ? null : m_bars.GetAttr(n, attr, index, pm);
+			}
+		}
+
+		/// <summary>A gallery without a command, added again beside one with a command, replaces the first.</summary>
+		[Fact]
+		public void AGalleryWithoutAPictureCanBeAddedAgain()
+		{
+			using (Chart chart = NewChart())
+			{
+				chart.Extensions.Add(new BarsOfMine());
+				chart.Extensions.Add(new PlainBarsOfMine());
+				PlainBarsOfMine again = new PlainBarsOfMine();
+				chart.Extensions.Add(again);
+				Assert.Equal(2, chart.Extensions.Count);
+				Assert.Same(again, chart.Extensions[1]);
+			}
+		}
+
 		/// <summary>The highlight asks the gallery for its highlight attributes, not for PatchCount.</summary>
 		[Fact]
 		public void AGalleryExtensionPaintsItsHighlightedBar()
