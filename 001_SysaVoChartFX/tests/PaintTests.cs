@@ -505,6 +505,17 @@ namespace SysaVo.ChartFX.Tests
 		}
 
 		[Fact]
+		public void AChartWhosePaneWeighsNothingStillExports()
+		{
+			using (Chart chart = ChartOf(Gallery.Line, false, new double[] { 4, 8, 6 }))
+			{
+				chart.Panes[0].Proportion = 0;
+				Bitmap bmp = (Bitmap)chart.GetExportedImage(null);
+				Assert.Equal(400, bmp.Width);
+			}
+		}
+
+		[Fact]
 		public void AConditionColoursThePointsItHolds()
 		{
 			using (Chart chart = ChartOf(Gallery.Bar, false, new double[] { 2, 8, 3 }))
