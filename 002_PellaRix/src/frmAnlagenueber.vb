@@ -237,7 +237,7 @@ Public Class frmAnlagenueber
                 Dim oExcelApp, objWorkBook As Object
                 oExcelApp = CreateObject("Excel.Application")
                 objWorkBook = oExcelApp.Workbooks.Add
-                ' The reading goes over the clipboard as in the table export (frmPellaRix.10.vb);
+                ' The reading goes over the clipboard as in the table export (frmPellaRix.Export.vb);
                 ' the file name belonged to SaveAs, not to Paste: with it there, nothing was pasted
                 ' and the workbook was saved under Excel's default name.
                 System.Windows.Forms.Clipboard.SetDataObject(Date.Now & vbTab & Ptot & vbTab & Tmes)
