@@ -229,7 +229,7 @@ namespace SysaVo.ChartFX.Tests
 		[Fact]
 		public void WizardCanvasOutlivesItsGraphics()
 		{
-			// the order of FrameBase.CreateBitmap (ip.cs)
+			// the order of FrameBase.CreateBitmap (FrameBase.cs)
 			IGraphicsWizard gs = new ChartGraphicsWizard();
 			Graphics g = gs.GetBitmap(null, 120, 80);
 			GraphicsEx gx = new GraphicsEx(g);
