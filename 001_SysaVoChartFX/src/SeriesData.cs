@@ -68,7 +68,7 @@ namespace SysaVo.ChartFX
 		}
 
 		// implementation of IPersistable
-		void IPersistable.Serialize(bool loading, IPersistBase config)
+		void IPersistable.Serialize(bool saving, IPersistBase config)
 		{
 			Flags = (InteractionFlags) config.Serialize("Flags", Flags, (InteractionFlags) 0);
 			config.Serialize("Point", ref PointCount, 0);
@@ -78,7 +78,7 @@ namespace SysaVo.ChartFX
 				Values2 = (IDataArrayEx) config.Serialize("Data", Values2, null, 0);
 				XValues2 = (IDataArrayEx) config.Serialize("XData", XValues2, null, 0);
 				IniValues2 = (IDataArrayEx) config.Serialize("IniData", IniValues2, null, 0);
-				if (!loading)
+				if (!saving)
 				{
 					Values2.DataObj = this;
 					Values2.Channel = DataAccessMode.AnyPtY;
