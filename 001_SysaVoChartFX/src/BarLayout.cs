@@ -29,10 +29,10 @@ namespace SysaVo.ChartFX
         }
 
         // Load/Save
-        public void Serialize(bool bLoad,IPersistBase io,ref IBarClient CHARTBAR)
+        public void Serialize(bool bStore,IPersistBase io,ref IBarClient CHARTBAR)
         {
             // Cleared before loading so a stale DCTInternal state cannot survive; the border flags
-            // are rebuilt from the loaded Border when saving.
+            // are rebuilt from the loaded Border below.
             Flags &= ~BarFlags.Borders;
 
             // General
@@ -45,9 +45,9 @@ namespace SysaVo.ChartFX
             
             io.Serialize("ID",       ref Id,     Id);
 
-            // On save the derived DCTInternal flag is recomputed from Border and the compact and
-            // panel flags, so the stored state stays consistent.
-            if(!bLoad) SetGlobalBorderFlag();
+            // On load the derived DCTInternal flag is recomputed from Border and the compact and
+            // panel flags, so the loaded state stays consistent.
+            if(!bStore) SetGlobalBorderFlag();
 
             // Serialize bar client (this must happen last, so that it may
             // potentially refer to the bar)
