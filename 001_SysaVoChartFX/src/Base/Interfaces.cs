@@ -325,7 +325,7 @@ namespace SysaVo.ChartFX.Base
 
 	public interface IGalleryTypeHitTest
 	{
-		bool HitTest(int numSeries, PaintMarkBase paint, int xCoord, int yCoord, ref IUIObject ui);
+		bool HitTest(int nGallery, PaintMarkBase paint, int xCoord, int yCoord, ref IUIObject ui);
 	}
 
 	public interface IGalleryDesign

@@ -758,7 +758,7 @@ namespace SysaVo.ChartFX.GalleryObj
 			paint.m_nCurVal = paint.m_nLastVal;
 		}
 
-		bool IGalleryTypeHitTest.HitTest(int numSeries, PaintMarkBase paint, int xCoord, int yCoord, ref IUIObject ui)
+		bool IGalleryTypeHitTest.HitTest(int nGallery, PaintMarkBase paint, int xCoord, int yCoord, ref IUIObject ui)
 		{
 			if (paint.m_dTotalSeries == 0)
 				return false;
@@ -831,7 +831,7 @@ namespace SysaVo.ChartFX.GalleryObj
 
 					// For a doughnut, a click inside the hole is a miss, so ratioStart moves out
 					// by the doughnut thickness.
-					if (numSeries == (int)Gallery.Doughnut)
+					if (nGallery == (int)Gallery.Doughnut)
 					{
 						xCar += semiHoriz * this.DoughnutThickness / 100;
 						yCar += semiVert * this.DoughnutThickness / 100;
