@@ -137,7 +137,7 @@ namespace SysaVo.ChartFX
 		/// ResetState; a smaller offset than the current section's start gives null and the axis
 		/// style.
 		/// </summary>
-		internal AxisSection FindSectionForValue(MarkerPaint APply, bool bApply, double dOffset, ref Font fnt, ref DrawText textStyle, ref bool bInterlaced, ref Pen pen, ref TickMark tickMark, ref Color tickColor)
+		internal AxisSection FindSectionForValue(MarkerPaint paint, bool bApply, double dOffset, ref Font fnt, ref DrawText textStyle, ref bool bInterlaced, ref Pen pen, ref TickMark tickMark, ref Color tickColor)
 		{
 			int ctSections = items.Count;
 			bool breturn = true;
@@ -206,7 +206,7 @@ namespace SysaVo.ChartFX
 							Stripe newStripe = new Stripe();
 							newStripe.Color = m_currentSection.BackColor;
 							newStripe.AssignedAxis = m_axis;
-							newStripe.DrawRange(APply, nDirPos * m_dNextFrom, nDirPos * dNextTo, false);
+							newStripe.DrawRange(paint, nDirPos * m_dNextFrom, nDirPos * dNextTo, false);
 						}
 					m_dNextThrough = dNextTo;
 				}
@@ -224,10 +224,10 @@ namespace SysaVo.ChartFX
 			tickColor = m_currentTickColor;
 
 			if (!breturn)
-				APply.m_gx.CurrentObject = m_axis;
+				paint.m_gx.CurrentObject = m_axis;
 			else
 			{
-				APply.m_gx.CurrentObject = m_currentSection;
+				paint.m_gx.CurrentObject = m_currentSection;
 
 				if (bApply)
 				{
@@ -251,7 +251,7 @@ namespace SysaVo.ChartFX
 
 				if (line != null)
 				{
-					m_currentPenModified = pen = APply.CreateAxisPenHighlighted(line, ElementColor.Grid, -3, -3);
+					m_currentPenModified = pen = paint.CreateAxisPenHighlighted(line, ElementColor.Grid, -3, -3);
 				}
 
 				TickMark sectTickMark = bApply ? m_currentSection.MajorTickMark : m_currentSection.MinorTickMarkKind;
