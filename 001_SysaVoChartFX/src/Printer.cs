@@ -89,11 +89,19 @@ namespace SysaVo.ChartFX
 			// Default margins
 			if (m_margins != null)
 				m_printDocument.DefaultPageSettings.Margins = (Margins)m_margins;
-			// Assign events
+			AssignEvents();
+			m_bAllInside = false;
+		}
+
+		// Assign events; removed first, so a document given back through Document gets them once
+		private void AssignEvents()
+		{
+			m_printDocument.BeginPrint -= new PrintEventHandler(OnBeginPrint);
+			m_printDocument.EndPrint -= new PrintEventHandler(OnEndPrint);
+			m_printDocument.PrintPage -= new PrintPageEventHandler(OnPrintPage);
 			m_printDocument.BeginPrint += new PrintEventHandler(OnBeginPrint);
 			m_printDocument.EndPrint += new PrintEventHandler(OnEndPrint);
 			m_printDocument.PrintPage += new PrintPageEventHandler(OnPrintPage);	
-			m_bAllInside = false;
 		}
 		/// <summary>
 		/// Permits the user to use your own PrintDocument class.
@@ -113,14 +121,7 @@ namespace SysaVo.ChartFX
 					m_printDocument.Dispose();
 				m_printDocument = value;
 				if (m_printDocument != null)
-				{
-					m_printDocument.BeginPrint -= new PrintEventHandler(OnBeginPrint);
-					m_printDocument.EndPrint -= new PrintEventHandler(OnEndPrint);
-					m_printDocument.PrintPage -= new PrintPageEventHandler(OnPrintPage);
-					m_printDocument.BeginPrint += new PrintEventHandler(OnBeginPrint);
-					m_printDocument.EndPrint += new PrintEventHandler(OnEndPrint);
-					m_printDocument.PrintPage += new PrintPageEventHandler(OnPrintPage);
-				}
+					AssignEvents();
 				m_bAllInside = false;
 			}
 		}
