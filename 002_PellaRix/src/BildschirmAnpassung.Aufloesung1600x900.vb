@@ -154,11 +154,11 @@ Partial Public Class BildschirmAnpassung
             ' The status column is chained. Each item's Y is read from the one above: this is 180
             ' below the export group, the red swatch is 20 further, and the green swatch and data
             ' group follow at +100 and +120.
-            .Wertefortschritt.Location = New Point(intaufloesungBreit * 0.7 + 135, grpexportfile.Location.Y + 180)
+            .Wertefortschritt.Location = New Point(intaufloesungBreit * 0.7 + 135, .grpexportfile.Location.Y + 180)
             .Wertefortschritt.Size = New Size(187, 10)
             .Wertefortschritt.Visible = False
             .Label7.Visible = True
-            .Label7.Location = New Point(intaufloesungBreit * 0.7 + 135, Wertefortschritt.Location.Y + 20)
+            .Label7.Location = New Point(intaufloesungBreit * 0.7 + 135, .Wertefortschritt.Location.Y + 20)
             .Label7.Size = New Size(60, 20)
             ' A blank text with a fixed size and back colour makes this label a colour swatch. Its
             ' caption sits at x + 60.
@@ -168,18 +168,18 @@ Partial Public Class BildschirmAnpassung
             .lblgele.BackColor = Color.Transparent
             ' x 1255 + 60 puts the caption just right of the 60-wide swatch. The extra 3 in Y
             ' lines its text up with the swatch.
-            .lblgele.Location = New Point(intaufloesungBreit * 0.7 + 195, Wertefortschritt.Location.Y + 23)
+            .lblgele.Location = New Point(intaufloesungBreit * 0.7 + 195, .Wertefortschritt.Location.Y + 23)
             .lblberechnet.Text = "             "
             .lblberechnet.BackColor = Color.LightGreen
             .lblberech.Size = New Size(60, 15)
             .lblberech.BackColor = Color.Transparent
             ' Same 3-pixel offset over the green swatch as the caption above, both measured from
             ' the blue label.
-            .lblberech.Location = New Point(intaufloesungBreit * 0.7 + 195, lblgelesen.Location.Y + 103)
-            .lblberechnet.Location = New Point(intaufloesungBreit * 0.7 + 135, lblgelesen.Location.Y + 100)
+            .lblberech.Location = New Point(intaufloesungBreit * 0.7 + 195, .lblgelesen.Location.Y + 103)
+            .lblberechnet.Location = New Point(intaufloesungBreit * 0.7 + 135, .lblgelesen.Location.Y + 100)
             .lblberechnet.Size = New Size(60, 15)
             .lblgelesen.BackColor = Color.LightSteelBlue
-            .grpanzeigeds.Location = New Point(intaufloesungBreit * 0.7 + 135, lblberechnet.Location.Y + 120)
+            .grpanzeigeds.Location = New Point(intaufloesungBreit * 0.7 + 135, .lblberechnet.Location.Y + 120)
             .grpanzeigeds.Size = New Size(220, 185)
             ' Captions come from the resource lookup for the current language. Both forward
             ' buttons share one entry, and both back buttons share another.
@@ -248,7 +248,7 @@ Partial Public Class BildschirmAnpassung
             .Label1.Size = New Size(80, 20)
             .Label2.Font = New System.Drawing.Font("Arial", 11, Drawing.FontStyle.Bold)
             .Label2.Location = New Point(12, 413)
-            .Label71.Size = New Size(80, 20)
+            .Label2.Size = New Size(80, 20)
             .txtModulManufacturer.Size = New Size(120, 30)
             ' The entry form uses rows 50 apart. Fields are 120 wide at x 9, ending at 129, with
             ' labels at 135. Each label sits 5 lower than its field to line up the text.
