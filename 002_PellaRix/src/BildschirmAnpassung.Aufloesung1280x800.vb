@@ -182,10 +182,9 @@ Partial Public Class BildschirmAnpassung
             ' just right of dgSmaltable2, which is half the width wide.
             .grpexportfile.Location = New System.Drawing.Point(intaufloesungBreit * 0.5 + 30, 30)
             .grpexportfile.Size = New System.Drawing.Size(170, 150)
-            ' grpexportfile has no leading dot, so its Y is read from this instance rather than
-            ' from the With target. With the 1280 design width the progress bar starts at x 800
-            ' (640 + 160) and stays hidden until something else shows it.
-            .Wertefortschritt.Location = New System.Drawing.Point(intaufloesungBreit * 0.5 + 160, grpexportfile.Location.Y + 250)
+            ' The Y is read from grpexportfile of the With target. With the 1280 design width the
+            ' progress bar starts at x 800 (640 + 160) and stays hidden until something else shows it.
+            .Wertefortschritt.Location = New System.Drawing.Point(intaufloesungBreit * 0.5 + 160, .grpexportfile.Location.Y + 250)
             .Wertefortschritt.Size = New System.Drawing.Size(160, 10)
             .Wertefortschritt.Visible = False
             .Label7.Visible = True
@@ -208,9 +207,9 @@ Partial Public Class BildschirmAnpassung
             .lblberech.Size = New System.Drawing.Size(60, 15)
             .lblberech.Location = New System.Drawing.Point(intaufloesungBreit * 0.5 + 100, lblgelesen.Location.Y + 53)
             .lblberechnet.BackColor = Color.LightGreen
-            ' lblberechnet has no leading dot, so this Y follows the position of this instance's
-            ' label. The group sits 103 px below the green swatch, in the same column at x 670.
-            .grpanzeigeds.Location = New System.Drawing.Point(intaufloesungBreit * 0.5 + 30, lblberechnet.Location.Y + 103)
+            ' This Y follows the position of the With target's lblberechnet. The group sits 103 px
+            ' below the green swatch, in the same column at x 670.
+            .grpanzeigeds.Location = New System.Drawing.Point(intaufloesungBreit * 0.5 + 30, .lblberechnet.Location.Y + 103)
             .grpanzeigeds.Size = New System.Drawing.Size(200, 165)
 
             .btnFrwd.Text = "3 Tage zurück"
@@ -220,8 +219,8 @@ Partial Public Class BildschirmAnpassung
             .btnfwd2.Text = "einen Tag vor"
 
             ' All day navigation buttons share the row at height - 70, 15 px high. btnFwd and
-            ' btnFfwd get the same spot, as do btnRwd and btnrwd2.
-            .btnFwd.Location = New System.Drawing.Point(850, intAufloesungHoch - 70)
+            ' btnfwd2 get the same spot, as do btnRwd and btnrwd2.
+            .btnFwd.Location = New System.Drawing.Point(1050, intAufloesungHoch - 70)
             .btnFwd.Size = New System.Drawing.Size(160, 15)
             .btnRwd.Location = New System.Drawing.Point(0, intAufloesungHoch - 70)
             .btnRwd.Size = New System.Drawing.Size(160, 15)
@@ -262,7 +261,7 @@ Partial Public Class BildschirmAnpassung
             .Label1.Size = New System.Drawing.Size(80, 20)
             .Label2.Font = New Font("Arial", 11, FontStyle.Bold)
             .Label2.Location = New System.Drawing.Point(12, 413)
-            .Label71.Size = New System.Drawing.Size(80, 20)
+            .Label2.Size = New System.Drawing.Size(80, 20)
 
             .txtModulManufacturer.Size = New System.Drawing.Size(120, 30)
             ' Left column pattern: input boxes at x 9, 120 wide, with labels at x 135. Rows step
