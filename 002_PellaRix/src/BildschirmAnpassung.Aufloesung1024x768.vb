@@ -181,13 +181,13 @@ Partial Public Class BildschirmAnpassung
             ' 30 pixels right of the half-width grid, x 542 at 1024.
             .grpexportfile.Location = New Point((intaufloesungBreit * 0.5) + 30, 30)
             .grpexportfile.Size = New Size(170, 150)
-            ' grpexportfile here has no leading dot, so it reads this object's inherited control,
-            ' not the default instance being arranged.
-            .Wertefortschritt.Location = New Point(intaufloesungBreit * 0.5 + 160, grpexportfile.Location.Y + 250)
+            ' grpexportfile is read from the default instance being arranged, so the bar follows
+            ' the group placed above.
+            .Wertefortschritt.Location = New Point(intaufloesungBreit * 0.5 + 160, .grpexportfile.Location.Y + 250)
             .Wertefortschritt.Size = New Size(160, 10)
             .Wertefortschritt.Visible = False
             .Label7.Visible = True
-            ' lblgelesen is also read without a dot, from this object. Label7 sits 103 pixels
+            ' lblgelesen is read without a dot, from this object. Label7 sits 103 pixels
             ' below it, lblberechnet 50 below and lblberech 53 below.
             .Label7.Location = New Point(intaufloesungBreit * 0.5 + 30, lblgelesen.Location.Y + 103)
             .Label7.Size = New Size(60, 15)
@@ -205,8 +205,8 @@ Partial Public Class BildschirmAnpassung
             .lblberech.Size = New Size(60, 15)
             .lblberech.Location = New Point(intaufloesungBreit * 0.5 + 100, lblgelesen.Location.Y + 53)
             .lblberechnet.BackColor = Color.LightGreen
-            ' Placed relative to lblberechnet read without a dot, 103 pixels below it.
-            .grpanzeigeds.Location = New Point(intaufloesungBreit * 0.5 + 30, lblberechnet.Location.Y + 103)
+            ' Placed relative to the default instance's lblberechnet, 103 pixels below it.
+            .grpanzeigeds.Location = New Point(intaufloesungBreit * 0.5 + 30, .lblberechnet.Location.Y + 103)
             .grpanzeigeds.Size = New Size(200, 165)
 
             '########################################################################################
@@ -221,7 +221,7 @@ Partial Public Class BildschirmAnpassung
             .btnrwd2.Text = res.Read_ResX(language, 444)
             ' All navigation buttons share the row 70 pixels above the bottom edge, the same row
             ' as PictureBox2.
-            .btnFwd.Location = New Point(550, intAufloesungHoch - 70)
+            .btnFwd.Location = New Point(750, intAufloesungHoch - 70)
             .btnFwd.Size = New Size(160, 15)
             .btnRwd.Location = New Point(0, intAufloesungHoch - 70)
             .btnRwd.Size = New Size(160, 15)
@@ -268,7 +268,7 @@ Partial Public Class BildschirmAnpassung
             .Label1.Size = New Size(80, 20)
             .Label2.Font = New Font("Arial", 9, FontStyle.Regular)
             .Label2.Location = New Point(12, 413)
-            .Label71.Size = New Size(80, 20)
+            .Label2.Size = New Size(80, 20)
 
             ' Module inputs are 120 wide at x 9, on rows 50 pixels apart starting at y 40. Their
             ' labels sit at x 135, 5 pixels lower than each input.
