@@ -13,7 +13,7 @@ Partial Public Class BildschirmAnpassung
     ''' </summary>
     Public Sub auf1920x1080(ByVal intaufloesungBreit As Integer, ByVal intAufloesungHoch As Integer)
         ' Every dotted name in this block acts on the default form instance, not on Me. Names
-        ' written without a leading dot, such as grpexportfile and lblgelesen below, resolve to
+        ' written without a leading dot, such as lblgelesen below, resolve to
         ' this object's own inherited controls.
         With My.Forms.frmPellaRix
             .tabEingabe.BackColor = Color.FromArgb(255, 255, 170)
@@ -237,15 +237,14 @@ Partial Public Class BildschirmAnpassung
             ' 1080 wide and 1080 × 0.8 = 864 high.
             .grpexportfile.Size = New Size(187, 160)
 
-            ' The Y is read from this instance's grpexportfile, not from the With target. If that
-            ' control stands at Y 30, the bar lands at 210. The labels below chain their Y values
-            ' in the same way.
-            .Wertefortschritt.Location = New Point(CInt(intaufloesungBreit * 0.5 + 135), grpexportfile.Location.Y + 180)
+            ' The Y is read from the With target's grpexportfile. If that control stands at Y 30,
+            ' the bar lands at 210. The labels below chain their Y values from it in the same way.
+            .Wertefortschritt.Location = New Point(CInt(intaufloesungBreit * 0.5 + 135), .grpexportfile.Location.Y + 180)
             .Wertefortschritt.Size = New Size(187, 10)
             .Wertefortschritt.Visible = False
 
             .Label7.Visible = True
-            .Label7.Location = New Point(CInt(intaufloesungBreit * 0.5 + 135), Wertefortschritt.Location.Y + 20)
+            .Label7.Location = New Point(CInt(intaufloesungBreit * 0.5 + 135), .Wertefortschritt.Location.Y + 20)
             .Label7.Size = New Size(CInt(1920 / 1920 * 60), CInt(1080 / 1080 * 20))
             ' The blank text and back colour make Label7 a 60-wide colour swatch. Its caption
             ' lblgele starts at 135 + 60 = 195, right after it, and 3 pixels lower, within the
@@ -255,7 +254,7 @@ Partial Public Class BildschirmAnpassung
 
             .lblgele.Size = New Size(60, 15)
             .lblgele.BackColor = Color.Transparent
-            .lblgele.Location = New Point(CInt(intaufloesungBreit * 0.5 + 195), Wertefortschritt.Location.Y + 23)
+            .lblgele.Location = New Point(CInt(intaufloesungBreit * 0.5 + 195), .Wertefortschritt.Location.Y + 23)
             ' lblberechnet is the green swatch and lblberech its caption, 100 and 103 below
             ' lblgelesen. They use the same 60-pixel and 3-pixel offsets as Label7 and lblgele.
             .lblberechnet.Text = "             "
@@ -271,7 +270,7 @@ Partial Public Class BildschirmAnpassung
             ' it.
             .lblgelesen.BackColor = Color.LightSteelBlue
 
-            .grpanzeigeds.Location = New Point(CInt(intaufloesungBreit * 0.5 + 135), lblberechnet.Location.Y + 120)
+            .grpanzeigeds.Location = New Point(CInt(intaufloesungBreit * 0.5 + 135), .lblberechnet.Location.Y + 120)
             .grpanzeigeds.Size = New Size(CInt(1920 / 1920 * 220), CInt(1080 / 1080 * 185))
             ' The low, ok and high rows sit 403, 443 and 483 below lblgelesen, 40 apart. Each row
             ' has its text at offset 135 and its description at 220.
@@ -377,7 +376,7 @@ Partial Public Class BildschirmAnpassung
 
             .Label2.Font = New Drawing.Font("Arial", 11, FontStyle.Bold)
             .Label2.Location = New Point(1080 / 1080 * 12, 1920 / 1920 * 413)
-            .Label71.Size = New Size(80, 20)
+            .Label2.Size = New Size(80, 20)
 
             .txtModulManufacturer.Size = New Size(120, 30)
             ' In the module entry form, the fields sit at X 9 and are 120 wide, with labels at 105
