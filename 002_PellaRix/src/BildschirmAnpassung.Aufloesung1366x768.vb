@@ -173,13 +173,12 @@ Partial Public Class BildschirmAnpassung
             .grpexportfile.Location = New Point(intaufloesungBreit * 0.5 + 30, 30)
             .grpexportfile.Size = New Size(170, 150)
 
-            ' grpexportfile has no leading dot, so its Y is read from this object, not from the
-            ' With target.
-            .Wertefortschritt.Location = New Point(intaufloesungBreit * 0.5 + 160, grpexportfile.Location.Y + 250)
+            ' The Y is read from the With target's grpexportfile.
+            .Wertefortschritt.Location = New Point(intaufloesungBreit * 0.5 + 160, .grpexportfile.Location.Y + 250)
             .Wertefortschritt.Size = New Size(160, 10)
             .Wertefortschritt.Visible = False
             .Label7.Visible = True
-            ' lblgelesen is unqualified too. Its Y comes from this object, and the label, value
+            ' lblgelesen is unqualified. Its Y comes from this object, and the label, value
             ' and group below are all offset from it.
             .Label7.Location = New Point(intaufloesungBreit * 0.5 + 30, lblgelesen.Location.Y + 103)
             .Label7.Size = New Size(60, 15)
@@ -200,7 +199,7 @@ Partial Public Class BildschirmAnpassung
             ' This green swatch pairs with lblberech, the same way the red one pairs with lblgele.
             .lblberechnet.BackColor = Color.LightGreen
 
-            .grpanzeigeds.Location = New Point(intaufloesungBreit * 0.5 + 30, lblberechnet.Location.Y + 103)
+            .grpanzeigeds.Location = New Point(intaufloesungBreit * 0.5 + 30, .lblberechnet.Location.Y + 103)
             .grpanzeigeds.Size = New Size(200, 165)
 
             ' The button texts are looked up by resource number in the current language. The two
@@ -213,8 +212,8 @@ Partial Public Class BildschirmAnpassung
             .btnfwd2.Text = res.Read_ResX(language, 443)
             .btnrwd2.Text = res.Read_ResX(language, 444)
 
-            ' btnFwd and btnFfwd get the same position and size.
-            .btnFwd.Location = New Point(850, intAufloesungHoch - 70)
+            ' btnFwd and btnfwd2 get the same position and size.
+            .btnFwd.Location = New Point(1050, intAufloesungHoch - 70)
             .btnFwd.Size = New Size(160, 15)
             .btnRwd.Location = New Point(0, intAufloesungHoch - 70)
             .btnRwd.Size = New Size(160, 15)
@@ -254,7 +253,7 @@ Partial Public Class BildschirmAnpassung
             .Label2.Font = New Font("Arial", 11, FontStyle.Bold)
             ' An X of 11.5 rounds to the even value 12.
             .Label2.Location = New Point(11.5, 87 * 4.75)
-            .Label71.Size = New Size(80, 20)
+            .Label2.Size = New Size(80, 20)
             .txtModulManufacturer.Size = New Size(120, 30)
             .txtModulManufacturer.Location = New Point(9, 40)
             ' The next assignment but one moves Label71 again, and that later value (135, 45) is
