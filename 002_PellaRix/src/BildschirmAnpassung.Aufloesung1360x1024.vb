@@ -162,8 +162,8 @@ Partial Public Class BildschirmAnpassung
             ' Starts 30 px right of the table, which is half the width: at 1360 it is X 710.
             .grpexportfile.Location = New Point(intaufloesungBreit * 0.5 + 30, 30)
             .grpexportfile.Size = New Size(170, 150)
-            ' The Y is taken from this instance's grpexportfile, not from the With target.
-            .Wertefortschritt.Location = New Point(intaufloesungBreit * 0.5 + 160, grpexportfile.Location.Y + 250)
+            ' The Y is taken from the With target's grpexportfile.
+            .Wertefortschritt.Location = New Point(intaufloesungBreit * 0.5 + 160, .grpexportfile.Location.Y + 250)
             .Wertefortschritt.Size = New Size(160, 10)
             .Wertefortschritt.Visible = False
             .Label7.Visible = True
@@ -186,9 +186,8 @@ Partial Public Class BildschirmAnpassung
             .lblberech.Size = New Size(60, 15)
             .lblberech.Location = New Point(intaufloesungBreit * 0.5 + 100, lblgelesen.Location.Y + 53)
             .lblberechnet.BackColor = Color.LightGreen
-            ' The Y is read from this instance's lblberechnet, not from the one just moved in the
-            ' With block.
-            .grpanzeigeds.Location = New Point(intaufloesungBreit * 0.5 + 30, lblberechnet.Location.Y + 103)
+            ' The Y is read from the lblberechnet just moved in the With block.
+            .grpanzeigeds.Location = New Point(intaufloesungBreit * 0.5 + 30, .lblberechnet.Location.Y + 103)
             .grpanzeigeds.Size = New Size(200, 165)
 
             ' Button captions come from the resources for the current language.
@@ -202,7 +201,7 @@ Partial Public Class BildschirmAnpassung
 
 
             ' The button row is kept 70 px above the bottom of the resolution.
-            .btnFwd.Location = New Point(850, intaufloesungHoch - 70)
+            .btnFwd.Location = New Point(1050, intaufloesungHoch - 70)
             .btnFwd.Size = New Size(160, 15)
             .btnRwd.Location = New Point(0, intaufloesungHoch - 70)
             .btnRwd.Size = New Size(160, 15)
@@ -242,7 +241,7 @@ Partial Public Class BildschirmAnpassung
             .Label1.Size = New Size(80, 20)
             .Label2.Font = New Font("Arial", 11, FontStyle.Bold)
             .Label2.Location = New Point(12, 413)
-            .Label71.Size = New Size(80, 20)
+            .Label2.Size = New Size(80, 20)
             ' Left column rows are 50 px apart starting at Y 40. Each input is 120 wide at X 9,
             ' ending at 129, and its label sits at X 135, 5 px lower than the input.
             .txtModulManufacturer.Size = New Size(120, 30)
