@@ -34,6 +34,7 @@ Public Class Info_frm
             readfile = infos.ReadLine()
             Me.lblInfo.Text += ControlChars.Lf & readfile
         Loop
+        infos.Close()
     End Sub
 
     Private Sub Info_frm_FormClosing(ByVal sender As Object, ByVal e As System.Windows.Forms.FormClosingEventArgs) Handles Me.FormClosing
