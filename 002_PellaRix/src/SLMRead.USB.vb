@@ -296,43 +296,46 @@ Partial Public Class SLMRead
         ' The .tel file is opened before the read thread starts and closed only after that thread
         ' ends, so dtauswerten sees the finished file.
         sw = New StreamWriter(telegrammdatei + ".tel")
-        ' Discards any bytes sent or received so far, including replies to the start bytes, before
-        ' reading begins.
-        status = HidUart_FlushBuffers(intdeviceID, True, True)
-
         Try
-            ReadResult.AppendText(ControlChars.CrLf & excep)
+            ' Discards any bytes sent or received so far, including replies to the start bytes,
+            ' before reading begins.
+            status = HidUart_FlushBuffers(intdeviceID, True, True)
 
-            Me.Invoke(UpdateReadLESE) 'Anzeige
-        Catch ex As Exception
-        End Try
-
-        Thread = New System.Threading.Thread(AddressOf leseThread)
-        Thread.SetApartmentState(System.Threading.ApartmentState.STA)
-        Thread.Start()
-        Do
             Try
-                ' Progress runs in a loop from 1 to 9990 and then wraps, since the total length of
-                ' the download is not known here.
-                If pblesen.Value >= 9990 Then
-                    pblesen.Value = 1
-                Else
-                    pblesen.Value = pblesen.Value + 1
-                End If
+                ReadResult.AppendText(ControlChars.CrLf & excep)
+
+                Me.Invoke(UpdateReadLESE) 'Anzeige
             Catch ex As Exception
-                ' If setting the bar fails, the UpdateFORT delegate updates it on the form's
-                ' thread instead.
-                Me.Invoke(UpdateFORT) 'Anzeige
             End Try
-            Application.DoEvents()
-        Loop While Thread.IsAlive
-        Try
-            Me.Invoke(verbzu) ' verbindung zu
-        Catch ex As Exception
 
+            Thread = New System.Threading.Thread(AddressOf leseThread)
+            Thread.SetApartmentState(System.Threading.ApartmentState.STA)
+            Thread.Start()
+            Do
+                Try
+                    ' Progress runs in a loop from 1 to 9990 and then wraps, since the total length
+                    ' of the download is not known here.
+                    If pblesen.Value >= 9990 Then
+                        pblesen.Value = 1
+                    Else
+                        pblesen.Value = pblesen.Value + 1
+                    End If
+                Catch ex As Exception
+                    ' If setting the bar fails, the UpdateFORT delegate updates it on the form's
+                    ' thread instead.
+                    Me.Invoke(UpdateFORT) 'Anzeige
+                End Try
+                Application.DoEvents()
+            Loop While Thread.IsAlive
+            Try
+                Me.Invoke(verbzu) ' verbindung zu
+            Catch ex As Exception
+
+            End Try
+
+        Finally
+            sw.Close()
         End Try
-
-        sw.Close()
         dtauswerten()
     End Sub
 
