@@ -12,8 +12,8 @@ Partial Public Class BildschirmAnpassung
   ''' </summary>
   Sub auf1280x1080(ByVal intaufloesungBreit As Integer, ByVal intAufloesungHoch As Integer)
 		' Members with a leading dot act on the frmPellaRix form instance. Names used without a
-		' dot, such as lblgelesen, grpexportfile and lblberechnet, are read from this class's own
-		' inherited members, so positions derived from them follow those controls.
+		' dot, such as lblgelesen, are read from this class's own inherited members, so positions
+		' derived from them follow those controls.
 		With frmPellaRix
 
 			' Pale yellow 255, 255, 170, the same colour used for the project buttons below. Each
@@ -251,7 +251,7 @@ Partial Public Class BildschirmAnpassung
 			.grpexportfile.Size = New System.Drawing.Size(170, 150)
 
 			'FORTSCHRITTSLEISTE
-			.Wertefortschritt.Location = New System.Drawing.Point(CInt(intaufloesungBreit * 0.5 + 160), grpexportfile.Location.Y + 250)
+			.Wertefortschritt.Location = New System.Drawing.Point(CInt(intaufloesungBreit * 0.5 + 160), .grpexportfile.Location.Y + 250)
 			.Wertefortschritt.Size = New System.Drawing.Size(160, 10)
 			.Wertefortschritt.Visible = False
 
@@ -277,7 +277,7 @@ Partial Public Class BildschirmAnpassung
 			.lblberechnet.BackColor = System.Drawing.Color.LightGreen
 
 			' DATENEXPORT
-			.grpanzeigeds.Location = New System.Drawing.Point(CInt(intaufloesungBreit * 0.5 + 30), lblberechnet.Location.Y + 103)
+			.grpanzeigeds.Location = New System.Drawing.Point(CInt(intaufloesungBreit * 0.5 + 30), .lblberechnet.Location.Y + 103)
 			.grpanzeigeds.Size = New System.Drawing.Size(200, 165)
 
 			'btn Teilergebnisse
@@ -339,7 +339,7 @@ Partial Public Class BildschirmAnpassung
 
 			.Label2.Font = New System.Drawing.Font("Arial", 11, System.Drawing.FontStyle.Bold)
 			.Label2.Location = New System.Drawing.Point(12, 413)
-			.Label71.Size = New System.Drawing.Size(80, 20)
+			.Label2.Size = New System.Drawing.Size(80, 20)
 
 			'TEXTBOX
 			.txtModulManufacturer.Size = New System.Drawing.Size(120, 30)
