@@ -18,6 +18,10 @@ Public Class dgcolfarbe
     ''' </summary>
     Protected Overrides Sub Paint(ByVal g As Graphics, ByVal bounds As Rectangle, ByVal source As CurrencyManager, ByVal rowNum As Integer, ByVal backBrush As Brush, ByVal foreBrush As Brush, ByVal alignToRight As Boolean)
         backBrush = New SolidBrush(m_Color)
-        MyBase.Paint(g, bounds, source, rowNum, backBrush, foreBrush, alignToRight)
+        Try
+            MyBase.Paint(g, bounds, source, rowNum, backBrush, foreBrush, alignToRight)
+        Finally
+            backBrush.Dispose()
+        End Try
     End Sub
 End Class
