@@ -17,206 +17,209 @@ Partial Public Class frmPellaRix
         TagesArray = New Integer(1000) {}
         dterstellen()
 
-        Dim ireader As StreamReader = New StreamReader(Dateiname)
-        Dim trennzeichen As Integer
-        Dim werte() As String
+        Using ireader As StreamReader = New StreamReader(Dateiname)
+            Dim trennzeichen As Integer
+            Dim werte() As String
 
-        Dim datum1, startzeit1, intervall1 As String
+            Dim datum1, startzeit1, intervall1 As String
 
-        Dim vergleich1String As String
-        Dim wert As String
-        vergleich1String = ireader.ReadLine & vbCr
-        '1.projektname
-        vergleich1String = ireader.ReadLine & vbCr
+            Dim vergleich1String As String
+            Dim wert As String
+            vergleich1String = ireader.ReadLine & vbCr
+            '1.projektname
+            vergleich1String = ireader.ReadLine & vbCr
 
-        datum1 = vergleich1String.Substring(0, 9)
-        vergleich1String = vergleich1String.Remove(0, 9)
-        vergleich1String = datum1 & "." & vergleich1String
+            If vergleich1String.Length >= 9 Then
+                datum1 = vergleich1String.Substring(0, 9)
+                vergleich1String = vergleich1String.Remove(0, 9)
+                vergleich1String = datum1 & "." & vergleich1String
+            End If
 
-        vergleich1String = ireader.ReadLine
-        '5.Datum
-        For im = 1 To 5
+            vergleich1String = ireader.ReadLine
+            '5.Datum
+            For im = 1 To 5
+                vergleich1String = ireader.ReadLine()
+            Next
             vergleich1String = ireader.ReadLine()
-        Next
-        vergleich1String = ireader.ReadLine()
-        ' The position of "/" picks the layout: 7 means one-digit day and month, and 8 means
-        ' two-digit ones. With no "/", the date follows a tab.
-        trennzeichen = vergleich1String.IndexOf("/")
+            ' The position of "/" picks the layout: 7 means one-digit day and month, and 8 means
+            ' two-digit ones. With no "/", the date follows a tab.
+            trennzeichen = vergleich1String.IndexOf("/")
 
-        If trennzeichen > 0 Then
-            If trennzeichen = 7 Then
-                Tag = vergleich1String.Substring(6, 1)
-                monatt = vergleich1String.Substring(8, 1)
-                jahrt = vergleich1String.Substring(10, 4)
-                vergleich1String = CDate(Tag & "." & monatt & "." & jahrt)
-            ElseIf trennzeichen = 8 Then
-                Tag = vergleich1String.Substring(6, 2)
-                monatt = vergleich1String.Substring(9, 2)
-                ' Substring throws when the line is too short for a four-digit year, and the
-                ' two-digit year is taken instead.
-                Try
-                    jahrt = vergleich1String.Substring(12, 4)
-                Catch ex As Exception
-                    jahrt = vergleich1String.Substring(12, 2)
-                End Try
+            If trennzeichen > 0 Then
+                If trennzeichen = 7 Then
+                    Tag = vergleich1String.Substring(6, 1)
+                    monatt = vergleich1String.Substring(8, 1)
+                    jahrt = vergleich1String.Substring(10, 4)
+                    vergleich1String = CDate(Tag & "." & monatt & "." & jahrt)
+                ElseIf trennzeichen = 8 Then
+                    Tag = vergleich1String.Substring(6, 2)
+                    monatt = vergleich1String.Substring(9, 2)
+                    ' Substring throws when the line is too short for a four-digit year, and the
+                    ' two-digit year is taken instead.
+                    Try
+                        jahrt = vergleich1String.Substring(12, 4)
+                    Catch ex As Exception
+                        jahrt = vergleich1String.Substring(12, 2)
+                    End Try
 
-                vergleich1String = CDate(Tag & "." & monatt & "." & jahrt)
+                    vergleich1String = CDate(Tag & "." & monatt & "." & jahrt)
 
-            End If
-        Else
-            zpos = vergleich1String.IndexOf(vbTab)
-            vergleich1String = vergleich1String.Substring(zpos + 1)
-            Dim tmp As Date = CDate(vergleich1String)
-            ' Only the date part is kept, because it is joined with time text for startZeit and
-            ' for the chart range.
-            vergleich1String = tmp.Date
-        End If
-        '6.Uhrzeit
-
-        startzeit1 = ireader.ReadLine()
-        ' A time line with "." yields hh:mm from characters 5 to 6 and 8 to 9. Otherwise the time
-        ' follows a tab.
-        zpos1 = startzeit1.IndexOf(".")
-        If zpos1 > 0 Then
-            tagt = startzeit1.Substring(5, 2)
-            monatt = startzeit1.Substring(8, 2)
-            startzeit1 = tagt & ":" & monatt
-        Else
-            zpos = startzeit1.IndexOf(vbTab)
-            startzeit1 = startzeit1.Substring(zpos + 1)
-
-        End If
-
-        vergleich1Starttag = vergleich1String
-        startZeit = CDate(vergleich1String & "  " & startzeit1)
-
-        ireader.ReadLine()
-        ireader.ReadLine()
-        ireader.ReadLine()
-        '9 Analyst
-        For im = 1 To 2
-            ireader.ReadLine()
-        Next
-        '10 intervall
-        intervall1 = ireader.ReadLine
-        Dim zpos2 As Integer = intervall1.IndexOf(vbTab)
-        ' The interval is the text after the tab, converted with CInt.
-        intervall = CInt(intervall1.Substring(zpos2 + 1))
-        '11 Kommentar1
-
-        For im = 1 To 8
-            ireader.ReadLine()
-        Next
-
-        'zeile mit Daten
-        Vergleich1zeit = startZeit
-
-        ' The placeholder row at startZeit has zero values and no Nummer. te goes back to 0 so the
-        ' first data row is number 1.
-        te = 1
-        ' datum must already have an element at index 0.
-        datum(0) = startZeit
-        Vergleich1datensatz = dtvergleich1.NewRow
-        Vergleich1datensatz.Item("Zeit") = Vergleich1zeit
-        Vergleich1datensatz.Item("Ptot") = 0
-        Vergleich1datensatz.Item("Tmes") = 0
-        dtvergleich1.Rows.Add(Vergleich1datensatz)
-        te = 0
-
-        Do While ireader.Peek > 0
-            'Erst berechnen dann in in dta eintragen
-            'Zeit
-            If intervall = 10 Then
-                ' Row times are counted from startZeit in steps of the interval, and the time
-                ' column of the file is not read. An interval of 10 means seconds and any other
-                ' value means minutes.
-                Vergleich1zeit = Vergleich1zeit.AddSeconds(intervall)
-
+                End If
             Else
-                Vergleich1zeit = Vergleich1zeit.AddMinutes(intervall)
+                zpos = vergleich1String.IndexOf(vbTab)
+                vergleich1String = vergleich1String.Substring(zpos + 1)
+                Dim tmp As Date = CDate(vergleich1String)
+                ' Only the date part is kept, because it is joined with time text for startZeit and
+                ' for the chart range.
+                vergleich1String = tmp.Date
+            End If
+            '6.Uhrzeit
+
+            startzeit1 = ireader.ReadLine()
+            ' A time line with "." yields hh:mm from characters 5 to 6 and 8 to 9. Otherwise the
+            ' time follows a tab.
+            zpos1 = startzeit1.IndexOf(".")
+            If zpos1 > 0 Then
+                tagt = startzeit1.Substring(5, 2)
+                monatt = startzeit1.Substring(8, 2)
+                startzeit1 = tagt & ":" & monatt
+            Else
+                zpos = startzeit1.IndexOf(vbTab)
+                startzeit1 = startzeit1.Substring(zpos + 1)
+
             End If
 
-            te = te + 1
+            vergleich1Starttag = vergleich1String
+            startZeit = CDate(vergleich1String & "  " & startzeit1)
 
-            Vergleich1Zeile = ireader.ReadLine
+            ireader.ReadLine()
+            ireader.ReadLine()
+            ireader.ReadLine()
+            '9 Analyst
+            For im = 1 To 2
+                ireader.ReadLine()
+            Next
+            '10 intervall
+            intervall1 = ireader.ReadLine
+            Dim zpos2 As Integer = intervall1.IndexOf(vbTab)
+            ' The interval is the text after the tab, converted with CInt.
+            intervall = CInt(intervall1.Substring(zpos2 + 1))
+            '11 Kommentar1
 
-            wert = Vergleich1Zeile
-            werte = wert.Split(Chr(9))
+            For im = 1 To 8
+                ireader.ReadLine()
+            Next
 
+            'zeile mit Daten
+            Vergleich1zeit = startZeit
+
+            ' The placeholder row at startZeit has zero values and no Nummer. te goes back to 0 so
+            ' the first data row is number 1.
+            te = 1
+            ' datum must already have an element at index 0.
+            datum(0) = startZeit
             Vergleich1datensatz = dtvergleich1.NewRow
-            Vergleich1datensatz.Item("Nummer") = te
             Vergleich1datensatz.Item("Zeit") = Vergleich1zeit
-
-            ' Only the placeholder row exists yet, so the first data row always starts a day
-            ' entry.
-            If dtvergleich1.Rows.Count = 1 Then
-
-                cbvergleich1.Items.Add(Vergleich1zeit.Day & "." & Vergleich1zeit.Month & "." & Vergleich1zeit.Year)
-
-                TagesArray(tageszaehler) = te
-                tageszaehler = tageszaehler + 1
-            End If
-            'Zeit
-            If intervall = 60 Then
-                ' CStr of a Date at exactly midnight gives the date alone, at most 10 characters,
-                ' so the length test also catches a row at 00:00:00.
-                If Format(Vergleich1datensatz.Item("Zeit"), "HH") = "00" Or Len(CStr(Vergleich1datensatz.Item("Zeit"))) < 11 Then
-                    cbvergleich1.Items.Add(Vergleich1zeit.Day & "." & Vergleich1zeit.Month & "." & Vergleich1zeit.Year)
-                    TagesArray(tageszaehler) = te
-                    tageszaehler = tageszaehler + 1
-                End If
-            End If
-            'Zeit
-            If intervall = 6 Then
-                ' With 6-minute steps exactly one row falls in the six minutes 00:00 to 00:05, so
-                ' the first row of each new day starts a day entry.
-                If Format(Vergleich1datensatz.Item("Zeit"), "HH:mm") = "00:00" Or Format(Vergleich1datensatz.Item("Zeit"), "HH:mm") = "00:01" Or Format(Vergleich1datensatz.Item("Zeit"), "HH:mm") = "00:02" Or Format(Vergleich1datensatz.Item("Zeit"), "HH:mm") = "00:03" Or Format(Vergleich1datensatz.Item("Zeit"), "HH:mm") = "00:04" Or Format(Vergleich1datensatz.Item("Zeit"), "HH:mm") = "00:05" Or Len(CStr(Vergleich1datensatz.Item("Zeit"))) < 11 Then
-                    cbvergleich1.Items.Add(Vergleich1zeit.Day & "." & Vergleich1zeit.Month & "." & Vergleich1zeit.Year)
-                    TagesArray(tageszaehler) = te
-                    tageszaehler = tageszaehler + 1
-                End If
-            End If
-
-            'Zeit
-            If intervall = 1 Then
-                If Format(Vergleich1datensatz.Item("Zeit"), "HH:mm") = "00:00" Or Len(CStr(Vergleich1datensatz.Item("Zeit"))) < 11 Then
-                    cbvergleich1.Items.Add(Vergleich1zeit.Day & "." & Vergleich1zeit.Month & "." & Vergleich1zeit.Year)
-                    TagesArray(tageszaehler) = te
-                    tageszaehler = tageszaehler + 1
-                End If
-            End If
-            ' Intervals other than 1, 6, 10 and 60 get no day entries after the first.
-            If intervall = 10 Then
-                If Format(Vergleich1datensatz.Item("Zeit"), "HH:mm:ss") = "00:00:00" Or Len(CStr(Vergleich1datensatz.Item("Zeit"))) < 11 Then
-                    cbvergleich1.Items.Add(Vergleich1zeit.Day & "." & Vergleich1zeit.Month & "." & Vergleich1zeit.Year)
-                    TagesArray(tageszaehler) = te
-                    tageszaehler = tageszaehler + 1
-                End If
-            End If
-
-            'pmppt
-            Vergleich1datensatz.Item("Ptot") = CDbl(werte(1))
-            ' A reading of exactly 1 is stored as 0, so the calculation treats it like a zero
-            ' reading.
-            If Vergleich1datensatz.Item("ptot") = 1 Then Vergleich1datensatz.Item("ptot") = 0
-            'tmesppt
-            Vergleich1datensatz.Item("Tmes") = CDbl(werte(2))
-
+            Vergleich1datensatz.Item("Ptot") = 0
+            Vergleich1datensatz.Item("Tmes") = 0
             dtvergleich1.Rows.Add(Vergleich1datensatz)
-        Loop
-        ' The closing entry holds the last row number, so day k runs from TagesArray(k) to
-        ' TagesArray(k + 1).
-        TagesArray(tageszaehler) = te
+            te = 0
 
-        Vergleich1Dtaeigeladen = True
-        ' With a project file the calculation runs before the chart is built. The chart opens on
-        ' the start day from 00:00:01 to 23:59:59.
-        If Prjdatei = True Then
-            vergleich1Berechnung()
-            VergleichsDia1Erstellen(CDate(vergleich1String & " 23:59:59"), CDate(vergleich1String & " 00:00:01"), True, "", -1)
-        Else
-            VergleichsDia1Erstellen(CDate(vergleich1String & " 23:59:59"), CDate(vergleich1String & " 00:00:01"), False, "", -1)
-        End If
+            Do While ireader.Peek > 0
+                'Erst berechnen dann in in dta eintragen
+                'Zeit
+                If intervall = 10 Then
+                    ' Row times are counted from startZeit in steps of the interval, and the time
+                    ' column of the file is not read. An interval of 10 means seconds and any other
+                    ' value means minutes.
+                    Vergleich1zeit = Vergleich1zeit.AddSeconds(intervall)
+
+                Else
+                    Vergleich1zeit = Vergleich1zeit.AddMinutes(intervall)
+                End If
+
+                te = te + 1
+
+                Vergleich1Zeile = ireader.ReadLine
+
+                wert = Vergleich1Zeile
+                werte = wert.Split(Chr(9))
+
+                Vergleich1datensatz = dtvergleich1.NewRow
+                Vergleich1datensatz.Item("Nummer") = te
+                Vergleich1datensatz.Item("Zeit") = Vergleich1zeit
+
+                ' Only the placeholder row exists yet, so the first data row always starts a day
+                ' entry.
+                If dtvergleich1.Rows.Count = 1 Then
+
+                    cbvergleich1.Items.Add(Vergleich1zeit.Day & "." & Vergleich1zeit.Month & "." & Vergleich1zeit.Year)
+
+                    TagesArray(tageszaehler) = te
+                    tageszaehler = tageszaehler + 1
+                End If
+                'Zeit
+                If intervall = 60 Then
+                    ' CStr of a Date at exactly midnight gives the date alone, at most 10
+                    ' characters, so the length test also catches a row at 00:00:00.
+                    If Format(Vergleich1datensatz.Item("Zeit"), "HH") = "00" Or Len(CStr(Vergleich1datensatz.Item("Zeit"))) < 11 Then
+                        cbvergleich1.Items.Add(Vergleich1zeit.Day & "." & Vergleich1zeit.Month & "." & Vergleich1zeit.Year)
+                        TagesArray(tageszaehler) = te
+                        tageszaehler = tageszaehler + 1
+                    End If
+                End If
+                'Zeit
+                If intervall = 6 Then
+                    ' With 6-minute steps exactly one row falls in the six minutes 00:00 to 00:05,
+                    ' so the first row of each new day starts a day entry.
+                    If Format(Vergleich1datensatz.Item("Zeit"), "HH:mm") = "00:00" Or Format(Vergleich1datensatz.Item("Zeit"), "HH:mm") = "00:01" Or Format(Vergleich1datensatz.Item("Zeit"), "HH:mm") = "00:02" Or Format(Vergleich1datensatz.Item("Zeit"), "HH:mm") = "00:03" Or Format(Vergleich1datensatz.Item("Zeit"), "HH:mm") = "00:04" Or Format(Vergleich1datensatz.Item("Zeit"), "HH:mm") = "00:05" Or Len(CStr(Vergleich1datensatz.Item("Zeit"))) < 11 Then
+                        cbvergleich1.Items.Add(Vergleich1zeit.Day & "." & Vergleich1zeit.Month & "." & Vergleich1zeit.Year)
+                        TagesArray(tageszaehler) = te
+                        tageszaehler = tageszaehler + 1
+                    End If
+                End If
+
+                'Zeit
+                If intervall = 1 Then
+                    If Format(Vergleich1datensatz.Item("Zeit"), "HH:mm") = "00:00" Or Len(CStr(Vergleich1datensatz.Item("Zeit"))) < 11 Then
+                        cbvergleich1.Items.Add(Vergleich1zeit.Day & "." & Vergleich1zeit.Month & "." & Vergleich1zeit.Year)
+                        TagesArray(tageszaehler) = te
+                        tageszaehler = tageszaehler + 1
+                    End If
+                End If
+                ' Intervals other than 1, 6, 10 and 60 get no day entries after the first.
+                If intervall = 10 Then
+                    If Format(Vergleich1datensatz.Item("Zeit"), "HH:mm:ss") = "00:00:00" Or Len(CStr(Vergleich1datensatz.Item("Zeit"))) < 11 Then
+                        cbvergleich1.Items.Add(Vergleich1zeit.Day & "." & Vergleich1zeit.Month & "." & Vergleich1zeit.Year)
+                        TagesArray(tageszaehler) = te
+                        tageszaehler = tageszaehler + 1
+                    End If
+                End If
+
+                'pmppt
+                Vergleich1datensatz.Item("Ptot") = CDbl(werte(1))
+                ' A reading of exactly 1 is stored as 0, so the calculation treats it like a zero
+                ' reading.
+                If Vergleich1datensatz.Item("ptot") = 1 Then Vergleich1datensatz.Item("ptot") = 0
+                'tmesppt
+                Vergleich1datensatz.Item("Tmes") = CDbl(werte(2))
+
+                dtvergleich1.Rows.Add(Vergleich1datensatz)
+            Loop
+            ' The closing entry holds the last row number, so day k runs from TagesArray(k) to
+            ' TagesArray(k + 1).
+            TagesArray(tageszaehler) = te
+
+            Vergleich1Dtaeigeladen = True
+            ' With a project file the calculation runs before the chart is built. The chart opens on
+            ' the start day from 00:00:01 to 23:59:59.
+            If Prjdatei = True Then
+                vergleich1Berechnung()
+                VergleichsDia1Erstellen(CDate(vergleich1String & " 23:59:59"), CDate(vergleich1String & " 00:00:01"), True, "", -1)
+            Else
+                VergleichsDia1Erstellen(CDate(vergleich1String & " 23:59:59"), CDate(vergleich1String & " 00:00:01"), False, "", -1)
+            End If
+        End Using
 
     End Sub
 
@@ -229,36 +232,39 @@ Partial Public Class frmPellaRix
         Dim dateistream As FileStream = New IO.FileStream(Dateiname, IO.FileMode.OpenOrCreate, IO.FileAccess.Read)
         Dim ireader As StreamReader = New StreamReader(dateistream)
         Dim parameter As String()
-        'Projektdaten abfragen
-        menAnz.Enabled = True
-        strProjekt = ireader.ReadLine
-        parameter = strProjekt.Split(CType(";", Char))
-        tboVerlust1.Text = ""
-        tboVerlust2.Text = ""
-        tboVerlust4.Text = ""
-        tboVerlust5.Text = ""
-        tboVerlust6.Text = ""
-        strDateiname = ""
-        frmwr.dateiKennlinieWR = ""
-        strDateiname = parameter(0)
-        ' NumericUpDown.Value throws ArgumentOutOfRangeException outside Minimum and Maximum, and
-        ' that exception is not caught here.
-        tboVerlust1.Value = CDec(CDbl(parameter(1)))
-        tboVerlust2.Value = CDec(CDbl(parameter(2)))
-        tboVerlust4.Value = CDec(CDbl(parameter(3)))
-        tboVerlust5.Value = CDec(CDbl(parameter(4)))
-        tboVerlust6.Value = CDec(CDbl(parameter(5)))
-        strdyneta = "B;" & CInt(parameter(11)) & ";" & CInt(parameter(12)) & ";" & CInt(parameter(13)) & ";" & CInt(parameter(9)) & ";" & CInt(parameter(8))
-        intmodulanzahl = CInt(parameter(8)) * CInt(parameter(9))
-        intAufstellung = CInt(parameter(13))
-        Dim tmp1 As String = parameter(6)
-        Dim tmp2 As String = parameter(7)
+        Try
+            'Projektdaten abfragen
+            menAnz.Enabled = True
+            strProjekt = ireader.ReadLine
+            parameter = strProjekt.Split(CType(";", Char))
+            tboVerlust1.Text = ""
+            tboVerlust2.Text = ""
+            tboVerlust4.Text = ""
+            tboVerlust5.Text = ""
+            tboVerlust6.Text = ""
+            strDateiname = ""
+            frmwr.dateiKennlinieWR = ""
+            strDateiname = parameter(0)
+            ' NumericUpDown.Value throws ArgumentOutOfRangeException outside Minimum and Maximum,
+            ' and that exception is not caught here.
+            tboVerlust1.Value = CDec(CDbl(parameter(1)))
+            tboVerlust2.Value = CDec(CDbl(parameter(2)))
+            tboVerlust4.Value = CDec(CDbl(parameter(3)))
+            tboVerlust5.Value = CDec(CDbl(parameter(4)))
+            tboVerlust6.Value = CDec(CDbl(parameter(5)))
+            strdyneta = "B;" & CInt(parameter(11)) & ";" & CInt(parameter(12)) & ";" & CInt(parameter(13)) & ";" & CInt(parameter(9)) & ";" & CInt(parameter(8))
+            intmodulanzahl = CInt(parameter(8)) * CInt(parameter(9))
+            intAufstellung = CInt(parameter(13))
+            Dim tmp1 As String = parameter(6)
+            Dim tmp2 As String = parameter(7)
 
-        Dim db As New datenbank()
-        db.NameSuchen(tmp1)
-        Dim invdb As New inverterdb()
-        invdb.invnamesuchen(tmp2)
-        ireader.Close()
+            Dim db As New datenbank()
+            db.NameSuchen(tmp1)
+            Dim invdb As New inverterdb()
+            invdb.invnamesuchen(tmp2)
+        Finally
+            ireader.Close()
+        End Try
 
         'Datei lesen
         berechnetOK = False
