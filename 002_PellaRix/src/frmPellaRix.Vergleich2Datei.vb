@@ -22,8 +22,8 @@ Partial Public Class frmPellaRix
                 .AxisY.Title.Text = Module1.res.Read_ResX(Module1.language, 55)
                 .AxisY2.Title.Text = Module1.res.Read_ResX(Module1.language, 95)
             Else    'wenn Programm vom Starten des Programmes  geladen wird
-                If cbVergleich2Ptot.Checked Then ti.Text = ti.Text & Module1.res.Read_ResX(Module1.language, 55) & " "
-                If cbVergleich2Tmes.Checked Then ti.Text = ti.Text & Module1.res.Read_ResX(Module1.language, 95) & " "
+                If cbVergleich1Ptot.Checked Then ti.Text = ti.Text & Module1.res.Read_ResX(Module1.language, 55) & " "
+                If cbVergleich1tmes.Checked Then ti.Text = ti.Text & Module1.res.Read_ResX(Module1.language, 95) & " "
                 ' Each checked box overwrites the legend of series 0, so with several checked the
                 ' last one wins.
                 If cbVergleich1Pmpp.Checked Then
@@ -241,179 +241,181 @@ Partial Public Class frmPellaRix
         Dim Position As Integer
 
         'lesen der Datei
-        Dim objReader As New System.IO.StreamReader(Dateiname)
-        ' This first line is replaced by the next read, so the date line is skipped.
-        Dim Dateizeile As String = objReader.ReadLine() & vbCr 'Datum
-        Dim T1 As String
-        Dim Kopfzeile As String
-        Dim Minuten As String
-        Dim Stunden As String
-        Dim splitarr As String()
-        Dim Zeilennummer As Integer
+        Using objReader As New System.IO.StreamReader(Dateiname)
+            ' This first line is replaced by the next read, so the date line is skipped.
+            Dim Dateizeile As String = objReader.ReadLine() & vbCr 'Datum
+            Dim T1 As String
+            Dim Kopfzeile As String
+            Dim Minuten As String
+            Dim Stunden As String
+            Dim splitarr As String()
+            Dim Zeilennummer As Integer
 
-        Dateizeile = objReader.ReadLine() & vbCr 'MatchID
-        ' The line must hold at least 9 characters, or Substring throws.
-        T1 = Dateizeile.Substring(0, 9) 'bezeichnung "MatchID"
-        Dateizeile = Dateizeile.Remove(0, 9)
-        Dateizeile = T1 & "." & Dateizeile
-        'Bezeichnung 
-        objReader.ReadLine()
-
-
-        For Zeile = 1 To 5 'einlesen der Zeilen Registernummer --- Sonnensensor-Nr.
+            Dateizeile = objReader.ReadLine() & vbCr 'MatchID
+            ' The line must hold at least 9 characters, or Substring throws.
+            T1 = Dateizeile.Substring(0, 9) 'bezeichnung "MatchID"
+            Dateizeile = Dateizeile.Remove(0, 9)
+            Dateizeile = T1 & "." & Dateizeile
+            'Bezeichnung 
             objReader.ReadLine()
-        Next
 
-        zeileninhalt = objReader.ReadLine() ' 29.01.2008	13:30
-        ' A slash at index 7 means a one-digit day and month with a four-digit year at index 10. A
-        ' slash at index 8 means two-digit day and month. No slash means the date follows the tab.
-        Position = zeileninhalt.IndexOf("/")
-        If Position > 0 Then
-            If Position = 7 Then
-                Tag = zeileninhalt.Substring(6, 1)
-                Lese_Monat = zeileninhalt.Substring(8, 1)
-                Lese_Jahr = zeileninhalt.Substring(10, 4)
-                zeileninhalt = CDate(Tag & "." & Lese_Monat & "." & Lese_Jahr)
-            ElseIf Position = 8 Then
-                Tag = zeileninhalt.Substring(6, 2)
-                Lese_Monat = zeileninhalt.Substring(9, 2)
-                Try
-                    ' A line too short for a four-digit year falls back to a two-digit year.
-                    Lese_Jahr = zeileninhalt.Substring(12, 4)
-                Catch ex As Exception
-                    Lese_Jahr = zeileninhalt.Substring(12, 2)
-                End Try
 
-                zeileninhalt = CDate(Tag & "." & Lese_Monat & "." & Lese_Jahr)
-            End If
-        Else
-            Dim zeitvar As DateTime = CDate(zeileninhalt.Substring(zeileninhalt.IndexOf(vbTab) + 1))
-            zeileninhalt = CDate(zeitvar.Date)
-        End If
+            For Zeile = 1 To 5 'einlesen der Zeilen Registernummer --- Sonnensensor-Nr.
+                objReader.ReadLine()
+            Next
 
-        'verarbeitung
-        Kopfzeile = objReader.ReadLine() 'Zeit Startzustand
-        ' A dot in the line means hours at index 5 and minutes at index 8. Otherwise the time
-        ' follows the tab.
-        Position = Kopfzeile.IndexOf(".")
+            zeileninhalt = objReader.ReadLine() ' 29.01.2008	13:30
+            ' A slash at index 7 means a one-digit day and month with a four-digit year at index 10.
+            ' A slash at index 8 means two-digit day and month. No slash means the date follows the
+            ' tab.
+            Position = zeileninhalt.IndexOf("/")
+            If Position > 0 Then
+                If Position = 7 Then
+                    Tag = zeileninhalt.Substring(6, 1)
+                    Lese_Monat = zeileninhalt.Substring(8, 1)
+                    Lese_Jahr = zeileninhalt.Substring(10, 4)
+                    zeileninhalt = CDate(Tag & "." & Lese_Monat & "." & Lese_Jahr)
+                ElseIf Position = 8 Then
+                    Tag = zeileninhalt.Substring(6, 2)
+                    Lese_Monat = zeileninhalt.Substring(9, 2)
+                    Try
+                        ' A line too short for a four-digit year falls back to a two-digit year.
+                        Lese_Jahr = zeileninhalt.Substring(12, 4)
+                    Catch ex As Exception
+                        Lese_Jahr = zeileninhalt.Substring(12, 2)
+                    End Try
 
-        If Position > 0 Then
-            Stunden = Kopfzeile.Substring(5, 2)
-            Minuten = Kopfzeile.Substring(8, 2)
-            Kopfzeile = Stunden & ":" & Minuten
-        Else
-            Kopfzeile = Kopfzeile.Substring(Kopfzeile.IndexOf(vbTab) + 1)
-        End If
-        vergleich2Starttag = CDate(zeileninhalt)
-        startZeit = CDate(zeileninhalt & "  " & Kopfzeile)
-
-        objReader.ReadLine() 'Startreferenz
-        objReader.ReadLine() '
-        objReader.ReadLine() 'Endreferenz
-        For Zeile = 1 To 2 'einlesen der Zeilen Anz meßpunkte
-            objReader.ReadLine() 'Blank
-        Next
-
-        Dim Puffer As String
-        Kopfzeile = objReader.ReadLine() 'Suchen der Intervallfestlegung
-        ' The interval value follows the tab. It decides both the time step and how day starts are
-        ' found below.
-        intervall = CInt(Kopfzeile.Substring(Kopfzeile.IndexOf(vbTab) + 1))
-
-        For Zeile = 1 To 8 'einlesen der Zeilen  Blank; Zeit / Ptot / Tmes.
-            ' lesen bis  tatsächliche Messwerte beginnen
-            objReader.ReadLine() 'Blank
-        Next
-
-        ' datelesen wird jetzt gestartet
-        ZeitVariable = startZeit ' einlesen Starttag  
-        Zeilennummer = 1
-        datum(0) = startZeit
-        row = dtvergleich2.NewRow() 'Starttag  wird eingetragen 
-        row("Zeit") = ZeitVariable
-        row("Ptot") = 0
-        row("Tmes") = 0
-
-        dtvergleich2.Rows.Add(row)
-        ' Reset after the start row, so measurement rows are numbered from 1. The start row itself
-        ' gets no Nummer.
-        Zeilennummer = 0
-        ' Peek returns -1 at the end of the stream, which ends the loop.
-        Do While objReader.Peek > 0
-            ' An interval of 10 counts in seconds. Every other value counts in minutes.
-            If intervall = 10 Then
-                ZeitVariable = ZeitVariable.AddSeconds(intervall)
+                    zeileninhalt = CDate(Tag & "." & Lese_Monat & "." & Lese_Jahr)
+                End If
             Else
-                ZeitVariable = ZeitVariable.AddMinutes(intervall)
+                Dim zeitvar As DateTime = CDate(zeileninhalt.Substring(zeileninhalt.IndexOf(vbTab) + 1))
+                zeileninhalt = CDate(zeitvar.Date)
             End If
 
-            Zeilennummer = Zeilennummer + 1
-            Puffer = objReader.ReadLine()
+            'verarbeitung
+            Kopfzeile = objReader.ReadLine() 'Zeit Startzustand
+            ' A dot in the line means hours at index 5 and minutes at index 8. Otherwise the time
+            ' follows the tab.
+            Position = Kopfzeile.IndexOf(".")
 
-            splitarr = Puffer.Split(vbTab) 'splitten der daten
+            If Position > 0 Then
+                Stunden = Kopfzeile.Substring(5, 2)
+                Minuten = Kopfzeile.Substring(8, 2)
+                Kopfzeile = Stunden & ":" & Minuten
+            Else
+                Kopfzeile = Kopfzeile.Substring(Kopfzeile.IndexOf(vbTab) + 1)
+            End If
+            vergleich2Starttag = CDate(zeileninhalt)
+            startZeit = CDate(zeileninhalt & "  " & Kopfzeile)
 
+            objReader.ReadLine() 'Startreferenz
+            objReader.ReadLine() '
+            objReader.ReadLine() 'Endreferenz
+            For Zeile = 1 To 2 'einlesen der Zeilen Anz meßpunkte
+                objReader.ReadLine() 'Blank
+            Next
 
-            row = dtvergleich2.NewRow 'Reihe eintragen 
-            row("Nummer") = Zeilennummer
+            Dim Puffer As String
+            Kopfzeile = objReader.ReadLine() 'Suchen der Intervallfestlegung
+            ' The interval value follows the tab. It decides both the time step and how day starts
+            ' are found below.
+            intervall = CInt(Kopfzeile.Substring(Kopfzeile.IndexOf(vbTab) + 1))
+
+            For Zeile = 1 To 8 'einlesen der Zeilen  Blank; Zeit / Ptot / Tmes.
+                ' lesen bis  tatsächliche Messwerte beginnen
+                objReader.ReadLine() 'Blank
+            Next
+
+            ' datelesen wird jetzt gestartet
+            ZeitVariable = startZeit ' einlesen Starttag  
+            Zeilennummer = 1
+            datum(0) = startZeit
+            row = dtvergleich2.NewRow() 'Starttag  wird eingetragen 
             row("Zeit") = ZeitVariable
-            ' Only the start row is present, so the first measurement row, number 1, becomes the
-            ' first day boundary at index 0.
-            If dtvergleich2.Rows.Count = 1 Then
-                cbvergleich2.Items.Add(ZeitVariable.Day & "." & ZeitVariable.Month & "." & ZeitVariable.Year)
-                TagesArray2(tageszaehler2) = Zeilennummer
-                tageszaehler2 = tageszaehler2 + 1
-            End If
-            ' da das Anfangsdatum eingetragen erzeuge variable für nächsten Tag
-            If intervall = 60 Then
-                ' With hourly steps, the one sample in hour 00 starts a new day.
-                If CBool(Format(row("Zeit"), "HH") = "00") Or Len(CStr(row("Zeit"))) < 11 Then
-                    cbvergleich2.Items.Add(ZeitVariable.Day & "." & ZeitVariable.Month & "." & ZeitVariable.Year)
-                    TagesArray2(tageszaehler2) = Zeilennummer
-                    tageszaehler2 = tageszaehler2 + 1
-                End If
-            End If
-            If intervall = 6 Then
-                ' A 6-minute step puts exactly one sample per day between 00:00 and 00:05, so that
-                ' sample starts the day. The length test catches exact midnight, because CStr of a
-                ' DateTime with time 00:00:00 gives only the date, e.g. "29.01.2008" with 10
-                ' characters.
-                If CBool(Format(row("Zeit"), "HH:mm") = "00:00") Or CBool(Format(row("Zeit"), "HH:mm") = "00:01") Or CBool(Format(row("Zeit"), "HH:mm") = "00:02") Or CBool(Format(row("Zeit"), "HH:mm") = "00:03") Or CBool(Format(row("Zeit"), "HH:mm") = "00:04") Or CBool(Format(row("Zeit"), "HH:mm") = "00:05") Or Len(CStr(row("Zeit"))) < 11 Then
-                    cbvergleich2.Items.Add(ZeitVariable.Day & "." & ZeitVariable.Month & "." & ZeitVariable.Year)
-                    TagesArray2(tageszaehler2) = Zeilennummer
-                    tageszaehler2 = tageszaehler2 + 1
-                End If
-            End If
-            If intervall = 1 Then
-                If CBool(Format(row("Zeit"), "HH:mm") = "00:00") Or Len(CStr(row("Zeit"))) < 11 Then
-                    cbvergleich2.Items.Add(ZeitVariable.Day & "." & ZeitVariable.Month & "." & ZeitVariable.Year)
-                    TagesArray2(tageszaehler2) = Zeilennummer
-                    tageszaehler2 = tageszaehler2 + 1
-                End If
-            End If
-            If intervall = 10 Then
-                ' With 10-second steps, only the sample at exactly 00:00:00 starts a new day.
-                If CBool(Format(row("Zeit"), "HH:mm:ss") = "00:00:00") Or Len(CStr(row("Zeit"))) < 11 Then
-                    cbvergleich2.Items.Add(ZeitVariable.Day & "." & ZeitVariable.Month & "." & ZeitVariable.Year)
-                    TagesArray2(tageszaehler2) = Zeilennummer
-                    tageszaehler2 = tageszaehler2 + 1
-                End If
-            End If
-
-            ' einträgen der einzelnen Werte
-            row("Ptot") = CDbl(splitarr(1))
-            ' A Ptot of exactly 1 is stored as 0.
-            If row("ptot") = 1 Then
-                row("ptot") = 0
-            End If
-            row("Tmes") = CDbl(splitarr(2))
+            row("Ptot") = 0
+            row("Tmes") = 0
 
             dtvergleich2.Rows.Add(row)
+            ' Reset after the start row, so measurement rows are numbered from 1. The start row
+            ' itself gets no Nummer.
+            Zeilennummer = 0
+            ' Peek returns -1 at the end of the stream, which ends the loop.
+            Do While objReader.Peek > 0
+                ' An interval of 10 counts in seconds. Every other value counts in minutes.
+                If intervall = 10 Then
+                    ZeitVariable = ZeitVariable.AddSeconds(intervall)
+                Else
+                    ZeitVariable = ZeitVariable.AddMinutes(intervall)
+                End If
 
-        Loop
+                Zeilennummer = Zeilennummer + 1
+                Puffer = objReader.ReadLine()
 
-        ' The last row number closes the final day, so the filter can always read
-        ' TagesArray2(index + 1).
-        TagesArray2(tageszaehler2) = Zeilennummer
+                splitarr = Puffer.Split(vbTab) 'splitten der daten
+
+
+                row = dtvergleich2.NewRow 'Reihe eintragen 
+                row("Nummer") = Zeilennummer
+                row("Zeit") = ZeitVariable
+                ' Only the start row is present, so the first measurement row, number 1, becomes the
+                ' first day boundary at index 0.
+                If dtvergleich2.Rows.Count = 1 Then
+                    cbvergleich2.Items.Add(ZeitVariable.Day & "." & ZeitVariable.Month & "." & ZeitVariable.Year)
+                    TagesArray2(tageszaehler2) = Zeilennummer
+                    tageszaehler2 = tageszaehler2 + 1
+                End If
+                ' da das Anfangsdatum eingetragen erzeuge variable für nächsten Tag
+                If intervall = 60 Then
+                    ' With hourly steps, the one sample in hour 00 starts a new day.
+                    If CBool(Format(row("Zeit"), "HH") = "00") Or Len(CStr(row("Zeit"))) < 11 Then
+                        cbvergleich2.Items.Add(ZeitVariable.Day & "." & ZeitVariable.Month & "." & ZeitVariable.Year)
+                        TagesArray2(tageszaehler2) = Zeilennummer
+                        tageszaehler2 = tageszaehler2 + 1
+                    End If
+                End If
+                If intervall = 6 Then
+                    ' A 6-minute step puts exactly one sample per day between 00:00 and 00:05, so
+                    ' that sample starts the day. The length test catches exact midnight, because
+                    ' CStr of a DateTime with time 00:00:00 gives only the date, e.g. "29.01.2008"
+                    ' with 10 characters.
+                    If CBool(Format(row("Zeit"), "HH:mm") = "00:00") Or CBool(Format(row("Zeit"), "HH:mm") = "00:01") Or CBool(Format(row("Zeit"), "HH:mm") = "00:02") Or CBool(Format(row("Zeit"), "HH:mm") = "00:03") Or CBool(Format(row("Zeit"), "HH:mm") = "00:04") Or CBool(Format(row("Zeit"), "HH:mm") = "00:05") Or Len(CStr(row("Zeit"))) < 11 Then
+                        cbvergleich2.Items.Add(ZeitVariable.Day & "." & ZeitVariable.Month & "." & ZeitVariable.Year)
+                        TagesArray2(tageszaehler2) = Zeilennummer
+                        tageszaehler2 = tageszaehler2 + 1
+                    End If
+                End If
+                If intervall = 1 Then
+                    If CBool(Format(row("Zeit"), "HH:mm") = "00:00") Or Len(CStr(row("Zeit"))) < 11 Then
+                        cbvergleich2.Items.Add(ZeitVariable.Day & "." & ZeitVariable.Month & "." & ZeitVariable.Year)
+                        TagesArray2(tageszaehler2) = Zeilennummer
+                        tageszaehler2 = tageszaehler2 + 1
+                    End If
+                End If
+                If intervall = 10 Then
+                    ' With 10-second steps, only the sample at exactly 00:00:00 starts a new day.
+                    If CBool(Format(row("Zeit"), "HH:mm:ss") = "00:00:00") Or Len(CStr(row("Zeit"))) < 11 Then
+                        cbvergleich2.Items.Add(ZeitVariable.Day & "." & ZeitVariable.Month & "." & ZeitVariable.Year)
+                        TagesArray2(tageszaehler2) = Zeilennummer
+                        tageszaehler2 = tageszaehler2 + 1
+                    End If
+                End If
+
+                ' einträgen der einzelnen Werte
+                row("Ptot") = CDbl(splitarr(1))
+                ' A Ptot of exactly 1 is stored as 0.
+                If row("ptot") = 1 Then
+                    row("ptot") = 0
+                End If
+                row("Tmes") = CDbl(splitarr(2))
+
+                dtvergleich2.Rows.Add(row)
+
+            Loop
+
+            ' The last row number closes the final day, so the filter can always read
+            ' TagesArray2(index + 1).
+            TagesArray2(tageszaehler2) = Zeilennummer
+        End Using
 
         Vergleich2Dtaeigeladen = True
 
