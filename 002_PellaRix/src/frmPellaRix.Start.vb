@@ -123,7 +123,7 @@ Partial Public Class frmPellaRix
             MenuItem6.Visible = True
             MenuItem11.Visible = True
             MenuItem11.Text = "Printer settings"
-            grpanzeigeds.Text = "Anzeige der Datensätze"
+            grpanzeigeds.Text = res.Read_ResX(language, 360)
             rad100.Checked = True
 
             btnproopen.Text = res.Read_ResX(language, 326)
