@@ -141,6 +141,8 @@ Partial Public Class frmPellaRix
         lblStatus_Anzeige.Font = regular
         lblStatus_Anzeige.ForeColor = System.Drawing.Color.Black
         Call berechnung()
+        Dim modulPos As Integer = dgSmaltable2.CaptionText.IndexOf("  Number of moduls : ")
+        If modulPos >= 0 Then dgSmaltable2.CaptionText = dgSmaltable2.CaptionText.Substring(0, modulPos)
         ' Math.Round keeps three decimals for the area, for example 1.6384 becomes 1.638.
         dgSmaltable2.CaptionText = dgSmaltable2.CaptionText + "  Number of moduls : " + CStr(intmodulanzahl) + "   Area per Modul : " + CStr(Math.Round(modulflaeche, 3)) + " m²"
     End Sub
