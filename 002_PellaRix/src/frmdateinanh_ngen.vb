@@ -41,8 +41,13 @@ Public Class frmdateinanhängen
     End Sub
 
     Private Sub btnverbinden_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles btnverbinden.Click
-        dterstellen()
-        lese1()
+        Try
+            dterstellen()
+            lese1()
+        Catch ex As Exception
+            MessageBox.Show(ex.Message)
+            Return
+        End Try
         auswerten()
     End Sub
     Public Sub dterstellen()
@@ -160,7 +165,7 @@ Public Class frmdateinanhängen
             End If
         Catch ex As Exception
             ' Any exception in the steps above lands here, and nothing is written.
-            MessageBox.Show("Leerer String")
+            MessageBox.Show(ex.Message)
         End Try
 
     End Sub
@@ -212,7 +217,7 @@ Public Class frmdateinanhängen
 
     End Sub
     Public Function schreiben() As Boolean
-        SaveFileDialog1.ShowDialog()
+        If SaveFileDialog1.ShowDialog() <> Windows.Forms.DialogResult.OK Then Return True
         Dim dr As DataRow
         Dim dateiname As String = SaveFileDialog1.FileName
         ' ".sld" is always appended to the chosen name (also for loading it below).
@@ -243,8 +248,8 @@ Public Class frmdateinanhängen
             Return True
         Else
             Me.Close()
-            ' False here means only that loading was declined; the file has already been written.
-            Return False
+            ' Loading was declined; the file has already been written.
+            Return True
         End If
 
     End Function
