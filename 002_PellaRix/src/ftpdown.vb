@@ -63,6 +63,8 @@ Public Class ftpdown
 
         Catch ex As System.Exception
             Return False
+        Finally
+            If sr IsNot Nothing Then sr.Close()
         End Try
     End Function
 
