@@ -108,6 +108,40 @@ Public Class MenueTests
 
     End Sub
 
+    ''' <summary>
+    ''' Verbinden ohne gewählte Dateien meldet den Fehler, abgebrochenes Speichern schreibt nichts,
+    ''' und ein Nein zum Laden der geschriebenen Datei ist kein Schreibfehler.
+    ''' </summary>
+    <Fact>
+    Public Sub DateienAnhaengenOhneDateienOhneNamenOderOhneLaden()
+        Vorbereiten()
+        Dim datei1 As String = Temporaer("teil1.sld")
+        Dim datei2 As String = Path.Combine(Path.GetDirectoryName(datei1), "teil2.sld")
+        Dim ziel As String = Path.Combine(Path.GetDirectoryName(datei1), "gesamt")
+        SldSchreiben(datei1, "121234", New DateTime(2026, 2, 5, 23, 0, 0), 1, 120)
+        SldSchreiben(datei2, "121234", New DateTime(2026, 2, 6, 1, 0, 0), 1, 60)
+        Dim verbinden = Function(mitDateien As Boolean, knoepfe As String()) As List(Of String)
+                            Dim frm As New frmdateinanhängen()
+                            If mitDateien Then
+                                FeldSetzen(frm, "dateiname1", datei1)
+                                FeldSetzen(frm, "dateiname2", datei2)
+                            End If
+                            frm.SaveFileDialog1.FileName = ziel
+                            frm.Show()
+                            Using bediener As New Dialogbediener(knoepfe)
+                                GetType(frmdateinanhängen).GetMethod("btnverbinden_Click", BindingFlags.NonPublic Or BindingFlags.Instance).Invoke(frm, {frm.btnverbinden, EventArgs.Empty})
+                                frm.Close()
+                                Return bediener.Texte
+                            End Using
+                        End Function
+
+        Assert.Single(verbinden(False, {}))
+        Assert.Empty(verbinden(True, {"Cancel"}))
+        Assert.False(File.Exists(ziel & ".sld"))
+        Assert.Equal({"Möchten Sie die erstellte Datei in PellaRix laden?"}, verbinden(True, {"Save", "No"}))
+        Assert.Equal(24 + 180, File.ReadAllLines(ziel & ".sld").Length)
+    End Sub
+
     <Fact>
     Public Sub StartdatumAendernSchreibtNeuenStartUndNeuesEnde()
         Vorbereiten()

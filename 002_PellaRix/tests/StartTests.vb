@@ -111,6 +111,9 @@ Public Class StartTests
         Assert.Equal(Sprachtext("de-DE", 93), f.ChcPtot.Text)
         Assert.Equal(Sprachtext("de-DE", 326), f.btnproopen.Text)
         Assert.Equal(Sprachtext("de-DE", 411), f.Label71.Text)
+
+        ' "einen Tag vor" und "3 Tage mehr" liegen nebeneinander, nicht übereinander.
+        Assert.False(f.btnFwd.Bounds.IntersectsWith(f.btnFfwd.Bounds))
     End Sub
 
     <Fact>
@@ -125,6 +128,7 @@ Public Class StartTests
             Assert.Equal(Sprachtext("en-GB", 93), f.ChcPtot.Text)
             Assert.Equal(Sprachtext("en-GB", 326), f.btnproopen.Text)
             Assert.Equal(Sprachtext("en-GB", 411), f.Label71.Text)
+            Assert.Equal(Sprachtext("en-GB", 360), f.grpanzeigeds.Text)
             Assert.NotEqual(Sprachtext("de-DE", 5), f.btnBerechnung.Text)
         Finally
             Module1.language = vorher

@@ -142,9 +142,12 @@ Public Class VergleichTests
 
             f.cbVergleich1Pmpp.Checked = True
             Assert.Equal(DataType.Value, f.chartVergleich1.DataType(4))
+            f.cbVergleich2Ptot.Checked = False
             f.cbVergleich1tmes.Checked = False
             Assert.Equal(DataType.NotUsed, f.chartVergleich1.DataType(3))
             Assert.Equal(DataType.Value, f.chartVergleich1.DataType(2))
+            ' Der Titel nennt die Größen dieses Diagramms, nicht die des zweiten Vergleichs.
+            Assert.StartsWith(res.Read_ResX(language, 55) & " Leistung ", f.chartVergleich1.Titles(0).Text)
             Assert.Empty(b.Meldungen)
         End Using
     End Sub
