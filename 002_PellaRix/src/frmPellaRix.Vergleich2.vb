@@ -19,6 +19,7 @@ Partial Public Class frmPellaRix
         strProjekt = SR01.ReadLine
         ' Die erste Zeile hat den Aufbau von Vergleich1prjladen; dieser Aufbau steht in der zweiten.
         strProjekt = SR01.ReadLine
+        SR01.Close()
 
         ' Each field below is built one character at a time by appending. The losses are built in
         ' strings of their own and their values set after the loop, as Vergleich1prjladen does:
@@ -110,7 +111,6 @@ Partial Public Class frmPellaRix
         vb.NameSuchen(strDBNam)
         Dim wahlinv As New inverterdb
         wahlinv.invnamesuchen(strInvName)
-        SR01.Close()
         berechnetOK = False
 
         ' The project file is closed before this call. A read failure is reported and the method
