@@ -13,8 +13,8 @@ Partial Public Class BildschirmAnpassung
     Public Sub auf1360x1024(ByVal intaufloesungBreit As Integer, ByVal intaufloesungHoch As Integer)
         ' Fixed coordinates below are laid out for a 1360 x 1024 screen; only expressions that use
         ' the two parameters follow the resolution. With (frmPellaRix) targets the frmPellaRix
-        ' default instance, but names without a leading dot (grpexportfile, lblgelesen,
-        ' lblberechnet) read this instance's controls.
+        ' default instance, but a name without a leading dot (lblgelesen) reads this instance's
+        ' control.
         With (frmPellaRix)
             'die Eingabeoberfläch
             .tabEingabe.BackColor = Color.FromArgb(255, 255, 170)

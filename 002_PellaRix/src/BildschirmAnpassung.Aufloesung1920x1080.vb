@@ -13,8 +13,8 @@ Partial Public Class BildschirmAnpassung
     ''' </summary>
     Public Sub auf1920x1080(ByVal intaufloesungBreit As Integer, ByVal intAufloesungHoch As Integer)
         ' Every dotted name in this block acts on the default form instance, not on Me. Names
-        ' written without a leading dot, such as lblgelesen below, resolve to
-        ' this object's own inherited controls.
+        ' written without a leading dot, such as lblgelesen below, resolve to this object's own
+        ' inherited controls.
         With My.Forms.frmPellaRix
             .tabEingabe.BackColor = Color.FromArgb(255, 255, 170)
 
