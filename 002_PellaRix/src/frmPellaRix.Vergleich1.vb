@@ -232,39 +232,36 @@ Partial Public Class frmPellaRix
         Dim dateistream As FileStream = New IO.FileStream(Dateiname, IO.FileMode.OpenOrCreate, IO.FileAccess.Read)
         Dim ireader As StreamReader = New StreamReader(dateistream)
         Dim parameter As String()
-        Try
-            'Projektdaten abfragen
-            menAnz.Enabled = True
-            strProjekt = ireader.ReadLine
-            parameter = strProjekt.Split(CType(";", Char))
-            tboVerlust1.Text = ""
-            tboVerlust2.Text = ""
-            tboVerlust4.Text = ""
-            tboVerlust5.Text = ""
-            tboVerlust6.Text = ""
-            strDateiname = ""
-            frmwr.dateiKennlinieWR = ""
-            strDateiname = parameter(0)
-            ' NumericUpDown.Value throws ArgumentOutOfRangeException outside Minimum and Maximum,
-            ' and that exception is not caught here.
-            tboVerlust1.Value = CDec(CDbl(parameter(1)))
-            tboVerlust2.Value = CDec(CDbl(parameter(2)))
-            tboVerlust4.Value = CDec(CDbl(parameter(3)))
-            tboVerlust5.Value = CDec(CDbl(parameter(4)))
-            tboVerlust6.Value = CDec(CDbl(parameter(5)))
-            strdyneta = "B;" & CInt(parameter(11)) & ";" & CInt(parameter(12)) & ";" & CInt(parameter(13)) & ";" & CInt(parameter(9)) & ";" & CInt(parameter(8))
-            intmodulanzahl = CInt(parameter(8)) * CInt(parameter(9))
-            intAufstellung = CInt(parameter(13))
-            Dim tmp1 As String = parameter(6)
-            Dim tmp2 As String = parameter(7)
+        'Projektdaten abfragen
+        menAnz.Enabled = True
+        strProjekt = ireader.ReadLine
+        ireader.Close()
+        parameter = strProjekt.Split(CType(";", Char))
+        tboVerlust1.Text = ""
+        tboVerlust2.Text = ""
+        tboVerlust4.Text = ""
+        tboVerlust5.Text = ""
+        tboVerlust6.Text = ""
+        strDateiname = ""
+        frmwr.dateiKennlinieWR = ""
+        strDateiname = parameter(0)
+        ' NumericUpDown.Value throws ArgumentOutOfRangeException outside Minimum and Maximum, and
+        ' that exception is not caught here.
+        tboVerlust1.Value = CDec(CDbl(parameter(1)))
+        tboVerlust2.Value = CDec(CDbl(parameter(2)))
+        tboVerlust4.Value = CDec(CDbl(parameter(3)))
+        tboVerlust5.Value = CDec(CDbl(parameter(4)))
+        tboVerlust6.Value = CDec(CDbl(parameter(5)))
+        strdyneta = "B;" & CInt(parameter(11)) & ";" & CInt(parameter(12)) & ";" & CInt(parameter(13)) & ";" & CInt(parameter(9)) & ";" & CInt(parameter(8))
+        intmodulanzahl = CInt(parameter(8)) * CInt(parameter(9))
+        intAufstellung = CInt(parameter(13))
+        Dim tmp1 As String = parameter(6)
+        Dim tmp2 As String = parameter(7)
 
-            Dim db As New datenbank()
-            db.NameSuchen(tmp1)
-            Dim invdb As New inverterdb()
-            invdb.invnamesuchen(tmp2)
-        Finally
-            ireader.Close()
-        End Try
+        Dim db As New datenbank()
+        db.NameSuchen(tmp1)
+        Dim invdb As New inverterdb()
+        invdb.invnamesuchen(tmp2)
 
         'Datei lesen
         berechnetOK = False

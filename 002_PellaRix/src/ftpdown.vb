@@ -54,7 +54,6 @@ Public Class ftpdown
         Try
             sr = New StreamReader(propfad + "\MVDOWN.txt")
             Dim Version As Date = CDate(sr.ReadLine)
-            sr.Close()
             If meineMVVersion < Version Then
                 Return True
             Else
