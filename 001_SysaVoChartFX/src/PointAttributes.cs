@@ -408,15 +408,15 @@ namespace SysaVo.ChartFX {
             DM(saving, pers, null, ref value, m_types[(int) ac], ac);
           }
           // LinkDataSource is stored as a bool. It is converted into Link.RequiresPostback on the
-          // existing link, or on a new Link that is then stored under the Link code instead.
+          // existing link, or on a new Link, and that link is stored under the Link code instead.
           if (ac == AttributeCode.LinkDataSource) {
             Link lnk = GetAttribute(AttributeCode.Link) as Link;
             bool b = (bool) value;
             if (lnk == null) {
               lnk = new Link();
-              ac = AttributeCode.Link;
-              value = lnk;
             }
+            ac = AttributeCode.Link;
+            value = lnk;
             lnk.RequiresPostback = b;
           }
           // Named loads go through SetAttribute, so change notifications and MultiFlag handling

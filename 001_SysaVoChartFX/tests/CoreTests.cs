@@ -474,6 +474,26 @@ namespace SysaVo.ChartFX.Tests
 			}
 		}
 
+		/// <summary>A point saved with a link and the link-data-source flag loads the flag into its link.</summary>
+		[Fact]
+		public void AnXmlPointWithALinkAndItsDataSourceFlagLoadsAndPaints()
+		{
+			using (Chart chart = NewChart())
+			{
+				PutData(chart, new[] { new[] { 1.0, 2.0 } });
+				chart.Point[0, 1].Link.Url = "http://a.example/";
+				MemoryStream ms = new MemoryStream();
+				chart.Export(FileFormat.XML, ms);
+				string xml = System.Text.Encoding.UTF8.GetString(ms.ToArray()).Replace("</LINK>", "</LINK><LINKDATASOURCE>True</LINKDATASOURCE>");
+				using (Chart copy = NewChart())
+				{
+					copy.Import(FileFormat.XML, new MemoryStream(System.Text.Encoding.UTF8.GetBytes(xml)));
+					Assert.Equal("http://a.example/", copy.Point[0, 1].Link.Url);
+					Assert.Equal(Picture(chart), Picture(copy));
+				}
+			}
+		}
+
 		[Fact]
 		public void AFileThatIsNoChartIsRefusedByTheXmlImport()
 		{
