@@ -201,6 +201,9 @@ namespace SysaVo.ChartFX
 			set
 			{
 				m_flags &= ~DataSourceFlags.RefreshPending;
+				// disconnect old list
+				Disconnect();
+
 				IDataProvider dataProvider = value as IDataProvider;
 				if (dataProvider != null)
 				{
@@ -211,9 +214,6 @@ namespace SysaVo.ChartFX
 						RefreshData(true);
 					return;
 				}
-
-				// disconnect old list
-				Disconnect();
 
 				m_dataSourceObj = value;
 				// A source that exposes no IBindingList raises no change events, so it is read

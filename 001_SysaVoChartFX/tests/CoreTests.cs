@@ -192,6 +192,23 @@ namespace SysaVo.ChartFX.Tests
 			}
 		}
 
+		/// <summary>A table left for a text provider no longer reloads the chart when it changes.</summary>
+		[Fact]
+		public void ATableLeftForATextProviderNoLongerReloadsTheChart()
+		{
+			DataTable t = new DataTable();
+			t.Columns.Add("A", typeof(double));
+			t.Rows.Add(1.0);
+			using (Chart chart = NewChart())
+			{
+				chart.DataSource = t;
+				chart.DataSource = new TextProvider(new StringReader("A\n5\n6\n7\n"));
+				t.Clear();
+				Assert.Equal(3, chart.NValues);
+				Assert.Equal(7.0, ((IDataArray) chart.abp.Values)[0, 2]);
+			}
+		}
+
 		static Chart Roundtrip(Chart chart, FileFormat format)
 		{
 			MemoryStream ms = new MemoryStream();
