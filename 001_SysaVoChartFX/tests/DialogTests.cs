@@ -155,6 +155,7 @@ namespace SysaVo.ChartFX.Tests
 			using (Form form = new Form()) {
 				Chart chart = ChartOnForm(form);
 				Color before = chart.Series[0].Color;
+				chart.Series[0].Tag = "West";
 				int colour = before.ToArgb() == chart.acd.Colors[3].ToArgb() ? 4 : 3;
 				// Properties from a bar's right-click menu: the point's Set command opens the series page
 				IUIObject point = new PointHitTarget(chart, 0, 1);
@@ -183,6 +184,8 @@ namespace SysaVo.ChartFX.Tests
 					});
 				Assert.Equal(chart.acd.Colors[colour].ToArgb() & 0xFFFFFF, chart.Series[0].Color.ToArgb() & 0xFFFFFF);
 				Assert.Equal(Gallery.Line, chart.Series[0].Gallery);
+				// a value the page does not show, and that has no chart-wide default, stays
+				Assert.Equal("West", chart.Series[0].Tag);
 			}
 		}
 

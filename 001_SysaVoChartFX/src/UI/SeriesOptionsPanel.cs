@@ -281,7 +281,7 @@ internal sealed class SeriesOptionsPanel : PropertyTabPage
 				{
 				object oNull = SANull.GetAttribute (ac);
 				object o = target.GetAttribute (ac);
-				if (o != null && (oNull == null || oNull.Equals (o)))
+				if (o != null && oNull != null && oNull.Equals (o))
 					target.SetAttribute (ac, null);
 				}
 			chart.FQ (AttributeCode.IdFrame);
