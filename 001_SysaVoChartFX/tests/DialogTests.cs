@@ -138,6 +138,7 @@ namespace SysaVo.ChartFX.Tests
 				Assert.False(chart.Chart3D);
 				foreach (string button in new[] { "btnCancel", "btnOk" })
 					WithDialog(() => OpenFromToolbar(chart), dialog => {
+						Page(dialog, 1);
 						TabPage page = Page(dialog, 0);
 						Assert.True(Find<CheckBox>(page, "check3D").Enabled);
 						Find<CheckBox>(page, "check3D").Checked = true;
@@ -146,6 +147,8 @@ namespace SysaVo.ChartFX.Tests
 					});
 				Assert.True(chart.Chart3D);
 				Assert.Equal(Stacked.Stacked, chart.Stacked);
+				// the all-series page, seen and left alone, keeps the automatic colour
+				Assert.Equal(Color.Empty, chart.ade.m_clrFore);
 			}
 		}
 

@@ -230,7 +230,8 @@ internal sealed class SeriesOptionsPanel : PropertyTabPage
 		// series, rather than through the target's property.
 		if ((target.Gallery != gallery))
 			chart.EG (seriesIndex, (int)gallery);
-		if ((target.Color != fillColor))
+		// An empty (automatic) colour was loaded as black, so black leaves it empty.
+		if (((target.Color.IsEmpty ? Color.Black : target.Color) != fillColor))
 			target.Color = fillColor;
 		if ((target.AlternateColor != alternateColor))
 			target.AlternateColor = alternateColor;
