@@ -837,9 +837,10 @@ namespace SysaVo.ChartFX
 			}
 
 			m_chart.CloseData(DataAccessMode.Values | accessMode);
-			// Initial values are opened above but not closed here.
 			if (xValues > 0)
 				m_chart.CloseData(DataAccessMode.XValues | accessMode);
+			if (iniValues > 0)
+				m_chart.CloseData(DataAccessMode.IniValues | accessMode);
 
 			if (m_chart.XAxes != null)
 			{

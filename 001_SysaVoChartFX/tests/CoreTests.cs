@@ -1039,6 +1039,25 @@ namespace SysaVo.ChartFX.Tests
 			}
 		}
 
+		/// <summary>A bind with an initial-value column closes the initial values too, so a data extension hears of them.</summary>
+		[Fact]
+		public void ABoundInitialValueColumnTellsADataExtension()
+		{
+			DataTable t = new DataTable();
+			t.Columns.Add("Low", typeof(double));
+			t.Columns.Add("High", typeof(double));
+			t.Rows.Add(1.0, 3.0);
+			using (Chart chart = NewChart())
+			{
+				DataEditorTests.DataWatch watch = new DataEditorTests.DataWatch();
+				chart.Extensions.Add(watch);
+				chart.DataType[0] = DataType.IniValue;
+				chart.DataSource = t;
+				Assert.Equal(1.0, ((IDataArray) chart.abp.IniValues)[0, 0]);
+				Assert.Equal(DataAccessMode.Values | DataAccessMode.IniValues, watch.Channels);
+			}
+		}
+
 		/// <summary>
 		/// Monthly labels need two bars' room: the data's last month, one bar after the 05/01
 		/// label, gets none rather than one drawn over it.

@@ -324,9 +324,10 @@ namespace SysaVo.ChartFX.Tests
 		internal class DataWatch : IExtensionX, IDataX
 		{
 			internal int Changes;
+			internal DataAccessMode Channels;
 			public void Attach(IContainerX chart) { }
 			public void InitializeCommands(object commands) { }
-			public bool DataChanged(DataAccessMode channel) { Changes++; return false; }
+			public bool DataChanged(DataAccessMode channel) { Changes++; Channels |= channel; return false; }
 		}
 
 		/// <summary>An edit goes the way of OpenData/CloseData, so a caller's data extension hears of it.</summary>
