@@ -380,7 +380,6 @@ namespace SysaVo.ChartFX
 				int nHeadSaved = RealTimeHeadOffset;
 				bool bTail = (dwSaved & InteractionFlags.ShiftCrnt) != 0;
 				bool bHead = (dwSaved & InteractionFlags.ShiftNext) != 0;
-				int nHeadOffset = bTail ? RealTimeHeadOffset : nHeadSaved;
 				if (bTrack)
 				{
 					if (bHead)
@@ -397,6 +396,8 @@ namespace SysaVo.ChartFX
 						RealTimeHeadOffset = (RealTimeHeadOffset + RealTimeBufferSize2 - AddedPoints) % RealTimeBufferSize2;
 					}
 				}
+				// Read after the update, so with bTail the mark is the head as it now stands.
+				int nHeadOffset = bTail ? RealTimeHeadOffset : nHeadSaved;
 
 				// Axis processing
 				if ((wChannelSaved & DataAccessMode.AdjustAxis) != 0)
