@@ -302,7 +302,7 @@ namespace SysaVo.ChartFX
 		{
 			get
 			{
-				return HitType.Legend;
+				return HitType.Axis;
 			}
 		}
 
