@@ -359,12 +359,12 @@ Partial Public Class SLMRead
                     zeichen30 & zeichen31 & zeichen32 & zeichen33 & zeichen34 & zeichen35 & _
                              zeichen36 & zeichen37 & zeichen38 & zeichen39
 
-                    Dim stz As Integer = Text.IndexOf(Convert.ToChar(2))
+                    Dim stz As Integer = txtlese.IndexOf(Convert.ToChar(2))
                     ' Requires stz > 0, so a character with code 2 at index 0 is not checked. If
                     ' that character is the last one, Substring throws, and the outer Catch ends
                     ' the method without closing sw.
                     If stz > 0 Then
-                        If Text.Substring((stz + 1), 1).Equals("E") Then
+                        If txtlese.Substring((stz + 1), 1).Equals("E") Then
                             weiter = False
                         End If
 
