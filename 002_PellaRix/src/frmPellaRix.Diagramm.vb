@@ -36,7 +36,7 @@ Partial Public Class frmPellaRix
                     If (chc1String = "ChcTmod" And chcStringa = "ChcPmpp") Or (chc1String = "ChcTmod" And chcStringa = "ChcUmpp") Or (chc1String = "ChcTmod" And chcStringa = "ChcImpp") Or (chc1String = "ChcTmod" And chcStringa = "ChcPmppv") Or (chc1String = "ChcTmod" And chcStringa = "") Then
                         xdoppio = True
                     Else
-                        If ((chc1String = "ChcTmes" And chcStringa = "ChcTmod") Or (chc1String = "ChcTmes" And chcStringa = "ChcPmpp") Or (chc1String = "ChcTmes" And chcStringa = "ChcUmpp") Or (chc1String = "ChcTmes" And chcStringa = "ChcImpp") Or (chc1String = "ChcTmes" And chcStringa = "ChcPmppv") Or (chc1String = "ChcTmes" And chcString = "ChcInverter") And chcStringa = "") Then
+                        If ((chc1String = "ChcTmes" And chcStringa = "ChcTmod") Or (chc1String = "ChcTmes" And chcStringa = "ChcPmpp") Or (chc1String = "ChcTmes" And chcStringa = "ChcUmpp") Or (chc1String = "ChcTmes" And chcStringa = "ChcImpp") Or (chc1String = "ChcTmes" And chcStringa = "ChcPmppv") Or (chc1String = "ChcTmes" And chcStringa = "ChcInverter") Or (chc1String = "ChcTmes" And chcStringa = "")) Then
                             xdoppio = True
                         ElseIf chc1String = "ChcPtot" Then
                             xdoppio = True
@@ -285,8 +285,8 @@ Partial Public Class frmPellaRix
 
                 End If
 
-                ' Same override for power paired with module temperature. It sets the same titles and
-                ' legends as the block above; the °F limits are those of Ftmod.
+                ' Same override for power paired with module temperature, with the title, limits and
+                ' legend of Tmod.
                 If (chc1String = "ChcPtot" And chcStringa = "ChcTmod") Or (chc1String = "ChcTmod" And chcStringa = "ChcPtot") Then
                     Titel.Text = res.Read_ResX(language, 264)
                     .AxisY.Max = ptotMax + 50
@@ -294,17 +294,17 @@ Partial Public Class frmPellaRix
                     .AxisY.Title.Text = res.Read_ResX(language, 231) + vbLf + " "
                     .Series(1).Legend = res.Read_ResX(language, 225)
                     If MenOptTempFahr.Checked Then
-                        Titel.Text = res.Read_ResX(language, 266)
+                        Titel.Text = res.Read_ResX(language, 269)
                         .AxisY2.Max = maxFtmod + 8
                         .AxisY2.Min = minfmod - 1
-                        .AxisY2.Title.Text = res.Read_ResX(language, 332) + vbLf + " "
-                        .Series(0).Legend = res.Read_ResX(language, 332)
+                        .AxisY2.Title.Text = res.Read_ResX(language, 333) + vbLf + " "
+                        .Series(0).Legend = res.Read_ResX(language, 333)
                     Else
-                        Titel.Text = res.Read_ResX(language, 266)
-                        .AxisY2.Max = tmesMax + 8
+                        Titel.Text = res.Read_ResX(language, 269)
+                        .AxisY2.Max = tmodMax + 8
                         .AxisY2.Min = mintmes - 1
                         .AxisY2.Title.Text = res.Read_ResX(language, 224) + vbLf + " "
-                        .Series(0).Legend = res.Read_ResX(language, 221)
+                        .Series(0).Legend = res.Read_ResX(language, 222)
                     End If
 
                 End If
