@@ -187,12 +187,12 @@ Partial Public Class frmPellaRix
             ' gives 4 A before temperature correction.
             modulimppberechnet = dblmodulImpp * (row("Ptot") / 1000) + alphaI * (row("Tmes") - 25)
             modulleistungberechnet = modulumppberechnet * modulimppberechnet
-            modulleistungberechnet *= WRVerl / 100
+            modulleistungberechnet *= WRVerl
           Else
             modulumppberechnet = wirkungsgrad / 100 * dblmodulUmpp + alphaU * (row("Tmes") - 25)
             modulimppberechnet = dblmodulImpp * (row("Ptot") / 1000) + alphaI * (row("Tmes") - 25)
             modulleistungberechnet = modulumppberechnet * modulimppberechnet
-            modulleistungberechnet *= WRVerl / 100
+            modulleistungberechnet *= WRVerl
           End If
 
 
