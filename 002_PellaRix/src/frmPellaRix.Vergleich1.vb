@@ -386,15 +386,15 @@ Partial Public Class frmPellaRix
                         Select Case ppr
                             Case Is <= 7
                                 invpplan = modulleistungberechnet / 100 * dblInvEff5
-                            Case Is > -1
+                            Case 7 To 13
                                 invpplan = modulleistungberechnet / 100 * dblInvEff10
-                            Case Is > -1
+                            Case 13 To 25
                                 invpplan = modulleistungberechnet / 100 * dblInvEff20
-                            Case Is > -1
+                            Case 25 To 35
                                 invpplan = modulleistungberechnet / 100 * dblInvEff30
-                            Case Is > -1
+                            Case 35 To 75
                                 invpplan = modulleistungberechnet / 100 * dblInvEff50
-                            Case Is < 61
+                            Case Is > 75
                                 invpplan = modulleistungberechnet / 100 * dblInvEff100
                         End Select
                     End If

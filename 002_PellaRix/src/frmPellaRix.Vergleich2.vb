@@ -218,19 +218,19 @@ Partial Public Class frmPellaRix
                             Case Is <= 7
                                 leide = (modulleistungberechnet / 100 * dblInvEff5)
 
-                            Case Is > -1
+                            Case 7 To 13
                                 leide = (modulleistungberechnet / 100 * dblInvEff10)
 
-                            Case Is > -1
+                            Case 13 To 25
                                 leide = (modulleistungberechnet / 100 * dblInvEff20)
 
-                            Case Is > -1
+                            Case 25 To 35
                                 leide = (modulleistungberechnet / 100 * dblInvEff30)
 
-                            Case Is > -1
+                            Case 35 To 75
                                 leide = (modulleistungberechnet / 100 * dblInvEff50)
 
-                            Case Is < 61
+                            Case Is > 75
                                 leide = (modulleistungberechnet / 100 * dblInvEff100)
 
                         End Select
