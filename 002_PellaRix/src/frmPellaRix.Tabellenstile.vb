@@ -50,6 +50,7 @@ Partial Public Class frmPellaRix
 
         que2.MappingName = "Umpp"
         cs3.MappingName = "Impp"
+        cs3b.MappingName = "Eta"
         cs4.MappingName = "Pmppv"
 
         cs5.MappingName = "Ftmes"
