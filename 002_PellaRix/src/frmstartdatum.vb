@@ -46,7 +46,7 @@ Public Class frmstartdatum
                         Exit Sub
                     Else
                         If cbneueDatei.Checked = True Then
-                            SaveFileDialog1.ShowDialog()
+                            If SaveFileDialog1.ShowDialog() <> Windows.Forms.DialogResult.OK Then Exit Sub
 
                             dateiname = SaveFileDialog1.FileName
                             dateiname = dateiname + ".sld"
