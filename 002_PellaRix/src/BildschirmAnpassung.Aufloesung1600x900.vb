@@ -193,7 +193,7 @@ Partial Public Class BildschirmAnpassung
             ' This button and the second back button are both placed at (0, 815). Only this one is
             ' hidden here.
             .btnRwd.Visible = False
-            .btnFwd.Location = New Point(1750, intAufloesungHoch - 85)
+            .btnFwd.Location = New Point(1450, intAufloesungHoch - 85)
             .btnFwd.Size = New Size(160, 20)
             .btnFwd.BackColor = Color.FromArgb(255, 255, 170)
             .btnFwd.Font = New System.Drawing.Font("Arial", 9, Drawing.FontStyle.Bold)
