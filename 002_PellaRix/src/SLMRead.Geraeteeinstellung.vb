@@ -112,12 +112,12 @@ Partial Public Class SLMRead
 
                 myValue = datum & stunde & minute & sekunde
 
-                ' Fewer than 12 characters means the culture date did not reduce to six digits.
-                ' The byte fields then keep their default of zero, and the connection and write
-                ' sequence below still runs.
+                ' Fewer than 12 characters means the culture date did not reduce to six digits;
+                ' then only the message is shown and nothing is sent to the device.
                 If myValue.Length < 12 Then
 
                     ReadResult.AppendText(PellaRix.res.Read_ResX(PellaRix.language, 398))
+                    Exit Sub
 
                 Else
 
