@@ -745,7 +745,7 @@ Public Class eta_frm
                 End If
                 strDateiName = .FileName
             End With
-            fs = New FileStream(strDateiName, FileMode.OpenOrCreate, FileAccess.Write)
+            fs = New FileStream(strDateiName, FileMode.Create, FileAccess.Write)
             Dim sw As New StreamWriter(fs)
             sw.Write(strKennlinieSpeichern)
             sw.Close()
