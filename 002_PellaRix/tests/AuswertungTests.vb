@@ -121,6 +121,8 @@ Public Class AuswertungTests
         Application.DoEvents()
         Assert.True(f.smaltable.DefaultView.Count > 0)
         Assert.True(f.dgSmaltable2.VisibleRowCount > 0)
+        ' Die Spalte "Eta [%]" nach Impp zeigt Eta.
+        Assert.Equal(f.smaltable.DefaultView(0)("Eta"), f.dgSmaltable2(0, 8))
     End Sub
 
     <Fact>
@@ -418,6 +420,9 @@ Public Class AuswertungTests
 
         f.menOptTempCels.PerformClick()
         Assert.Equal(32.087312, f.ChartImpp.abp.Values(1, 79), 6)
+        ' Tmod hat in °C seinen eigenen Titel und seine eigene Achse.
+        Assert.Equal(res.Read_ResX(language, 269), f.ChartImpp.Titles(0).Text)
+        Assert.Equal(f.tmodMax + 8, f.ChartImpp.AxisY2.Max)
     End Sub
 End Class
 

@@ -269,6 +269,35 @@ Public Class GeraetTests
         Assert.Contains("measurement started: mode S (logger)", zeilen)
     End Sub
 
+    ''' <summary>
+    ''' Uhr stellen über USB: das Gerät bekommt T und zwölf Ziffern. Gibt das Datum der Kultur keine
+    ''' sechs Ziffern, steht nur Meldung 398 da, und das Gerät bekommt nichts.
+    ''' </summary>
+    <Fact>
+    Public Sub UhrStellenUeberUsbNurMitSechsZiffernImDatum()
+        Dim log As String = Path.Combine(Ordner(), "uhr.log")
+        Environment.SetEnvironmentVariable("PELLARIX_DEVICE_LOG", log)
+        Environment.SetEnvironmentVariable("PELLARIX_HID_READ_WAIT_MS", "20")
+        Try
+            Using m As New Meldungen()
+                Dim f As SLMRead = Lesefenster()
+                f.boolusb = True
+                Klicken(f, "btnset_Click")
+                Dim gestellt As Integer = File.ReadAllLines(log).Count(Function(z) z.StartsWith("clock set: "))
+                Assert.True(gestellt > 0)
+                Dim kurz As Globalization.CultureInfo = CType(Threading.Thread.CurrentThread.CurrentCulture.Clone(), Globalization.CultureInfo)
+                kurz.DateTimeFormat.ShortDatePattern = "dd.MM.yy"
+                Threading.Thread.CurrentThread.CurrentCulture = kurz
+                Klicken(f, "btnset_Click")
+                Assert.EndsWith(res.Read_ResX(language, 398), f.ReadResult.Text)
+                Assert.Equal(gestellt, File.ReadAllLines(log).Count(Function(z) z.StartsWith("clock")))
+                Assert.Empty(m.Texte)
+            End Using
+        Finally
+            Environment.SetEnvironmentVariable("PELLARIX_DEVICE_LOG", Nothing)
+        End Try
+    End Sub
+
     <SeriellerStandIn>
     Public Sub UhrStellenUeberDieSerielleSchnittstelle()
         Dim dir As String = Ordner()

@@ -154,6 +154,15 @@ Public Class MenueTests
         frm.DateTimePicker1.Value = New DateTime(2026, 3, 9)
         frm.txth.Text = "22"
         frm.txtmin.Text = "30"
+        ' Eine neue Datei, deren Speichern abgebrochen wird: nichts geschrieben, nichts gemeldet.
+        frm.cbneueDatei.Checked = True
+        frm.SaveFileDialog1.FileName = Path.Combine(Path.GetDirectoryName(datei), "neu")
+        Using bediener As New Dialogbediener("Cancel")
+            frm.btnübernehmen.PerformClick()
+            Assert.Empty(bediener.Texte)
+        End Using
+        Assert.False(File.Exists(Path.Combine(Path.GetDirectoryName(datei), "neu.sld")))
+        frm.cbneueDatei.Checked = False
         frm.cbüberschreiben.Checked = True
         Dim zeilen() As String
         Dim haupt As frmPellaRix = PellaRix.My.MyProject.Forms.frmPellaRix

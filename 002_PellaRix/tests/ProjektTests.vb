@@ -168,6 +168,26 @@ Public Class ProjektTests
     End Sub
 
     ''' <summary>
+    ''' "Kennlinie speichern" über eine längere Kennliniendatei: danach steht nur die neue darin.
+    ''' </summary>
+    <Fact>
+    Public Sub KennlinieSpeichernUeberEineLaengereDatei()
+        Dim f As frmPellaRix = DialogBediener14.Hauptfenster()
+        Dim datei As String = Path.Combine(DialogBediener14.Arbeitsordner(), "lang.mkl")
+        File.WriteAllText(datei, "B;50;60;40;10;10;" & New String("9"c, 40))
+        Using b As New DialogBediener14()
+            Einstellen(f)
+            Dim eta As New eta_frm()
+            eta.Show()
+            b.Datei(eta.SaveKennlinieDlg, datei)
+            eta.SaveKennlinieDlg.OverwritePrompt = False ' Monos Frage käme im Zeitgeber des Bedieners
+            DialogBediener14.Klick(eta, "btnKennlinie_Speichern_Click")
+            Assert.Equal(6, File.ReadAllText(datei).Split(";"c).Length)
+            eta.Close()
+        End Using
+    End Sub
+
+    ''' <summary>
     ''' Eine Vorgabekennlinie (Zeile 2 der Tabelle in eta_frm) kommt als Vorgabe zurück, nicht als
     ''' benutzerdefinierte; ohne Messdatei wird nichts eingelesen.
     ''' </summary>

@@ -114,6 +114,12 @@ Public Class StartTests
 
         ' "einen Tag vor" und "3 Tage mehr" liegen nebeneinander, nicht übereinander.
         Assert.False(f.btnFwd.Bounds.IntersectsWith(f.btnFfwd.Bounds))
+        ' Auf 1600 x 900 beginnt "einen Tag vor" im Fenster.
+        Dim groesse As System.Drawing.Size = f.Size
+        f.menopt1600x900.PerformClick()
+        Assert.InRange(f.btnFwd.Left, 0, f.ClientSize.Width - 1)
+        f.menop1280x800.PerformClick()
+        f.Size = groesse
     End Sub
 
     <Fact>
