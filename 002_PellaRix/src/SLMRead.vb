@@ -81,7 +81,7 @@ Partial Public Class SLMRead
     ''' The open state comes back through offen, not through the return value.
     ''' </summary>
     Declare Auto Function HidUart_IsOpened Lib "SLABHIDtoUART.dll" (ByVal deviceNum As Integer, ByRef offen As Boolean) As Integer
-    Declare Auto Function HidUart_Write Lib "SLABHIDtoUART.dll" (ByVal deviceNum As Integer, ByRef schreibeBuffer() As Byte, ByVal Byteswrite As Integer, ByRef bytes As Integer) As Integer
+    Declare Auto Function HidUart_Write Lib "SLABHIDtoUART.dll" (ByVal deviceNum As Integer, ByVal schreibeBuffer() As Byte, ByVal Byteswrite As Integer, ByRef bytes As Integer) As Integer
     ''' <summary>
     ''' Passing a whole array binds the overload above, passing one Byte such as testbuffer(0) binds
     ''' this one; which one is bound decides what address the library receives.
@@ -103,7 +103,7 @@ Partial Public Class SLMRead
     ''' With Auto, String arguments are marshalled as Unicode on current Windows and the W-suffixed
     ''' entry point is looked up first.
     ''' </summary>
-    Declare Auto Function HidUart_GetString Lib "SLABHIDtoUART.dll" (ByRef deviceNum As Integer, ByVal vid As Integer, ByVal pid As String, ByVal deviceString As String, ByVal options As Integer) As Integer
+    Declare Auto Function HidUart_GetString Lib "SLABHIDtoUART.dll" (ByVal deviceNum As Integer, ByVal vid As UInt16, ByVal pid As UInt16, ByVal deviceString As String, ByVal options As Integer) As Integer
     ''' <summary>
     ''' The first argument receives the number of attached devices. vid and pid are 16-bit
     ''' values taken by value, 0 meaning any; Mono cannot pass Nothing for a String here.

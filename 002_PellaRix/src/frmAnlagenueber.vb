@@ -13,7 +13,7 @@ Public Class frmAnlagenueber
     Declare Auto Function HidUart_Reset Lib "SLABHIDtoUART.dll" (ByRef deviceNum As Integer) As Integer
     Declare Auto Function HidUart_Open Lib "SLABHIDtoUART.dll" (ByRef deviceNum As Integer, ByVal devNumber As Integer, ByVal vid As UInt16, ByVal pid As UInt16) As Integer
     Declare Auto Function HidUart_IsOpened Lib "SLABHIDtoUART.dll" (ByVal deviceNum As Integer, ByRef offen As Boolean) As Integer
-    Declare Auto Function HidUart_Write Lib "SLABHIDtoUART.dll" (ByVal deviceNum As Integer, ByRef schreibeBuffer() As Byte, ByVal Byteswrite As Integer, ByRef bytes As Integer) As Integer
+    Declare Auto Function HidUart_Write Lib "SLABHIDtoUART.dll" (ByVal deviceNum As Integer, ByVal schreibeBuffer() As Byte, ByVal Byteswrite As Integer, ByRef bytes As Integer) As Integer
     Declare Auto Function HidUart_Write Lib "SLABHIDtoUART.dll" (ByVal deviceNum As Integer, ByRef schreibeBuffer As Byte, ByVal Byteswrite As Integer, ByRef bytes As Integer) As Integer
     Declare Auto Function HidUart_Read Lib "SLABHIDtoUART.dll" (ByVal deviceNum As Integer, ByRef readBuffer As Byte, ByVal Bytesread As Integer, ByRef bytes As Integer) As Integer
     Declare Auto Function HidUart_SetUartConfig Lib "SLABHIDtoUART.dll" (ByVal deviceNum As Integer, ByVal baudrate As Integer, ByVal databits As Byte, ByVal parity As Byte, ByVal stopbits As Byte, ByVal flow As Byte) As Integer
@@ -21,7 +21,7 @@ Public Class frmAnlagenueber
     Declare Auto Function HidUart_FlushBuffers Lib "SLABHIDtoUART.dll" (ByVal deviceNum As Integer, ByVal transmitt As Boolean, ByVal receive As Boolean) As Integer
     Declare Auto Function HidUart_Close Lib "SLABHIDtoUART.dll" (ByVal deviceNum As Integer) As Integer
     Declare Auto Function HidUart_SetTimeouts Lib "SLABHIDtoUART.dll" (ByVal deviceNum As Integer, ByVal readtimeout As Integer, ByVal writetimeout As Integer) As Integer
-    Declare Auto Function HidUart_GetString Lib "SLABHIDtoUART.dll" (ByRef deviceNum As Integer, ByVal vid As Integer, ByRef pid As String, ByRef deviceString As String, ByVal options As Integer) As Integer
+    Declare Auto Function HidUart_GetString Lib "SLABHIDtoUART.dll" (ByVal deviceNum As Integer, ByVal vid As UInt16, ByVal pid As UInt16, ByRef deviceString As String, ByVal options As Integer) As Integer
     Declare Auto Function HidUart_GetNumDevices Lib "SLABHIDtoUART.dll" (ByRef deviceNum As Integer, ByRef vid As String, ByRef pid As String) As Integer
     Declare Auto Function HidUart_GetAttributes Lib "SLABHIDtoUART.dll" (ByVal deviceNum As Integer, ByVal vid As Int16, ByVal pid As UInt16, ByRef dvid As Integer, ByRef dpid As Integer, ByRef drn As Integer) As Integer
     Dim rsgelesen As String

@@ -671,16 +671,16 @@ int HidUart_GetUartConfig(int device, int *baudRate, unsigned char *dataBits, un
 	return st;
 }
 
-/* deviceNum is ByRef in the VB code: a pointer to the device index.  options: 1 VID, 2 PID,
+/* deviceNum is the device index.  options: 1 VID, 2 PID,
  * 3 path, 4 serial, 5 manufacturer, 6 product.  The text is written into the caller's string
  * buffer, at most as many characters as that string holds. */
-int HidUart_GetString(int *deviceNum, int vid, const char *pid, char *deviceString, int options)
+int HidUart_GetString(int deviceNum, unsigned short vid, unsigned short pid, char *deviceString, int options)
 {
 	(void)vid;
 	(void)pid;
-	if (!deviceNum || !deviceString)
+	if (!deviceString)
 		return HID_UART_INVALID_PARAMETER;
-	if (device_absent() || *deviceNum != 0)
+	if (device_absent() || deviceNum != 0)
 		return HID_UART_DEVICE_NOT_FOUND;
 	pthread_mutex_lock(&g_lock);
 	load_data();
