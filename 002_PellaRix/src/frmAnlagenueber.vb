@@ -63,16 +63,16 @@ Public Class frmAnlagenueber
         If radcsv.Checked = False And radtxt.Checked = False And radexcel.Checked = False And radsld.Checked = False Then
             MessageBox.Show("Export wurde nicht gewählt!")
         Else
-            If SerialPort1.IsOpen = False Then
-                'SerialPort auswählen
-                SerialPort1.PortName = cbports.Text
-
-                'BaudRate einstellen
-                SerialPort1.BaudRate = 115200
-                'Port öffnen
-                SerialPort1.Open()
-            End If
             Try
+                If SerialPort1.IsOpen = False Then
+                    'SerialPort auswählen
+                    SerialPort1.PortName = cbports.Text
+
+                    'BaudRate einstellen
+                    SerialPort1.BaudRate = 115200
+                    'Port öffnen
+                    SerialPort1.Open()
+                End If
                 boolabbruch = False
 
                 ' flag only switches between 0 and 1 on each start. Both branches start the same
@@ -108,18 +108,18 @@ Public Class frmAnlagenueber
                 rsgelesen = SerialPort1.ReadLine()
                 ' Split() without arguments cuts at every single whitespace character, so padding
                 ' runs become empty entries and the fields shift. With "A B  12.5 x 21.3", index 2
-                ' is empty, so Ptot is taken from index 4.
+                ' is empty, so Ptot is taken from index 3.
                 Dim arrMessage() As String = rsgelesen.Split()
                 Ptot = arrMessage(2)
                 ' The fallbacks try the padded layouts in turn: Ptot at 2 with Tmes at 4, then
-                ' Ptot at 4 with Tmes at 6, then Ptot at 3 with Tmes at 5.
+                ' Ptot at 3 with Tmes at 5, then Ptot at 4 with Tmes at 6.
                 If Ptot.Equals("") Then
-                    Ptot = arrMessage(4)
+                    Ptot = arrMessage(3)
                     If Ptot.Equals("") Then
-                        Ptot = arrMessage(3)
-                        Tmes = arrMessage(5)
-                    Else
+                        Ptot = arrMessage(4)
                         Tmes = arrMessage(6)
+                    Else
+                        Tmes = arrMessage(5)
                     End If
                 Else
                     Tmes = arrMessage(4)
@@ -220,6 +220,11 @@ Public Class frmAnlagenueber
         SerialPort1.Close()
         boolabbruch = True
         GroupBox1.Enabled = True
+    End Sub
+
+    ' Closed while measuring: the reader ends as with STOP.
+    Private Sub frmAnlagenueber_FormClosed(ByVal sender As Object, ByVal e As System.Windows.Forms.FormClosedEventArgs) Handles Me.FormClosed
+        boolabbruch = True
     End Sub
 
     Public Sub Dateischreiben()
