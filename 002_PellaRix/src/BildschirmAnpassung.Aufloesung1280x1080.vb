@@ -289,18 +289,19 @@ Partial Public Class BildschirmAnpassung
 			.btnfwd2.Text = res.Read_ResX(language, 443)
 			.btnrwd2.Text = res.Read_ResX(language, 444)
 			' The navigation buttons sit 80 px above the given height, at 1000 for 1080 rows.
-			' Their x positions are fixed pixel values that do not scale with the width.
-			.btnFwd.Location = New System.Drawing.Point(1750, intAufloesungHoch - 80)
+			' Their x positions are fixed pixel values that do not scale with the width; the forward
+			' buttons take the places of the 1280x800 layout, inside the 1280 px.
+			.btnFwd.Location = New System.Drawing.Point(1050, intAufloesungHoch - 80)
 			.btnFwd.Size = New System.Drawing.Size(160, 20)
 			.btnRwd.Location = New System.Drawing.Point(0, intAufloesungHoch - 80)
 			.btnRwd.Size = New System.Drawing.Size(160, 20)
 			.btnFrwd.Location = New System.Drawing.Point(300, intAufloesungHoch - 80)
 			.btnFrwd.Size = New System.Drawing.Size(160, 20)
-			.btnFfwd.Location = New System.Drawing.Point(1400, intAufloesungHoch - 80)
+			.btnFfwd.Location = New System.Drawing.Point(850, intAufloesungHoch - 80)
 			.btnFfwd.Size = New System.Drawing.Size(160, 20)
 
 			' Same coordinates and size as btnFwd and btnRwd.
-			.btnfwd2.Location = New System.Drawing.Point(1750, intAufloesungHoch - 80)
+			.btnfwd2.Location = New System.Drawing.Point(1050, intAufloesungHoch - 80)
 			.btnfwd2.Size = New System.Drawing.Size(160, 20)
 			.btnrwd2.Location = New System.Drawing.Point(0, intAufloesungHoch - 80)
 			.btnrwd2.Size = New System.Drawing.Size(160, 20)
