@@ -479,7 +479,7 @@ Partial Public Class frmPellaRix
         row6("Bezeichnung") = res.Read_ResX(language, 279)
         row6("Gesamt") = Format(pmppVZ, "n")
         row6("Einheit1") = " Wh"
-        row6("Durchschnitt") = Format(pmppVZ / row("Nummer"), "n")
+        row6("Durchschnitt") = Format(pmppVZ / (row("Nummer") - j + 1), "n")
         row6("Einheit2") = " W"
         row6("Maximum") = Format(pmppVMax, "n")
         row6("Einheit3") = " W"
@@ -488,7 +488,7 @@ Partial Public Class frmPellaRix
         row7("Bezeichnung") = res.Read_ResX(language, 280)
         row7("Gesamt") = Format(pmppZ - pmppVZ, "n")
         row7("Einheit1") = " Wh"
-        row7("Durchschnitt") = Format((pmppZ / row("nummer")) - (pmppVZ / row("Nummer")), "n")
+        row7("Durchschnitt") = Format((pmppZ - pmppVZ) / (row("Nummer") - j + 1), "n")
         row7("Einheit2") = " W"
         row7("Maximum") = Format(pmppMax - pmppVMax, "n")
         row7("Einheit3") = " W"
