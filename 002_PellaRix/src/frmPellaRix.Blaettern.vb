@@ -69,8 +69,8 @@ Partial Public Class frmPellaRix
         Else
             EndCount = tagesbedingung(pageCounter)      ' Alle anderen Tage
             ' Each offset is one more than the number of rows wanted, because both filter bounds
-            ' are exclusive. EndCount - 25 leaves 24 rows, - 241 leaves 240, - 1440 leaves 1439
-            ' and - 8639 leaves 8638. Any other intervall keeps the previous StartCount.
+            ' are exclusive. EndCount - 25 leaves 24 rows, - 241 leaves 240, - 1441 leaves 1440
+            ' and - 8641 leaves 8640. Any other intervall keeps the previous StartCount.
             If intervall = 60 Then
                 StartCount = EndCount - 25              'Startwerte für Stunden Intervalle
             End If
@@ -78,10 +78,10 @@ Partial Public Class frmPellaRix
                 StartCount = EndCount - 241             'Startwerte 10Minuten Intevalle
             End If
             If intervall = 1 Then
-                StartCount = EndCount - 1440            'Startwerte 1 min
+                StartCount = EndCount - 1441            'Startwerte 1 min
             End If
             If intervall = 10 Then
-                StartCount = EndCount - 8639            ' Startwerte 10sek
+                StartCount = EndCount - 8641            ' Startwerte 10sek
             End If
             smalAnalyse()           ' Sonnenwerte ermitteln
             smaltable.DefaultView.RowFilter = "Nummer > " & StartCount & "And Nummer < " & EndCount         'DataView fIltern
@@ -126,8 +126,8 @@ Partial Public Class frmPellaRix
 
         Else
             EndCount = tagesbedingung(pageCounter + 6)      ' Alle anderen Tage
-            ' Again one more than the rows wanted: 169 leaves 7 * 24 = 168 rows and 1681 leaves 7
-            ' * 240 = 1680. intervall 10 has no case here, so StartCount keeps its previous value.
+            ' Again one more than the rows wanted: 169 leaves 7 * 24 = 168 rows, 1681 leaves 7 * 240
+            ' = 1680, 10081 leaves 7 * 1440 = 10080 and 60481 leaves 7 * 8640 = 60480.
             If intervall = 60 Then
                 StartCount = EndCount - 169              'Startwerte für Stunden Intervalle
             End If
@@ -135,7 +135,10 @@ Partial Public Class frmPellaRix
                 StartCount = EndCount - 1681             'Startwerte 10Minuten Intevalle
             End If
             If intervall = 1 Then
-                StartCount = EndCount - 10000            'Startwerte 1 min
+                StartCount = EndCount - 10081            'Startwerte 1 min
+            End If
+            If intervall = 10 Then
+                StartCount = EndCount - 60481            ' Startwerte 10sek
             End If
 
             smalAnalyse()           ' Sonnenwerte ermitteln
