@@ -786,7 +786,13 @@ Public Class eta_frm
             End If
 
         End With
-        fs = New FileStream(strDateiName, FileMode.Open, FileAccess.Read)
+        Try
+            fs = New FileStream(strDateiName, FileMode.Open, FileAccess.Read)
+        Catch ex As Exception
+            lbl_save.Visible = True
+            lbl_save.Text = "laden fehlgeschlagen"
+            Exit Sub
+        End Try
         sr = New StreamReader(fs)
         ' Only the first line of the file is read; Split gives an empty file one empty field.
         strKennlinieLesen = sr.ReadLine
