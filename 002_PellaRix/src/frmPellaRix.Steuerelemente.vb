@@ -286,52 +286,52 @@ Partial Public Class frmPellaRix
         ' Series checkboxes redraw only after comparison data has been loaded, so toggling them
         ' beforehand only changes the checkbox.
         If Vergleich1Dtaeigeladen = True Then
-            VergleichsDia1Erstellen(CStr(vergleich1Starttag) + " 23:59:59", CStr(vergleich1Starttag) + " 00:00:01", True, "", -1)
+            VergleichsDia1Erstellen(CStr(vergleich1Starttag) + " 23:59:59", CStr(vergleich1Starttag) + " 00:00:01", boolverglich1IstProjektDatei, "", -1)
         End If
     End Sub
     Private Sub cbVergleich1tmes_CheckedChanged(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles cbVergleich1tmes.CheckedChanged
         If Vergleich1Dtaeigeladen = True Then
-            VergleichsDia1Erstellen(CStr(vergleich1Starttag) + " 23:59:59", CStr(vergleich1Starttag) + " 00:00:01", True, "", -1)
+            VergleichsDia1Erstellen(CStr(vergleich1Starttag) + " 23:59:59", CStr(vergleich1Starttag) + " 00:00:01", boolverglich1IstProjektDatei, "", -1)
         End If
     End Sub
     Private Sub cbVergleich1U_CheckedChanged(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles cbVergleich1U.CheckedChanged
         If Vergleich1Dtaeigeladen = True Then
-            VergleichsDia1Erstellen(CStr(vergleich1Starttag) + " 23:59:59", CStr(vergleich1Starttag) + " 00:00:01", True, "", -1)
+            VergleichsDia1Erstellen(CStr(vergleich1Starttag) + " 23:59:59", CStr(vergleich1Starttag) + " 00:00:01", boolverglich1IstProjektDatei, "", -1)
         End If
     End Sub
     Private Sub cbVergleich1I_CheckedChanged(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles cbVergleich1I.CheckedChanged
         If Vergleich1Dtaeigeladen = True Then
-            VergleichsDia1Erstellen(CStr(vergleich1Starttag) + " 23:59:59", CStr(vergleich1Starttag) + " 00:00:01", True, "", -1)
+            VergleichsDia1Erstellen(CStr(vergleich1Starttag) + " 23:59:59", CStr(vergleich1Starttag) + " 00:00:01", boolverglich1IstProjektDatei, "", -1)
         End If
     End Sub
     Private Sub cbVergleich1Pmpp_CheckedChanged(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles cbVergleich1Pmpp.CheckedChanged
         If Vergleich1Dtaeigeladen = True Then
-            VergleichsDia1Erstellen(CStr(vergleich1Starttag) + " 23:59:59", CStr(vergleich1Starttag) + " 00:00:01", True, "", -1)
+            VergleichsDia1Erstellen(CStr(vergleich1Starttag) + " 23:59:59", CStr(vergleich1Starttag) + " 00:00:01", boolverglich1IstProjektDatei, "", -1)
         End If
     End Sub
     Private Sub cbVergleich2Ptot_CheckedChanged(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles cbVergleich2Ptot.CheckedChanged
         If Vergleich2Dtaeigeladen = True Then
-            VergleichsDia2Erstellen(CStr(vergleich2Starttag) + " 23:59:59", CStr(vergleich2Starttag) + " 00:00:01", True, "", -1)
+            VergleichsDia2Erstellen(CStr(vergleich2Starttag) + " 23:59:59", CStr(vergleich2Starttag) + " 00:00:01", boolverglich2IstProjektDatei, "", -1)
         End If
     End Sub
     Private Sub cbVergleich2Tmes_CheckedChanged(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles cbVergleich2Tmes.CheckedChanged
         If Vergleich2Dtaeigeladen = True Then
-            VergleichsDia2Erstellen(CStr(vergleich2Starttag) + " 23:59:59", CStr(vergleich2Starttag) + " 00:00:01", True, "", -1)
+            VergleichsDia2Erstellen(CStr(vergleich2Starttag) + " 23:59:59", CStr(vergleich2Starttag) + " 00:00:01", boolverglich2IstProjektDatei, "", -1)
         End If
     End Sub
     Private Sub cbVergleich2U_CheckedChanged(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles cbVergleich2U.CheckedChanged
         If Vergleich2Dtaeigeladen = True Then
-            VergleichsDia2Erstellen(CStr(vergleich2Starttag) + " 23:59:59", CStr(vergleich2Starttag) + " 00:00:01", True, "", -1)
+            VergleichsDia2Erstellen(CStr(vergleich2Starttag) + " 23:59:59", CStr(vergleich2Starttag) + " 00:00:01", boolverglich2IstProjektDatei, "", -1)
         End If
     End Sub
     Private Sub cbVergleich2I_CheckedChanged(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles cbVergleich2I.CheckedChanged
         If Vergleich2Dtaeigeladen = True Then
-            VergleichsDia2Erstellen(CStr(vergleich2Starttag) + " 23:59:59", CStr(vergleich2Starttag) + " 00:00:01", True, "", -1)
+            VergleichsDia2Erstellen(CStr(vergleich2Starttag) + " 23:59:59", CStr(vergleich2Starttag) + " 00:00:01", boolverglich2IstProjektDatei, "", -1)
         End If
     End Sub
     Private Sub cbVergleich2pmpp_CheckedChanged(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles cbVergleich2pmpp.CheckedChanged
         If Vergleich2Dtaeigeladen = True Then
-            VergleichsDia2Erstellen(CStr(vergleich2Starttag) + " 23:59:59", CStr(vergleich2Starttag) + " 00:00:01", True, "", -1)
+            VergleichsDia2Erstellen(CStr(vergleich2Starttag) + " 23:59:59", CStr(vergleich2Starttag) + " 00:00:01", boolverglich2IstProjektDatei, "", -1)
         End If
     End Sub
 
