@@ -219,6 +219,30 @@ Public Class AuswertungTests
         Assert.Equal(Format(summePmpp / 10, "n"), pmppZeile("Gesamt"))
         Assert.Equal(Format(summePmpp / hell, "n"), pmppZeile("Durchschnitt"))
         Assert.Equal(Format(maxPmpp, "n"), pmppZeile("Maximum"))
+
+        ' Im Stundentakt mitteln auch Pmppv und Verlust nur über die Zeilen mit Einstrahlung.
+        Dim datei As String = Path.Combine(Path.GetTempPath(), "stunden_" & Guid.NewGuid().ToString("N") & ".sld")
+        Dim zeilen() As String = File.ReadAllLines(Messdatei())
+        zeilen(12) = "Datum" & vbTab & "30.06.2026"
+        zeilen(13) = "Zeit" & vbTab & "05:00"
+        zeilen(15) = "Intervall" & vbTab & "60"
+        File.WriteAllLines(datei, zeilen)
+        Try
+            Dim g As frmPellaRix = Hauptfenster()
+            g.leseDatei(datei)
+            AnlageEinstellen(g)
+            Assert.True(CBool(Aufruf(g, "berechnenTabelle")))
+            Dim summeV As Double
+            summePmpp = 0
+            For i As Integer = 1 To 480
+                summePmpp += g.table.Rows(i)("Pmpp")
+                summeV += g.table.Rows(i)("Pmppv")
+            Next
+            Assert.Equal(Format(summeV / hell, "n"), g.resultAllTable.Rows(5)("Durchschnitt"))
+            Assert.Equal(Format((summePmpp - summeV) / hell, "n"), g.resultAllTable.Rows(6)("Durchschnitt"))
+        Finally
+            File.Delete(datei)
+        End Try
     End Sub
 
     ''' <summary>
@@ -318,6 +342,40 @@ Public Class AuswertungTests
             Assert.Equal(New String() {res.Read_ResX(language, 178)}, meldungen.Texte.ToArray())
         End Using
         Assert.Equal(New DateTime(2026, 6, 12, 0, 0, 0), f.smaltable.DefaultView(0)("Zeit"))
+    End Sub
+
+    ''' <summary>
+    ''' Im Minuten- und im Zehnsekundentakt zeigen Woche und Tag alle Zeilen ihrer Tage, ab 00:00:
+    ''' 9 Tage ab 01.05.2026 00:00, die Seite ab dem zweiten Tag.
+    ''' </summary>
+    <Fact>
+    Public Sub WocheUndTagZeigenAlleZeilenImMinutenUndSekundentakt()
+        For Each intervall As Integer In {1, 10}
+            Dim proTag As Integer = If(intervall = 1, 1440, 8640)
+            Dim datei As String = Path.Combine(Path.GetTempPath(), "takt_" & Guid.NewGuid().ToString("N") & ".sld")
+            Dim zeilen As New List(Of String)(File.ReadAllLines(Messdatei()).Take(24))
+            zeilen(8) = "Datum" & vbTab & "01.05.2026"
+            zeilen(9) = "Zeit" & vbTab & "00:00"
+            zeilen(12) = "Datum" & vbTab & "09.05.2026"
+            zeilen(13) = "Zeit" & vbTab & "23:59"
+            zeilen(15) = "Intervall" & vbTab & intervall
+            zeilen.AddRange(Enumerable.Repeat(vbTab & "100" & vbTab & "20", 9 * proTag))
+            File.WriteAllLines(datei, zeilen)
+            Try
+                Dim f As frmPellaRix = Hauptfenster()
+                f.leseDatei(datei)
+                Assert.Equal(8L, f.dayCounter)
+                f.cbanzegewoche.Checked = True
+                For Each seite As String In {"Blaettern7", "Blaettern"}
+                    f.pageCounter = 1
+                    Aufruf(f, seite)
+                    Assert.Equal(If(seite = "Blaettern7", 7, 1) * proTag, f.smaltable.DefaultView.Count)
+                    Assert.Equal(New DateTime(2026, 5, 2), f.smaltable.DefaultView(0)("Zeit"))
+                Next
+            Finally
+                File.Delete(datei)
+            End Try
+        Next
     End Sub
 
     ''' <summary>

@@ -331,6 +331,53 @@ Public Class GeraetTests
             If Not geraet.WaitForExit(5000) Then geraet.Kill()
         End Try
     End Sub
+
+    ''' <summary>
+    ''' Anlagenüberwachung am seriellen Stand-in (--live): START ohne Port meldet den Fehler, mit
+    ''' Port kommen Messwerte in die .csv, und Schließen beendet das Lesen wie STOP.
+    ''' </summary>
+    <SeriellerStandIn>
+    Public Sub AnlagenueberwachungSchreibtMesswerteUndEndetBeimSchliessen()
+        Dim dir As String = Ordner()
+        Dim bereit As String = Path.Combine(dir, "bereit")
+        Dim link As String = "/dev/ttyUSB72"
+        Dim skript As String = Path.GetFullPath(Path.Combine(AppDomain.CurrentDomain.BaseDirectory, "..", "..", "..", "..", "..", "stubs", "serialdevice", "serialdevice.py"))
+        Dim geraet As Process = Process.Start(New ProcessStartInfo("python3", """" & skript & """ --link " & link & " --live --period 1 --ready """ & bereit & """") With {.UseShellExecute = False})
+        Try
+            Dim bis As DateTime = DateTime.Now.AddSeconds(10)
+            While Not File.Exists(bereit) AndAlso DateTime.Now < bis
+                Threading.Thread.Sleep(100)
+            End While
+            Using m As New Meldungen()
+                Testumgebung.Starten()
+                Dim a As New frmAnlagenueber()
+                a.Show()
+                a.radcsv.Checked = True
+                a.dateiname = Path.Combine(dir, "anlage")
+                a.cbports.Text = ""
+                a.GetType().GetMethod("btnstart_Click", BindingFlags.NonPublic Or BindingFlags.Instance).Invoke(a, {a, EventArgs.Empty})
+                Assert.Equal(1, m.Texte.Count)
+                a.cbports.Text = link
+                a.GetType().GetMethod("btnstart_Click", BindingFlags.NonPublic Or BindingFlags.Instance).Invoke(a, {a, EventArgs.Empty})
+                bis = DateTime.Now.AddSeconds(15)
+                While Not File.Exists(a.csvDateiname) AndAlso DateTime.Now < bis
+                    Application.DoEvents()
+                    Threading.Thread.Sleep(50)
+                End While
+                Assert.Matches("^.+;\d+;-?\d+,\d$", File.ReadAllLines(a.csvDateiname)(0))
+                a.Close()
+                bis = DateTime.Now.AddSeconds(10)
+                While Not m.Texte.Contains("Messung beendet") AndAlso DateTime.Now < bis
+                    Application.DoEvents()
+                    Threading.Thread.Sleep(50)
+                End While
+                Assert.Contains("Messung beendet", m.Texte)
+            End Using
+        Finally
+            Process.Start("kill", "-TERM " & geraet.Id).WaitForExit()
+            If Not geraet.WaitForExit(5000) Then geraet.Kill()
+        End Try
+    End Sub
 End Class
 
 ''' <summary>

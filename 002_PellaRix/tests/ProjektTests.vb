@@ -163,6 +163,10 @@ Public Class ProjektTests
             b.Datei(eta.openKennliniedlg, Path.Combine(ordner, "leer.mkl"))
             DialogBediener14.Klick(eta, "btnKennlinie_laden_Click")
             Assert.Equal(1D, eta.NumericMn.Value)
+            ' Ein Name ohne Datei wird gemeldet.
+            b.Datei(eta.openKennliniedlg, Path.Combine(ordner, "fehlt.mkl"))
+            DialogBediener14.Klick(eta, "btnKennlinie_laden_Click")
+            Assert.Equal("laden fehlgeschlagen", eta.lbl_save.Text)
             eta.Close()
         End Using
     End Sub

@@ -118,6 +118,10 @@ Public Class StartTests
         Dim groesse As System.Drawing.Size = f.Size
         f.menopt1600x900.PerformClick()
         Assert.InRange(f.btnFwd.Left, 0, f.ClientSize.Width - 1)
+        ' Auf 1280 x 1080 liegen die Knöpfe vorwärts ganz im Fenster.
+        f.menopt1280x1080.PerformClick()
+        Assert.InRange(f.btnFwd.Right, 0, f.ClientSize.Width)
+        Assert.InRange(f.btnFfwd.Right, 0, f.ClientSize.Width)
         f.menop1280x800.PerformClick()
         f.Size = groesse
     End Sub

@@ -39,6 +39,11 @@ Public Class VergleichTests
             Assert.True(Gezeigt(dtvergleich2).TrueForAll(Function(z) z.Date = New Date(2025, 6, 15)))
             Assert.Same(dtvergleich1.DefaultView, f.chartVergleich1.DataSource)
             Assert.Contains("15.06.2025", f.chartVergleich1.Titles(0).Text)
+            ' Ein Kästchen umschalten zeichnet die Messdateien wieder als Messdateien.
+            f.cbVergleich1Ptot.Checked = Not f.cbVergleich1Ptot.Checked
+            f.cbVergleich2Ptot.Checked = Not f.cbVergleich2Ptot.Checked
+            Assert.Same(dtvergleich1.DefaultView, f.chartVergleich1.DataSource)
+            Assert.Same(dtvergleich2.DefaultView, f.chartVergleich2.DataSource)
 
             ' Vor auf der ersten Seite: nur sie zeigt den 16.
             DialogBediener14.Klick(f, "btnvergleich1vor_Click")
