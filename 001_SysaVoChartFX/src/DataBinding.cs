@@ -63,17 +63,16 @@ namespace SysaVo.ChartFX
 		}
 
 		/// <summary>
-		/// The first call does not move: it reports whether any row exists and leaves the manager
-		/// on its current row. Later calls advance Position until it reaches the captured last
-		/// index.
+		/// The first call reports whether any row exists and moves the manager to row 0, wherever
+		/// it stood. Later calls advance Position until it reaches the captured last index.
 		/// </summary>
 		bool IDataProvider.MoveNext()
 		{
 			if (m_firstMove)
 			{
 				m_firstMove = false;
-				// Mono's CurrencyManager can stand at -1 over a list that has rows.
-				if (m_count != 0 && m_bindMgr.Position < 0)
+				// The walk starts at row 0 (Mono's CurrencyManager can also stand at -1 over rows).
+				if (m_count != 0)
 					m_bindMgr.Position = 0;
 				return m_count != 0;
 			}

@@ -209,6 +209,23 @@ namespace SysaVo.ChartFX.Tests
 			}
 		}
 
+		/// <summary>A chart whose binding manager stands on row 2 when it binds charts all rows.</summary>
+		[Fact]
+		public void ABindFromALaterRowChartsTheRowsBeforeIt()
+		{
+			DataTable t = new DataTable();
+			t.Columns.Add("A", typeof(double));
+			for (int i = 0; i < 4; i++)
+				t.Rows.Add(i + 1.0);
+			using (Chart chart = NewChart())
+			{
+				chart.BindingContext[t].Position = 2;
+				chart.DataSource = t;
+				Assert.Equal(1.0, ((IDataArray) chart.abp.Values)[0, 0]);
+				Assert.Equal(2, chart.BindingContext[t].Position);
+			}
+		}
+
 		static Chart Roundtrip(Chart chart, FileFormat format)
 		{
 			MemoryStream ms = new MemoryStream();
