@@ -1569,13 +1569,13 @@ namespace SysaVo.ChartFX
 				case TypeCode.Double:
 					try
 					{
-						// A value that fails to parse is returned as the raw string rather than
-						// throwing.
+						// A value that fails to parse is missing too, as in the Int32 and DateTime
+						// cases.
 						parsedData = Double.Parse(value, td.culture);
 					}
 					catch
 					{
-						parsedData = value;
+						parsedData = null;
 					}
 					break;
 				case TypeCode.Int32:
@@ -1585,7 +1585,7 @@ namespace SysaVo.ChartFX
 					}
 					catch
 					{
-						parsedData = value;
+						parsedData = null;
 					}
 					break;
 				
@@ -1596,7 +1596,7 @@ namespace SysaVo.ChartFX
 					}
 					catch
 					{
-						parsedData = value;
+						parsedData = null;
 					}
 					break;
 				

@@ -226,6 +226,19 @@ namespace SysaVo.ChartFX.Tests
 			}
 		}
 
+		/// <summary>A later text entry that is no number or date is a missing value, as an empty field is.</summary>
+		[Fact]
+		public void AnUnparsableTextEntryIsAMissingValue()
+		{
+			using (Chart chart = NewChart())
+			{
+				chart.DataSource = new TextProvider(new StringReader("D,A\n1/2/2020,5\nzz,x\n1/4/2020,7\n"));
+				Assert.Equal(1e108, ((IDataArray) chart.abp.Values)[0, 1]);
+				Assert.Equal(1e108, ((IDataArray) chart.abp.XValues)[0, 1]);
+				Assert.Equal(7.0, ((IDataArray) chart.abp.Values)[0, 2]);
+			}
+		}
+
 		static Chart Roundtrip(Chart chart, FileFormat format)
 		{
 			MemoryStream ms = new MemoryStream();
