@@ -419,8 +419,8 @@ namespace SysaVo.ChartFX
 		}
 
 		/// <summary>
-		/// Only IListSource sources yield a binding list here. A plain IBindingList assigned
-		/// directly is not recognised.
+		/// An IListSource yields its list, and a DataView is its own binding list. Any other plain
+		/// IBindingList stays unconnected, so the DataSource setter reads it at once.
 		/// </summary>
 		IBindingList IBindingListObj
 		{
@@ -431,7 +431,7 @@ namespace SysaVo.ChartFX
 
 				IListSource listSource = m_dataSourceObj as IListSource;
 				if (listSource == null)
-					return null;
+					return m_dataSourceObj as DataView;
 				
 				IList list = listSource.GetList();
 				if (list == null)

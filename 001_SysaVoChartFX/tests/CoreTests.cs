@@ -239,6 +239,23 @@ namespace SysaVo.ChartFX.Tests
 			}
 		}
 
+		/// <summary>A bound DataView whose RowFilter changes (a Reset) reloads the chart.</summary>
+		[Fact]
+		public void ANewRowFilterOnABoundViewReloadsTheChart()
+		{
+			DataTable t = new DataTable();
+			t.Columns.Add("A", typeof(double));
+			for (int i = 0; i < 3; i++)
+				t.Rows.Add(i + 1.0);
+			using (Chart chart = NewChart())
+			{
+				chart.DataSource = t.DefaultView;
+				t.DefaultView.RowFilter = "A > 1";
+				Assert.Equal(2, chart.NValues);
+				Assert.Equal(2.0, ((IDataArray) chart.abp.Values)[0, 0]);
+			}
+		}
+
 		static Chart Roundtrip(Chart chart, FileFormat format)
 		{
 			MemoryStream ms = new MemoryStream();
