@@ -520,13 +520,18 @@ namespace SysaVo.ChartFX
 				return;
 			}
 
-			// These flags bracket Rebind. If Rebind throws, they stay set, because there is no
-			// try/finally.
+			// These flags bracket Rebind, and are cleared also when Rebind throws.
 			m_chart.ItemStatus |= ChartPaintFlags.DoingDataBinding;
 			m_flags |= DataSourceFlags.Refreshing;
-			Rebind();
-			m_flags &= ~DataSourceFlags.Refreshing;
-			m_chart.ItemStatus &= ~ChartPaintFlags.DoingDataBinding;
+			try
+			{
+				Rebind();
+			}
+			finally
+			{
+				m_flags &= ~DataSourceFlags.Refreshing;
+				m_chart.ItemStatus &= ~ChartPaintFlags.DoingDataBinding;
+			}
 			m_chart.OnSetProp(m_chart.Prop.AxisModel);
 		}
 

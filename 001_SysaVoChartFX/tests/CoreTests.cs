@@ -256,6 +256,23 @@ namespace SysaVo.ChartFX.Tests
 			}
 		}
 
+		/// <summary>After a bind that threw, the next Reset still reloads the chart.</summary>
+		[Fact]
+		public void AFailedBindLeavesLaterResetsReloadingTheChart()
+		{
+			DataTable t = new DataTable();
+			t.Columns.Add("S", typeof(string));
+			t.Rows.Add("x");
+			using (Chart chart = NewChart())
+			{
+				chart.DataType[0] = DataType.Value;
+				Assert.Throws<FormatException>(() => chart.DataSource = t);
+				t.Rows[0][0] = "5";
+				t.DefaultView.RowFilter = "S <> ''";
+				Assert.Equal(5.0, ((IDataArray) chart.abp.Values)[0, 0]);
+			}
+		}
+
 		static Chart Roundtrip(Chart chart, FileFormat format)
 		{
 			MemoryStream ms = new MemoryStream();
