@@ -103,10 +103,14 @@ Partial Public Class frmPellaRix
 
         variable = pageCounter + 7
         If variable > dayCounter Then       ' Wenn Zähler am Ende der Datumsbedingung angekommen
-            ' Clamps to the last seven days, from the first row of day pageCounter on. This needs
-            ' dayCounter of at least 7, otherwise the index below is negative.
+            ' Clamps to the last seven days, from the first row of day pageCounter on; with only
+            ' seven days (dayCounter 6) that is from the first row, as in Blaettern.
             pageCounter = dayCounter - 6                            ' ansonsten letztes Datum als Startwert nehmen
-            StartCount = tagesbedingung(pageCounter - 1) - 1    ' Startwert = letzter Datumswert
+            If pageCounter = 0 Then
+                StartCount = 0
+            Else
+                StartCount = tagesbedingung(pageCounter - 1) - 1    ' Startwert = letzter Datumswert
+            End If
             EndCount = table.Rows.Count         ' Endwert auf die Letzte Zeile der Tagestabelle setzen
             smalAnalyse()                           ' Aktuelle Sonnenangaben checken
             smaltable.DefaultView.RowFilter = "Nummer > " & StartCount & "And Nummer < " & EndCount        ' Ausgabetabelle auf neue filtern
