@@ -379,6 +379,29 @@ Public Class AuswertungTests
     End Sub
 
     ''' <summary>
+    ''' Eine Woche ab Mitternacht (7 Tage im 6-Minuten-Takt, also nur 6 Tagesgrenzen) zeigt in der
+    ''' Wochenansicht alle ihre Zeilen.
+    ''' </summary>
+    <Fact>
+    Public Sub EineWocheAbMitternachtZeigtAlleSiebenTage()
+        Dim datei As String = Path.Combine(Path.GetTempPath(), "sieben_" & Guid.NewGuid().ToString("N") & ".sld")
+        Dim zeilen As New List(Of String)(File.ReadAllLines(Messdatei()).Take(24))
+        zeilen(8) = "Datum" & vbTab & "01.05.2026"
+        zeilen(9) = "Zeit" & vbTab & "00:00"
+        zeilen(12) = "Datum" & vbTab & "07.05.2026"
+        zeilen(13) = "Zeit" & vbTab & "23:54"
+        zeilen.AddRange(Enumerable.Repeat(vbTab & "100" & vbTab & "20", 7 * 240))
+        File.WriteAllLines(datei, zeilen)
+        Dim f As frmPellaRix = Hauptfenster()
+        f.leseDatei(datei)
+        Assert.Equal(6L, f.dayCounter)
+        Assert.True(f.cbanzegewoche.Enabled)
+        f.cbanzegewoche.Checked = True
+        Assert.Equal(1680, f.smaltable.DefaultView.Count)
+        File.Delete(datei)
+    End Sub
+
+    ''' <summary>
     ''' Woche, Monat und gesamter Zeitraum zeigen und summieren dieselben Tage, die ihr Titel nennt:
     ''' 40 Tage ab 01.05.2026 00:00, am Tag d (ab 0) überall Ptot = 10 * (d + 1), also 240 * (d + 1)
     ''' Wh/m².
