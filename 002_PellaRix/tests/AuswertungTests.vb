@@ -31,6 +31,23 @@ Public Class AuswertungTests
     End Function
 
     ''' <summary>
+    ''' Eine Messdatei ab 01.05.2026 00:00 mit dem Kopf von Messung_2Tage.sld, ihrem Ende, Takt und
+    ''' diesen Wertezeilen, in einer neuen Datei im Temp-Ordner.
+    ''' </summary>
+    Private Shared Function DateiAbErstemMai(ByVal ende As String, ByVal intervall As Integer, ByVal werte As IEnumerable(Of String)) As String
+        Dim datei As String = Path.Combine(Path.GetTempPath(), "mai_" & Guid.NewGuid().ToString("N") & ".sld")
+        Dim zeilen As New List(Of String)(File.ReadAllLines(Messdatei()).Take(24))
+        zeilen(8) = "Datum" & vbTab & "01.05.2026"
+        zeilen(9) = "Zeit" & vbTab & "00:00"
+        zeilen(12) = "Datum" & vbTab & ende.Substring(0, 10)
+        zeilen(13) = "Zeit" & vbTab & ende.Substring(11)
+        zeilen(15) = "Intervall" & vbTab & intervall
+        zeilen.AddRange(werte)
+        File.WriteAllLines(datei, zeilen)
+        Return datei
+    End Function
+
+    ''' <summary>
     ''' Das Hauptfenster mit den Tabellen, die sein Load anlegt (ohne es zu zeigen).
     ''' </summary>
     Private Shared Function Hauptfenster() As frmPellaRix
@@ -352,15 +369,7 @@ Public Class AuswertungTests
     Public Sub WocheUndTagZeigenAlleZeilenImMinutenUndSekundentakt()
         For Each intervall As Integer In {1, 10}
             Dim proTag As Integer = If(intervall = 1, 1440, 8640)
-            Dim datei As String = Path.Combine(Path.GetTempPath(), "takt_" & Guid.NewGuid().ToString("N") & ".sld")
-            Dim zeilen As New List(Of String)(File.ReadAllLines(Messdatei()).Take(24))
-            zeilen(8) = "Datum" & vbTab & "01.05.2026"
-            zeilen(9) = "Zeit" & vbTab & "00:00"
-            zeilen(12) = "Datum" & vbTab & "09.05.2026"
-            zeilen(13) = "Zeit" & vbTab & "23:59"
-            zeilen(15) = "Intervall" & vbTab & intervall
-            zeilen.AddRange(Enumerable.Repeat(vbTab & "100" & vbTab & "20", 9 * proTag))
-            File.WriteAllLines(datei, zeilen)
+            Dim datei As String = DateiAbErstemMai("09.05.2026 23:59", intervall, Enumerable.Repeat(vbTab & "100" & vbTab & "20", 9 * proTag))
             Try
                 Dim f As frmPellaRix = Hauptfenster()
                 f.leseDatei(datei)
@@ -384,14 +393,7 @@ Public Class AuswertungTests
     ''' </summary>
     <Fact>
     Public Sub EineWocheAbMitternachtZeigtAlleSiebenTage()
-        Dim datei As String = Path.Combine(Path.GetTempPath(), "sieben_" & Guid.NewGuid().ToString("N") & ".sld")
-        Dim zeilen As New List(Of String)(File.ReadAllLines(Messdatei()).Take(24))
-        zeilen(8) = "Datum" & vbTab & "01.05.2026"
-        zeilen(9) = "Zeit" & vbTab & "00:00"
-        zeilen(12) = "Datum" & vbTab & "07.05.2026"
-        zeilen(13) = "Zeit" & vbTab & "23:54"
-        zeilen.AddRange(Enumerable.Repeat(vbTab & "100" & vbTab & "20", 7 * 240))
-        File.WriteAllLines(datei, zeilen)
+        Dim datei As String = DateiAbErstemMai("07.05.2026 23:54", 6, Enumerable.Repeat(vbTab & "100" & vbTab & "20", 7 * 240))
         Dim f As frmPellaRix = Hauptfenster()
         f.leseDatei(datei)
         Assert.Equal(6L, f.dayCounter)
@@ -408,16 +410,7 @@ Public Class AuswertungTests
     ''' </summary>
     <Fact>
     Public Sub SeitenNachZeitraumNennenZeigenUndSummierenDieselbenTage()
-        Dim datei As String = Path.Combine(Path.GetTempPath(), "40tage_" & Guid.NewGuid().ToString("N") & ".sld")
-        Dim zeilen As New List(Of String)(File.ReadAllLines(Messdatei()).Take(24))
-        zeilen(8) = "Datum" & vbTab & "01.05.2026"
-        zeilen(9) = "Zeit" & vbTab & "00:00"
-        zeilen(12) = "Datum" & vbTab & "09.06.2026"
-        zeilen(13) = "Zeit" & vbTab & "23:54"
-        For d As Integer = 0 To 39
-            zeilen.AddRange(Enumerable.Repeat(vbTab & (10 * (d + 1)) & vbTab & "20", 240))
-        Next
-        File.WriteAllLines(datei, zeilen)
+        Dim datei As String = DateiAbErstemMai("09.06.2026 23:54", 6, Enumerable.Range(0, 40).SelectMany(Function(d) Enumerable.Repeat(vbTab & (10 * (d + 1)) & vbTab & "20", 240)))
         Try
             Dim f As frmPellaRix = Hauptfenster()
             f.leseDatei(datei)
