@@ -298,19 +298,34 @@ Public Class GeraetTests
         End Try
     End Sub
 
+    ''' <summary>
+    ''' Startet den seriellen Stand-in mit seinem Link und diesen weiteren Argumenten und wartet
+    ''' (bis 10 s), bis er lauscht.
+    ''' </summary>
+    Private Shared Function SeriellStarten(ByVal link As String, ByVal argumente As String) As Process
+        Dim bereit As String = Path.Combine(Ordner(), "bereit")
+        Dim skript As String = Path.GetFullPath(Path.Combine(AppDomain.CurrentDomain.BaseDirectory, "..", "..", "..", "..", "..", "stubs", "serialdevice", "serialdevice.py"))
+        Dim geraet As Process = Process.Start(New ProcessStartInfo("python3", """" & skript & """ --link " & link & " " & argumente & " --ready """ & bereit & """") With {.UseShellExecute = False})
+        Dim bis As DateTime = DateTime.Now.AddSeconds(10)
+        While Not File.Exists(bereit) AndAlso DateTime.Now < bis
+            Threading.Thread.Sleep(100)
+        End While
+        Return geraet
+    End Function
+
+    Private Shared Sub SeriellBeenden(ByVal geraet As Process)
+        ' TERM: der Stand-in nimmt seinen Link wieder weg
+        Process.Start("kill", "-TERM " & geraet.Id).WaitForExit()
+        If Not geraet.WaitForExit(5000) Then geraet.Kill()
+    End Sub
+
     <SeriellerStandIn>
     Public Sub UhrStellenUeberDieSerielleSchnittstelle()
         Dim dir As String = Ordner()
         Dim log As String = Path.Combine(dir, "seriell.log")
-        Dim bereit As String = Path.Combine(dir, "bereit")
         Dim link As String = "/dev/ttyUSB71"
-        Dim skript As String = Path.GetFullPath(Path.Combine(AppDomain.CurrentDomain.BaseDirectory, "..", "..", "..", "..", "..", "stubs", "serialdevice", "serialdevice.py"))
-        Dim geraet As Process = Process.Start(New ProcessStartInfo("python3", """" & skript & """ --link " & link & " --log """ & log & """ --ready """ & bereit & """") With {.UseShellExecute = False})
+        Dim geraet As Process = SeriellStarten(link, "--log """ & log & """")
         Try
-            Dim bis As DateTime = DateTime.Now.AddSeconds(10)
-            While Not File.Exists(bereit) AndAlso DateTime.Now < bis
-                Threading.Thread.Sleep(100)
-            End While
             Using m As New Meldungen()
                 Dim f As SLMRead = Lesefenster()
                 f.boolrs232 = True
@@ -326,9 +341,7 @@ Public Class GeraetTests
                 Assert.InRange(uhr, vorher.AddSeconds(-2), DateTime.Now.AddSeconds(2))
             End Using
         Finally
-            ' TERM: der Stand-in nimmt seinen Link wieder weg
-            Process.Start("kill", "-TERM " & geraet.Id).WaitForExit()
-            If Not geraet.WaitForExit(5000) Then geraet.Kill()
+            SeriellBeenden(geraet)
         End Try
     End Sub
 
@@ -339,15 +352,10 @@ Public Class GeraetTests
     <SeriellerStandIn>
     Public Sub AnlagenueberwachungSchreibtMesswerteUndEndetBeimSchliessen()
         Dim dir As String = Ordner()
-        Dim bereit As String = Path.Combine(dir, "bereit")
         Dim link As String = "/dev/ttyUSB72"
-        Dim skript As String = Path.GetFullPath(Path.Combine(AppDomain.CurrentDomain.BaseDirectory, "..", "..", "..", "..", "..", "stubs", "serialdevice", "serialdevice.py"))
-        Dim geraet As Process = Process.Start(New ProcessStartInfo("python3", """" & skript & """ --link " & link & " --live --period 1 --ready """ & bereit & """") With {.UseShellExecute = False})
+        Dim geraet As Process = SeriellStarten(link, "--live --period 1")
         Try
-            Dim bis As DateTime = DateTime.Now.AddSeconds(10)
-            While Not File.Exists(bereit) AndAlso DateTime.Now < bis
-                Threading.Thread.Sleep(100)
-            End While
+            Dim bis As DateTime
             Using m As New Meldungen()
                 Testumgebung.Starten()
                 Dim a As New frmAnlagenueber()
@@ -374,8 +382,7 @@ Public Class GeraetTests
                 Assert.Contains("Messung beendet", m.Texte)
             End Using
         Finally
-            Process.Start("kill", "-TERM " & geraet.Id).WaitForExit()
-            If Not geraet.WaitForExit(5000) Then geraet.Kill()
+            SeriellBeenden(geraet)
         End Try
     End Sub
 End Class
